@@ -1,0 +1,40 @@
+namespace Bytescout.XLS.Records2 {
+
+
+    /// <summary>
+	/// Implements a record that covers a range of cells. 
+	/// </summary>
+	internal class ExternalNameRecord : BiffRecord {
+        internal ExternalNameRecord(byte[] data) : 
+                this(data, 0) {
+        }
+
+        internal ExternalNameRecord(byte[] data, uint offset) : 
+                base(data, offset) {
+        }
+
+        public ushort FirstRowIndex {
+            get {
+                return this.xy(0);
+            }
+        }
+
+        public ushort LastRowIndex {
+            get {
+                return this.xy(2);
+            }
+        }
+
+        public byte FirstColumnIndex {
+            get {
+                return this.hj(4);
+            }
+        }
+
+        public byte LastColumnIndex {
+            get {
+                return this.hj(5);
+            }
+        }
+    }
+}

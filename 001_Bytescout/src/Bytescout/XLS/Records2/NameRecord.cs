@@ -1,0 +1,52 @@
+namespace Bytescout.XLS.Records2 {
+
+
+    /// <summary>
+	/// Implements a formula record that applies to a range of cells. 
+	/// </summary>
+	internal class NameRecord : BiffRecord {
+        internal NameRecord(byte[] data) : 
+                this(data, 0) {
+        }
+
+        internal NameRecord(byte[] data, uint offset) : 
+                base(data, offset) {
+        }
+
+        public ushort FirstRowIndex {
+            get {
+                return this.xy(0);
+            }
+        }
+
+        public ushort LastRowIndex {
+            get {
+                return this.xy(2);
+            }
+        }
+
+        public byte FirstColumnIndex {
+            get {
+                return this.hj(4);
+            }
+        }
+
+        public byte LastColumnIndex {
+            get {
+                return this.hj(5);
+            }
+        }
+
+        public ushort FormulaLength {
+            get {
+                return this.xy(12);
+            }
+        }
+
+        public byte[] Formula {
+            get {
+                return this.hj(12, (this.RecordSize - 12));
+            }
+        }
+    }
+}

@@ -1,0 +1,74 @@
+namespace Bytescout.XLS.Records2 {
+    using System;
+
+    /// <summary>
+    /// Implements the 'NAME' Record. Describes a defined name and its formula.
+    /// </summary>
+    internal class NameRecord2 : BiffRecord {
+        private ushort options;
+
+        internal NameRecord2(byte[] data) : 
+                this(data, 0) {
+        }
+
+        internal NameRecord2(byte[] data, uint offset) : 
+                base(data, offset) {
+                    this.options = this.xy(0);
+        }
+
+        /// <summary>
+        /// An unsigned integer that specifies the length of the Name field.
+        /// </summary>
+        public ushort NameLength {
+            get {
+                return this.hj(3);
+            }
+        }
+
+        /// <summary>
+        /// An unsigned integer that specifies the number of bytes in the Formula that represents the defined name.
+        /// </summary>
+        public ushort FormulaSize {
+            get {
+                return this.xy(4);
+            }
+        }
+
+        /// <summary>
+        /// An unsigned integer that specifies the 1-based index to the sheet (2) where the defined name is defined.
+        /// </summary>
+        public ushort SheetIndex {
+            get {
+                return this.xy(8);
+            }
+        }
+
+        /// <summary>
+        /// An XLUnicodeStringNoCch that specifies the name of the defined name.
+        /// </summary>
+        public string Name {
+            get {
+                UnicodeString nameStr = new UnicodeString(this.hh, ((uint)((this.hi + 14))), ((ushort)(this.NameLength)));
+                return nameStr.Value;
+            }
+        }
+
+        /// <summary>
+        /// An array of unsigned characters that specifies the Formula that represents the defined name, preceded by its 16-bit size.
+        /// </summary>
+        public byte[] FormulaData {
+            get {
+                uint formulaOffset = 14;
+                UnicodeString nameStr = new UnicodeString(this.hh, ((uint)((this.hi + 14))), ((ushort)(this.NameLength)));
+                formulaOffset += nameStr.Size;
+                if ((this.FormulaSize > 0)) {
+                    byte[] fmlaData = new byte[(this.FormulaSize + 2)];
+                    System.Buffer.BlockCopy(this.hh, ((int)((this.hi + formulaOffset))), fmlaData, 2, ((int)(this.FormulaSize)));
+                    System.BitConverter.GetBytes(this.FormulaSize).CopyTo(fmlaData, 0);
+                    return fmlaData;
+                }
+                return null;
+            }
+        }
+    }
+}

@@ -1,0 +1,52 @@
+using System;
+namespace Bytescout.XLS.Records2
+{
+    /// <summary>
+    /// Reads a cell value range record: a row, a column span and the cached cell values that follow
+    /// the first four bytes.
+    /// </summary>
+    internal class ValueRangeRecord : BiffRecord
+    {
+        internal ValueRangeRecord(byte[] data) : this(data, 0u)
+        {
+        }
+        internal ValueRangeRecord(byte[] data, uint offset) : base(data, offset)
+        {
+        }
+        public ushort LastColumn
+        {
+            get
+            {
+                return this.hj(0);
+            }
+        }
+        public ushort FirstColumn
+        {
+            get
+            {
+                return this.hj(1);
+            }
+        }
+        public ushort Row
+        {
+            get
+            {
+                return xy(2);
+            }
+        }
+        public byte[] CachedValues
+        {
+            get
+            {
+                int size = RecordSize - 4;
+                if (size > 0)
+                {
+                    byte[] values = new byte[size];
+                    Buffer.BlockCopy(hh, hi + 4, values, 0, size);
+                    return values;
+                }
+                return null;
+            }
+        }
+    }
+}
