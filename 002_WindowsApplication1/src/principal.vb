@@ -383,7 +383,7 @@ Public Class principal
         Protbelvinia()
     End Sub
     Private Sub Button10_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles BoutonPlacesDepart.Click
-        TirageAuSort()
+        tirageausort.TirageAuSort()
         grise()
     End Sub
     Private Sub Button16_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button16.Click

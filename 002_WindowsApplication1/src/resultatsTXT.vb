@@ -133,8 +133,8 @@ Module resultatsTXT
                     ' Grid row nligne is also used as row nligne of compilManches, so both must
                     ' list competitors in the same order, or classe and categorie land on the
                     ' wrong sailor.
-                    champClasseLabel = inscrits(groupe.classe, compilManches(nligne, name.num))
-                    champCategorieLabel = inscrits(groupe.categorie, compilManches(nligne, name.num))
+                    champClasseLabel = inscrits(C_CLASSE, compilManches(nligne, 0))
+                    champCategorieLabel = inscrits(C_CATEG, compilManches(nligne, 0))
                     champClubLabel = Resultats.DataGridViewResultats.Item(6 + nombreManches, nligne).Value
                     ' Column 3 is written before column 2, matching the header's Nom-then-Prenom
                     ' order.
