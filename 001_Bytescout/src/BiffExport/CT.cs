@@ -11,10 +11,10 @@ namespace BiffExport
     internal uint StreamOffset;
     protected Bytescout.XLS.Worksheet sheet;
     protected List<int> RowBlockOffsets = new List<int>();
-    protected System.Collections.Generic.SortedList<int, ExternalRefs.SharedStringEntry> SharedStrings;
+    protected System.Collections.Generic.SortedList<int, Bytescout.XLS.Records2.SharedStringEntry> SharedStrings;
     protected HtmlRichTextConverter RichTextStore;
     private System.Drawing.Graphics measureGraphics = new System.Windows.Forms.Control().CreateGraphics();
-    public WorksheetBiffWriter(Bytescout.XLS.Worksheet worksheet, uint offset, byte[] oldstream, System.Collections.Generic.SortedList<int, ExternalRefs.SharedStringEntry> sst, HtmlRichTextConverter rtext)
+    public WorksheetBiffWriter(Bytescout.XLS.Worksheet worksheet, uint offset, byte[] oldstream, System.Collections.Generic.SortedList<int, Bytescout.XLS.Records2.SharedStringEntry> sst, HtmlRichTextConverter rtext)
     {
         measureGraphics = new System.Windows.Forms.Control().CreateGraphics();
       sheet = worksheet;
@@ -30,11 +30,11 @@ namespace BiffExport
             int offsetOld = 0;
             // Scans up to the DIMENSION record; if an INDEX record precedes it, copying starts at
             // the record after INDEX so the old INDEX is dropped.
-            for (; worksheet.drawingObjects[iblock].tl != 0x200; iblock++)
+            for (; worksheet.drawingObjects[iblock].Index != 0x200; iblock++)
             {
-                if (worksheet.drawingObjects[iblock].tl == 0x20B)
+                if (worksheet.drawingObjects[iblock].Index == 0x20B)
                 {
-                    offsetOld = worksheet.drawingObjects[iblock + 1].tm;
+                    offsetOld = worksheet.drawingObjects[iblock + 1].Count;
                 }
             }
 
@@ -42,17 +42,17 @@ namespace BiffExport
             {
                 // Without an INDEX record, copying starts at the first record, skipping a leading
                 // 0x5E record, which is put back in front at the end.
-                if (worksheet.drawingObjects[0].tl == 0x5E)
+                if (worksheet.drawingObjects[0].Index == 0x5E)
                 {
-                    offsetOld = worksheet.drawingObjects[1].tm;
+                    offsetOld = worksheet.drawingObjects[1].Count;
                 }
                 else
                 {
-                    offsetOld = worksheet.drawingObjects[0].tm;
+                    offsetOld = worksheet.drawingObjects[0].Count;
                 }
             }
 
-            int offsetNew = worksheet.drawingObjects[iblock].tm;
+            int offsetNew = worksheet.drawingObjects[iblock].Count;
             byte[] buffer = new byte[offsetNew - offsetOld];
             Array.Copy(oldstream, offsetOld, buffer, 0, buffer.Length);
             Bytes.AddRange(buffer);
@@ -62,18 +62,18 @@ namespace BiffExport
             //после последнего DBCELL
             for (int i = iblock; i < worksheet.drawingObjects.Count; i++)
             {
-                if (worksheet.drawingObjects[i].tl == 0xD7)
+                if (worksheet.drawingObjects[i].Index == 0xD7)
                 {
                     iblock = i + 1;
                 }
             }
 
-            offsetOld = worksheet.drawingObjects[iblock].tm;
+            offsetOld = worksheet.drawingObjects[iblock].Count;
             // Everything up to the old WINDOW2 record is copied; WINDOW2 itself is replaced by
             // WriteViewOptions.
-            for (; worksheet.drawingObjects[iblock].tl != 0x23E; iblock++)
+            for (; worksheet.drawingObjects[iblock].Index != 0x23E; iblock++)
             { }
-            offsetNew = worksheet.drawingObjects[iblock].tm;
+            offsetNew = worksheet.drawingObjects[iblock].Count;
             buffer = new byte[offsetNew - offsetOld];
             Array.Copy(oldstream, offsetOld, buffer, 0, buffer.Length);
             Bytes.AddRange(buffer);
@@ -82,17 +82,17 @@ namespace BiffExport
             WriteViewOptions(worksheet);
 
             iblock++;
-            offsetOld = worksheet.drawingObjects[iblock].tm;
+            offsetOld = worksheet.drawingObjects[iblock].Count;
             // Skips past the last 0xA0, 0x41 or 0x1D record so the copied range ends after those
             // view-related records.
             for (int i = iblock; i < worksheet.drawingObjects.Count; i++)
             {
-                if (worksheet.drawingObjects[i].tl == 0xA0 || worksheet.drawingObjects[i].tl == 0x41 || worksheet.drawingObjects[i].tl == 0x1D)
+                if (worksheet.drawingObjects[i].Index == 0xA0 || worksheet.drawingObjects[i].Index == 0x41 || worksheet.drawingObjects[i].Index == 0x1D)
                 {
                     iblock = i + 1;
                 }
             }
-            offsetNew = worksheet.drawingObjects[iblock].tm;
+            offsetNew = worksheet.drawingObjects[iblock].Count;
             buffer = new byte[offsetNew - offsetOld];
             Array.Copy(oldstream, offsetOld, buffer, 0, buffer.Length);
             Bytes.AddRange(buffer);
@@ -102,21 +102,21 @@ namespace BiffExport
             WriteMergedCells();//MERGEDCELLS
 
             //запись записей за ячейками до EOF
-            if (worksheet.drawingObjects[iblock].tl == 0x99)
+            if (worksheet.drawingObjects[iblock].Index == 0x99)
             {
                 iblock++;
             }
-            if (worksheet.drawingObjects[iblock].tl == 0xE5)
+            if (worksheet.drawingObjects[iblock].Index == 0xE5)
             {
                 iblock++;
             }
-            offsetOld = worksheet.drawingObjects[iblock].tm;
+            offsetOld = worksheet.drawingObjects[iblock].Count;
 
-            for (; worksheet.drawingObjects[iblock].tl != 0xA; iblock++)
+            for (; worksheet.drawingObjects[iblock].Index != 0xA; iblock++)
             { }
             // The +4 includes the EOF record header, so the copied tail already ends with EOF and
             // AppendEof is not called on this path.
-            offsetNew = worksheet.drawingObjects[iblock].tm + 4;
+            offsetNew = worksheet.drawingObjects[iblock].Count + 4;
             buffer = new byte[offsetNew - offsetOld];
             Array.Copy(oldstream, offsetOld, buffer, 0, buffer.Length);
             Bytes.AddRange(buffer);
@@ -125,7 +125,7 @@ namespace BiffExport
 
             // A leading 0x5E record is written back as a bare 4-byte header in front of INDEX,
             // then BOF is prepended before it.
-            if (worksheet.drawingObjects[0].tl == 0x5E)
+            if (worksheet.drawingObjects[0].Index == 0x5E)
             {
                 byte[] buff = new byte[4];
                 buff[0] = (byte)0x5E;
@@ -155,13 +155,13 @@ namespace BiffExport
             for (int i = 0; i < sheet.Columns.Count; i++)
             {
                 //записывать только если задан формат или ширина колонки
-                if (sheet.Columns[i].qx != 0x0F || sheet.Columns[i].rb != sheet.DefaultColumnWidth2)
+                if (sheet.Columns[i].defaultFormatIndex != 0x0F || sheet.Columns[i].columnWidth != sheet.DefaultColumnWidth2)
                 {
                     int index = i;
                     int next = i + 1;
                     // Neighbouring columns with the same format and width are merged into one
                     // COLINFO covering index..next; the loop variable jumps to the end of the run.
-                    while (next < sheet.Columns.Count && sheet.Columns[index].qx == sheet.Columns[next].qx && sheet.Columns[index].rb == sheet.Columns[next].rb)
+                    while (next < sheet.Columns.Count && sheet.Columns[index].defaultFormatIndex == sheet.Columns[next].defaultFormatIndex && sheet.Columns[index].columnWidth == sheet.Columns[next].columnWidth)
                     { next++; }
                     next--;
                     i = next;
@@ -170,9 +170,9 @@ namespace BiffExport
                     BitConverter.GetBytes((ushort)12).CopyTo(buffer, 2);
                     BitConverter.GetBytes((ushort)index).CopyTo(buffer, 4);
                     BitConverter.GetBytes((ushort)next).CopyTo(buffer, 6);
-                    BitConverter.GetBytes((ushort)sheet.Columns[index].rb).CopyTo(buffer, 8);
-                    BitConverter.GetBytes(sheet.Columns[index].qx).CopyTo(buffer, 10);
-                    if (sheet.Columns[i].rb != sheet.DefaultColumnWidth2) BitConverter.GetBytes((ushort)2).CopyTo(buffer, 12);
+                    BitConverter.GetBytes((ushort)sheet.Columns[index].columnWidth).CopyTo(buffer, 8);
+                    BitConverter.GetBytes(sheet.Columns[index].defaultFormatIndex).CopyTo(buffer, 10);
+                    if (sheet.Columns[i].columnWidth != sheet.DefaultColumnWidth2) BitConverter.GetBytes((ushort)2).CopyTo(buffer, 12);
                     AppendBytes(buffer);
                 }
 
@@ -247,9 +247,9 @@ namespace BiffExport
             {
               // A cell is written if it has a value, a non-default format, or is a formula with
               // token data.
-              if (sheet.Cell(i,j).Value != null || sheet.Cell(i,j).rl !=  0x0F || sheet.Cell(i,j).ro ==  Bytescout.XLS.Constants.CellType.FORMULA &&  sheet.Cell(i,j).rf != null)
+              if (sheet.Cell(i,j).Value != null || sheet.Cell(i,j).defaultFlags !=  0x0F || sheet.Cell(i,j).cellType ==  Bytescout.XLS.Constants.CellType.FORMULA &&  sheet.Cell(i,j).formulaBytes != null)
               {
-                switch (sheet.Rows[i][j].ro)
+                switch (sheet.Rows[i][j].cellType)
                 {
                     case (Bytescout.XLS.Constants.CellType)0x202:
                         break;
@@ -257,7 +257,7 @@ namespace BiffExport
                         // Two or more adjacent blanks in a row become one MULBLANK record;
                         // WriteBlankRun returns the last column it covered so the loop continues
                         // after it.
-                        if (j < sheet.Rows[i].colMax && sheet.Rows[i][j + 1].ro ==  Bytescout.XLS.Constants.CellType.BLANK)
+                        if (j < sheet.Rows[i].colMax && sheet.Rows[i][j + 1].cellType ==  Bytescout.XLS.Constants.CellType.BLANK)
                         {
                             j = WriteBlankRun(i, j);
                         }
@@ -280,7 +280,7 @@ namespace BiffExport
                         WriteFormulaCell(i, j);
                         // A string-result formula is followed by a STRING record holding the
                         // cached text.
-                        if ( sheet.Cell(i,j).rg == 0 &&  sheet.Cell(i,j).rc  != null)
+                        if ( sheet.Cell(i,j).formulaResultType == 0 &&  sheet.Cell(i,j).stringValue  != null)
                         {
                             WriteFormulaString(i, j);
                         }
@@ -324,9 +324,9 @@ namespace BiffExport
       ushort options = 0;
       // A row with default format and default height is stored with bit 15 of the height field
       // set.
-      if (sheet.Rows[index].qj ==  0x0F && sheet.Rows[index].qn == sheet.DefaultRowHeight)
+      if (sheet.Rows[index].defaultFormatIndex ==  0x0F && sheet.Rows[index].rowHeight == sheet.DefaultRowHeight)
       {
-        BitConverter.GetBytes((ushort)(sheet.Rows[index].qn) | 0x8000).CopyTo(buffer, 10);
+        BitConverter.GetBytes((ushort)(sheet.Rows[index].rowHeight) | 0x8000).CopyTo(buffer, 10);
       }
       else
       {
@@ -334,27 +334,27 @@ namespace BiffExport
           // Measures the row font's line height; if the stored height matches this times the
           // workbook factor, it counts as the natural height and option 0x40 is not set.
           height = (uint)Math.Ceiling((double)measureGraphics.MeasureString("!", sheet.Rows[index].Font).Height);
-        if (sheet.Rows[index].qn == sheet.DefaultRowHeight || (height) * (sheet.workBook.oz) == sheet.Rows[index].qn)
-          BitConverter.GetBytes((ushort)sheet.Rows[index].qn).CopyTo(buffer, 10);
+        if (sheet.Rows[index].rowHeight == sheet.DefaultRowHeight || (height) * (sheet.workBook.standardWidth) == sheet.Rows[index].rowHeight)
+          BitConverter.GetBytes((ushort)sheet.Rows[index].rowHeight).CopyTo(buffer, 10);
         else
         {
-          BitConverter.GetBytes((ushort)sheet.Rows[index].qn).CopyTo(buffer, 10);
+          BitConverter.GetBytes((ushort)sheet.Rows[index].rowHeight).CopyTo(buffer, 10);
           options = 0x40;
         }
       }
       BitConverter.GetBytes((ushort)0x00).CopyTo(buffer, 12);
       BitConverter.GetBytes((ushort)0x00).CopyTo(buffer, 14);
-      if (sheet.Rows[index].qj ==  0x0F)
+      if (sheet.Rows[index].defaultFormatIndex ==  0x0F)
       {
         // Bit 0x80 in the row options marks that the row has its own format: it is cleared when
         // the format is the default 0x0F and set otherwise.
-        BitConverter.GetBytes((ushort)((sheet.Rows[index].qh & 0xFF7F) | options)).CopyTo(buffer, 16);
-        BitConverter.GetBytes(sheet.Rows[index].qj).CopyTo(buffer, 18);
+        BitConverter.GetBytes((ushort)((sheet.Rows[index].defaultWidth & 0xFF7F) | options)).CopyTo(buffer, 16);
+        BitConverter.GetBytes(sheet.Rows[index].defaultFormatIndex).CopyTo(buffer, 18);
       }
       else
       {
-        BitConverter.GetBytes((ushort)(sheet.Rows[index].qh | 0x80 | options)).CopyTo(buffer, 16);
-        BitConverter.GetBytes(sheet.Rows[index].qj).CopyTo(buffer, 18);
+        BitConverter.GetBytes((ushort)(sheet.Rows[index].defaultWidth | 0x80 | options)).CopyTo(buffer, 16);
+        BitConverter.GetBytes(sheet.Rows[index].defaultFormatIndex).CopyTo(buffer, 18);
       }
       AppendBytes(buffer);
     }
@@ -389,7 +389,7 @@ namespace BiffExport
       BitConverter.GetBytes((ushort)6).CopyTo(buffer, 2);
       BitConverter.GetBytes((ushort)rindex).CopyTo(buffer, 4);
       BitConverter.GetBytes((ushort)index).CopyTo(buffer, 6);
-      BitConverter.GetBytes(sheet.Rows[rindex][index].rl).CopyTo(buffer, 8);
+      BitConverter.GetBytes(sheet.Rows[rindex][index].defaultFlags).CopyTo(buffer, 8);
       AppendBytes(buffer);
     }
     internal int WriteBlankRun(int rindex, int index)
@@ -401,10 +401,10 @@ namespace BiffExport
       // last blank column and capped at colMax.
       while (start <= maxCol)
       {
-        if (sheet.Rows[rindex][start].ro != Bytescout.XLS.Constants.CellType.BLANK)
+        if (sheet.Rows[rindex][start].cellType != Bytescout.XLS.Constants.CellType.BLANK)
           break;
         else
-          xf.AddRange(BitConverter.GetBytes(sheet.Rows[rindex][start].rl));
+          xf.AddRange(BitConverter.GetBytes(sheet.Rows[rindex][start].defaultFlags));
         start++;
       }
       start--;
@@ -429,18 +429,18 @@ namespace BiffExport
       if (SharedStrings != null && SharedStrings.Count > 0 )
       {
 
-        ExternalRefs.SharedStringEntry k;
+        Bytescout.XLS.Records2.SharedStringEntry k;
           if (sheet.Cell(rindex,index).ValueFormatted == "" || sheet.Cell(rindex,index).ValueFormatted == null)
           {
-               k = new ExternalRefs.SharedStringEntry(sheet.Cell(rindex,index).rc);
+               k = new Bytescout.XLS.Records2.SharedStringEntry(sheet.Cell(rindex,index).stringValue);
           }
           else
           {
-              byte[] d = RichTextStore.ToFontRunBytes(sheet.Cell(rindex,index).ValueFormatted, sheet.Cell(rindex,index).rm);
-              k = new ExternalRefs.SharedStringEntry(sheet.Cell(rindex,index).rc, d);
+              byte[] d = RichTextStore.ToFontRunBytes(sheet.Cell(rindex,index).ValueFormatted, sheet.Cell(rindex,index).font);
+              k = new Bytescout.XLS.Records2.SharedStringEntry(sheet.Cell(rindex,index).stringValue, d);
           }
          
-        new ExternalRefs.StringKeyHasher();
+        new Bytescout.XLS.Records2.StringKeyHasher();
         // Shared strings are looked up by the entry's hash code; when not found, the cell falls
         // back to an inline LABEL record.
         sst = SharedStrings.IndexOfKey(k.GetHashCode());
@@ -453,7 +453,7 @@ namespace BiffExport
         BitConverter.GetBytes((ushort)10).CopyTo(buffer, 2);
         BitConverter.GetBytes((ushort)rindex).CopyTo(buffer, 4);
         BitConverter.GetBytes((ushort)index).CopyTo(buffer, 6);
-        BitConverter.GetBytes( sheet.Cell(rindex,index).rl ).CopyTo(buffer, 8);
+        BitConverter.GetBytes( sheet.Cell(rindex,index).defaultFlags ).CopyTo(buffer, 8);
         BitConverter.GetBytes((uint)sst).CopyTo(buffer, 10);
         AppendBytes(buffer);
       }
@@ -461,7 +461,7 @@ namespace BiffExport
       {
         //обычная запись
         List<byte> buffer = new List<byte>();
-        byte[] buff = ExternalRefs.CellValueEncoder.he( sheet.Cell(rindex,index).rc );
+        byte[] buff = Bytescout.XLS.Records2.CellValueEncoder.EncodeUnicode( sheet.Cell(rindex,index).stringValue );
 
 
         int length = 6 + buff.Length;
@@ -469,7 +469,7 @@ namespace BiffExport
         buffer.AddRange(BitConverter.GetBytes((ushort)length));
         buffer.AddRange(BitConverter.GetBytes((ushort)rindex));
         buffer.AddRange(BitConverter.GetBytes((ushort)index));
-        buffer.AddRange(BitConverter.GetBytes( sheet.Cell(rindex,index).rl ));
+        buffer.AddRange(BitConverter.GetBytes( sheet.Cell(rindex,index).defaultFlags ));
         buffer.AddRange(buff);
         AppendBytes(buffer.ToArray());
       }
@@ -483,7 +483,7 @@ namespace BiffExport
       BitConverter.GetBytes((ushort)14).CopyTo(buffer, 2);
       BitConverter.GetBytes((ushort)rindex).CopyTo(buffer, 4);
       BitConverter.GetBytes((ushort)index).CopyTo(buffer, 6);
-      BitConverter.GetBytes(sheet.Rows[rindex][index].rl).CopyTo(buffer, 8);
+      BitConverter.GetBytes(sheet.Rows[rindex][index].defaultFlags).CopyTo(buffer, 8);
       double value = Convert.ToDouble(sheet.Rows[rindex][index].Value);
       BitConverter.GetBytes((double)value).CopyTo(buffer, 10);
       AppendBytes(buffer);
@@ -495,7 +495,7 @@ namespace BiffExport
       BitConverter.GetBytes((ushort)8).CopyTo(buffer, 2);
       BitConverter.GetBytes((ushort)rindex).CopyTo(buffer, 4);
       BitConverter.GetBytes((ushort)index).CopyTo(buffer, 6);
-      BitConverter.GetBytes(sheet.Rows[rindex][index].rl).CopyTo(buffer, 8);
+      BitConverter.GetBytes(sheet.Rows[rindex][index].defaultFlags).CopyTo(buffer, 8);
       if (sheet.Rows[rindex][index].Value is bool)
       {
         buffer[10] = (byte)((bool)sheet.Rows[rindex][index].Value ? 1 : 0);
@@ -503,7 +503,7 @@ namespace BiffExport
       }
       else
       {
-        buffer[10] = sheet.Rows[rindex][index].ri;
+        buffer[10] = sheet.Rows[rindex][index].errorCode;
         buffer[11] = 1;
       }
       AppendBytes(buffer);
@@ -511,14 +511,14 @@ namespace BiffExport
    
       internal void WriteFormulaCell(int rindex, int index)
     {
-      int length = 20 + sheet.Cell(rindex,index).rf.Length;
+      int length = 20 + sheet.Cell(rindex,index).formulaBytes.Length;
       byte[] buffer = new byte[4 + length];
       BitConverter.GetBytes((ushort)0x06).CopyTo(buffer, 0);
       BitConverter.GetBytes((ushort)length).CopyTo(buffer, 2);
       BitConverter.GetBytes((ushort)rindex).CopyTo(buffer, 4);
       BitConverter.GetBytes((ushort)index).CopyTo(buffer, 6);
-      BitConverter.GetBytes(sheet.Rows[rindex][index].rl).CopyTo(buffer, 8);
-      switch (sheet.Rows[rindex][index].rg)
+      BitConverter.GetBytes(sheet.Rows[rindex][index].defaultFlags).CopyTo(buffer, 8);
+      switch (sheet.Rows[rindex][index].formulaResultType)
       {
           // The 8-byte result field holds a double for numbers, or 0xFFFF in the top two bytes
           // with a type byte in the low byte: 0 string, 1 boolean (value in byte 2), 2 error (code
@@ -531,7 +531,7 @@ namespace BiffExport
               else k = 0xFFFF000000000000 | 0x01;
               BitConverter.GetBytes(k).CopyTo(buffer, 10);
               break;
-          case 2: ulong t = 0xFFFF000000000000 | 0x02 | ((ulong)sheet.Rows[rindex][index].ri << 16);
+          case 2: ulong t = 0xFFFF000000000000 | 0x02 | ((ulong)sheet.Rows[rindex][index].errorCode << 16);
               BitConverter.GetBytes(t).CopyTo(buffer, 10);
               break;
           case 3: BitConverter.GetBytes(0xFFFF000000000003).CopyTo(buffer, 10);
@@ -542,10 +542,10 @@ namespace BiffExport
 
 
 
-      BitConverter.GetBytes((ushort)sheet.Rows[rindex][index].rh).CopyTo(buffer, 18);
+      BitConverter.GetBytes((ushort)sheet.Rows[rindex][index].storedIndex).CopyTo(buffer, 18);
       // Token bytes start at offset 24, after the 20-byte formula header plus the 4-byte record
       // header.
-      Array.Copy(sheet.Rows[rindex][index].rf, 0, buffer, 24, sheet.Rows[rindex][index].rf.Length);
+      Array.Copy(sheet.Rows[rindex][index].formulaBytes, 0, buffer, 24, sheet.Rows[rindex][index].formulaBytes.Length);
       AppendBytes(buffer);
 
         //если есть массив перезаписываем
@@ -553,28 +553,28 @@ namespace BiffExport
         ushort ptg = 2;
         // A table token at position 2 means the formula belongs to a data table; the table record
         // is appended only in the cell where the table is anchored.
-        if (sheet.Rows[rindex][index].rf[ptg] == 0x02)
+        if (sheet.Rows[rindex][index].formulaBytes[ptg] == 0x02)
         {
-            FormulaTokens.TableToken referenceTablestructure = (FormulaTokens.TableToken)FormulaTokens.BiffToken.Create(sheet.Rows[rindex][index].rf, ptg);
+            FormulaTokens.TableToken referenceTablestructure = (FormulaTokens.TableToken)FormulaTokens.BiffToken.Create(sheet.Rows[rindex][index].formulaBytes, ptg);
             uint referenceTableRow = referenceTablestructure.Row;
             uint referenceTableColumn = referenceTablestructure.Col;
             if (sheet.namedRangeMap.ContainsKey(referenceTableRow + "," + referenceTableColumn) && (rindex == referenceTableRow) && (index == referenceTableColumn))
             {
-                byte[] buff = sheet.namedRangeMap[referenceTableRow + "," + referenceTableColumn].xx();
+                byte[] buff = sheet.namedRangeMap[referenceTableRow + "," + referenceTableColumn].GetRecordBytes();
                 AppendBytes(buff);
             }
         }
-        else if ((sheet.Rows[rindex][index].rh & 8) != 8)
+        else if ((sheet.Rows[rindex][index].storedIndex & 8) != 8)
         {
-            if (sheet.Rows[rindex][index].rf[ptg] == 0x01)
+            if (sheet.Rows[rindex][index].formulaBytes[ptg] == 0x01)
             {
                 //проверить не express ли это массив
-                FormulaTokens.ExpToken expressTablestructure = (FormulaTokens.ExpToken)FormulaTokens.BiffToken.Create(sheet.Rows[rindex][index].rf, ptg);
+                FormulaTokens.ExpToken expressTablestructure = (FormulaTokens.ExpToken)FormulaTokens.BiffToken.Create(sheet.Rows[rindex][index].formulaBytes, ptg);
                 uint expressTableRow = expressTablestructure.Row;
                 uint expressTableColumn = expressTablestructure.Col;
                 if (sheet.cellNameMap.ContainsKey(expressTableRow + "," + expressTableColumn) && (rindex == expressTableRow) && (index == expressTableColumn))
                 {
-                    byte[] buff = sheet.cellNameMap[expressTableRow + "," + expressTableColumn].xx();
+                    byte[] buff = sheet.cellNameMap[expressTableRow + "," + expressTableColumn].GetRecordBytes();
                     AppendBytes(buff);
                 }
             }
@@ -585,7 +585,7 @@ namespace BiffExport
       internal void WriteFormulaString(int rindex, int index)
     {
       List<byte> buffer = new List<byte>();
-      byte[] bbuff = ExternalRefs.CellValueEncoder.he( sheet.Cell(rindex,index).rc );
+      byte[] bbuff = Bytescout.XLS.Records2.CellValueEncoder.EncodeUnicode( sheet.Cell(rindex,index).stringValue );
       buffer.AddRange(BitConverter.GetBytes((ushort)0x0207));
       buffer.AddRange(BitConverter.GetBytes((ushort)bbuff.Length));
       buffer.AddRange(bbuff);

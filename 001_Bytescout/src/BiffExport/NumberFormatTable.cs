@@ -113,7 +113,7 @@ namespace BiffExport
             this.SetFormat(formatRec.Index, formatRec.FomatString);
         }
 
-        internal void SetFormat(ExternalRefs.FormatEntry format)
+        internal void SetFormat(Bytescout.XLS.Records2.FormatEntry format)
         {
             this.SetFormat(format.Index, format.Format);
         }

@@ -5,10 +5,10 @@ using System.Collections;
 using System.Runtime.CompilerServices;
 using System.Text;
 
-using ab;
+using CompoundFile;
 using FormulaTokens;
-using ae;
-using ah;
+using Bytescout.XLS.Records2;
+using FormulaErrors;
 
 namespace BiffExport
 {
@@ -25,7 +25,7 @@ namespace BiffExport
 		{
 			writer = new RecordBuffer();
 
-			this.streamSize = this.eu.Length;
+			this.streamSize = this.cachedData.Length;
 			this.position = 0;
 
 			this.sharedFormulas = new Dictionary<string, byte[]>();
@@ -127,7 +127,7 @@ namespace BiffExport
 		[MethodImpl(MethodImplOptions.Synchronized)]
         public BiffRecord ReadRecord()
 		{
-			BiffRecord record = BiffRecord.hj(this.eu, this.position);
+			BiffRecord record = BiffRecord.Create(this.cachedData, this.position);
 
 			this.position += (uint)record.Size;
 			if (position > streamSize)
@@ -148,7 +148,7 @@ namespace BiffExport
 				return null;
 			}
 
-			BiffRecord record = BiffRecord.hj(this.eu, (uint)offset);
+			BiffRecord record = BiffRecord.Create(this.cachedData, (uint)offset);
 
 			if (offset + record.Size > streamSize)
 			{
@@ -164,7 +164,7 @@ namespace BiffExport
 		internal Bytescout.XLS.XLSWorkBook ReadWorkbook()
 		{
 			Bytescout.XLS.XLSWorkBook wb = new Bytescout.XLS.XLSWorkBook();
-			wb.os.sm();
+			wb.fonts.Reset();
 
 			this.ReadGlobals(wb);
 
@@ -182,7 +182,7 @@ namespace BiffExport
 		private void ReadGlobals(Bytescout.XLS.XLSWorkBook wb)
 		{
 			this.Seek(0, SeekOrigin.Begin);
-			wb.op.Clear();
+			wb.pendingRecords.Clear();
 
 			BiffRecord br = this.ReadRecord() as BiffRecord;
 			BofRecord bof = br as BofRecord;
@@ -200,75 +200,75 @@ namespace BiffExport
 
 			bool readingSst = false;
 
-			wb.op.Add(new IndexPair((ushort)br.ID, br.Offset));
+			wb.pendingRecords.Add(new IndexPair((ushort)br.ID, br.Offset));
 
 			this.fonts = new FontTable();
 			this.formats = new ExtendedFormatTable();
 
 			while ((br = this.ReadRecord()) != null)
 			{
-				wb.op.Add(new IndexPair((ushort)br.ID, br.Offset));
+				wb.pendingRecords.Add(new IndexPair((ushort)br.ID, br.Offset));
 				switch (br.ID)
 				{
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.WINDOW1:
-						wb.pb = ((WindowRecord)br).ActiveTab;
+						wb.ActiveSheetIndex = ((WindowRecord)br).ActiveTab;
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.FILEPASS:
 						throw new Bytescout.XLS.XLSException("The file is protected by the password. This function is not supported");
 
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.FONT:
 
-						this.fonts.AddFont(new Bytescout.XLS.BiffFont(br.xx()));
+						this.fonts.AddFont(new Bytescout.XLS.BiffFont(br.GetRecordBytes()));
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.FORMAT:
-						wb.ou.SetFormat((FormatEntry)br);
+						wb.recordSet.SetFormat((FormatEntry)br);
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.XF:
-						this.formats.AddFormat(new Bytescout.XLS.ExtendedFormat(br.xx()));
+						this.formats.AddFormat(new Bytescout.XLS.ExtendedFormat(br.GetRecordBytes()));
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.BOUNDSHEET:
 						BoundSheetRecord boundSheet = (BoundSheetRecord)br;
 						if ((byte)boundSheet.Type == 0)
 						{
 							boundSheet.UseEncoding = this.encoding;
-							wb.Worksheets.pf(new Bytescout.XLS.Worksheet(boundSheet, wb));
+							wb.Worksheets.AddExisting(new Bytescout.XLS.Worksheet(boundSheet, wb));
 						}
 						break;
 					#region External links
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTERNSHEET:
-						wb.ow = new ExternalRefTable(br.xx());
+						wb.externalSheetRecord = new ExternalRefTable(br.GetRecordBytes());
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTERNNAME:
-						if (wb.ov.Count > 0)
+						if (wb.nameRecords.Count > 0)
 						{
 							ExternalName externalName = (ExternalName)br;
-							externalName.SBType = wb.ov[wb.ov.Count - 1].SBType;
+							externalName.SBType = wb.nameRecords[wb.nameRecords.Count - 1].SBType;
 
-							wb.ov[wb.ov.Count - 1].ki(externalName);
+							wb.nameRecords[wb.nameRecords.Count - 1].AddExternalName(externalName);
 						}
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.XCT:
-						if (wb.ov.Count > 0)
+						if (wb.nameRecords.Count > 0)
 						{
-							O xct = (O)br;
-							wb.ov[wb.ov.Count - 1].ki(xct);
+							CrnRecord xct = (CrnRecord)br;
+							wb.nameRecords[wb.nameRecords.Count - 1].AddExternalBlock(xct);
 						}
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.CRN:
-						if (wb.ov.Count > 0)
+						if (wb.nameRecords.Count > 0)
 						{
-							p crn = (p)br;
-							wb.ov[wb.ov.Count - 1].kk(crn);
+							ValueRangeRecord crn = (ValueRangeRecord)br;
+							wb.nameRecords[wb.nameRecords.Count - 1].AddCrnToLastBlock(crn);
 						}
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.NAME:
-						if (wb.ov.Count > 0)
+						if (wb.nameRecords.Count > 0)
 						{
-							wb.ox.Add((N)br);
+							wb.externalNameRecords.Add((NameRecord2)br);
 						}
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.SUPBOOK:
-						wb.ov.Add((SupBook)br);
+						wb.nameRecords.Add((SupBook)br);
 						break;
 					#endregion
 					#region SST information
@@ -281,9 +281,9 @@ namespace BiffExport
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.CONTINUE:
 						if (readingSst)
 						{
-							D continueRecord = (D)br;
+							DataBlockRecord continueRecord = (DataBlockRecord)br;
 
-							this.sharedStrings.id(continueRecord);
+							this.sharedStrings.AddContinuation(continueRecord);
 						}
 
 						break;
@@ -298,7 +298,7 @@ namespace BiffExport
 						// Конец рабочей области
 						if (this.sharedStrings != null)
 						{
-							this.sharedStrings.ic();
+							this.sharedStrings.ReadStrings();
 						}
 
 						wb.DefaultFont = fonts[0];
@@ -350,13 +350,13 @@ namespace BiffExport
 
 					#region Default row settings
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.DEFAULTROWHEIGHT:
-						wsh.DefaultRowHeight = (br as bh).Height;
+						wsh.DefaultRowHeight = (br as DefaultRowHeightRecord).Height;
 						break;
 					#endregion
 
 					#region Default column width
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.DEFCOLWIDTH:
-						wsh.DefaultColumnWidth2 = ((br as a)).Width * 256;
+						wsh.DefaultColumnWidth2 = (uint)((br as DefColWidthRecord)).Width * 256;
 						break;
 
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.COLINFO:
@@ -381,7 +381,7 @@ namespace BiffExport
 					#endregion
 					#region Hidden columns
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.STANDARDWIDTH:
-						wsh.DefaultColumnWidth2 = (br as bg).Width;
+						wsh.DefaultColumnWidth2 = (br as StandardWidthRecord).Width;
 						break;
 					#endregion
 
@@ -396,7 +396,7 @@ namespace BiffExport
 						MergedCellsRecord merged = (MergedCellsRecord)br;
 						for (ushort n = 0; n < merged.CellRangesNumber; n++)
 						{
-							wsh.mergedRanges.Add(merged.lf(n));
+							wsh.mergedRanges.Add(merged.GetCellRange(n));
 						}
 						break;
 
@@ -582,8 +582,8 @@ namespace BiffExport
 			{
 				case Bytescout.XLS.Constants.BIFFRECORDTYPE.RSTRING:
 					cell.cellType = Bytescout.XLS.Constants.CellType.LABEL;
-					cell.stringValue = ((i)record).Value;
-					cell.formattedText = this.richTextConverter.ToHtml(((i)record).Value, ((i)record).FormattingRuns, cell.font);
+					cell.stringValue = ((RichLabelCellRecord)record).Value;
+					cell.formattedText = this.richTextConverter.ToHtml(((RichLabelCellRecord)record).Value, ((RichLabelCellRecord)record).FormattingRuns, cell.font);
 					break;
 				case Bytescout.XLS.Constants.BIFFRECORDTYPE.NUMBER:
 					cell.cellType = Bytescout.XLS.Constants.CellType.NUMBER;
@@ -596,7 +596,7 @@ namespace BiffExport
 				case Bytescout.XLS.Constants.BIFFRECORDTYPE.LABELSST:
 					cell.cellType = Bytescout.XLS.Constants.CellType.LABEL;
 
-					UnicodeString sharedString = this.sharedStrings.yf(((LabelSstRecord)record).SSTIndex);
+					UnicodeString sharedString = this.sharedStrings.GetUnicodeString(((LabelSstRecord)record).SSTIndex);
 
 					cell.stringValue = sharedString.Value;
 					if (sharedString.HasFormatting)
@@ -613,9 +613,9 @@ namespace BiffExport
 					{
 						cell = wsh.Cell((int)record.RowIndex, col);
 						cell.cellType = Bytescout.XLS.Constants.CellType.RK;
-						cell.defaultFlags = ((MulRkRecord)record).jk((ushort)col);
+						cell.defaultFlags = ((MulRkRecord)record).GetXFormat((ushort)col);
 						this.ApplyFormat(wsh.workBook, ref cell.format, ref cell.font, ref cell.numberFormatIndex, cell.defaultFlags);
-						cell.numericValue = ((MulRkRecord)record).yg((ushort)col);
+						cell.numericValue = ((MulRkRecord)record).GetNumber((ushort)col);
 					}
 					break;
 				case Bytescout.XLS.Constants.BIFFRECORDTYPE.BLANK:
@@ -629,7 +629,7 @@ namespace BiffExport
 					}
 					cell.errorCode = ((BoolErrRecord)record).Value;
 					cell.numericValue = cell.errorCode;
-					cell.stringValue = ErrorCodes.nw(cell.errorCode);
+					cell.stringValue = ErrorCodes.ErrorCodeToText(cell.errorCode);
 					cell.cellType = Bytescout.XLS.Constants.CellType.BOOLERR;
 					break;
 				case Bytescout.XLS.Constants.BIFFRECORDTYPE.MULBLANK:
@@ -637,7 +637,7 @@ namespace BiffExport
 					{
 						cell = wsh.Cell((int)record.RowIndex, col);
 						cell.cellType = Bytescout.XLS.Constants.CellType.BLANK;
-						cell.defaultFlags = ((MulBlankRecord)record).ix((ushort)col);
+						cell.defaultFlags = ((MulBlankRecord)record).GetColumnValue((ushort)col);
 						this.ApplyFormat(wsh.workBook, ref cell.format, ref cell.font, ref cell.numberFormatIndex, cell.defaultFlags);
 					}
 					break;
@@ -660,7 +660,7 @@ namespace BiffExport
 						{
 							cell.errorCode = (byte)value;
 							cell.numericValue = (byte)value;
-							cell.stringValue = ErrorCodes.nw((byte)value);
+							cell.stringValue = ErrorCodes.ErrorCodeToText((byte)value);
 							cell.formulaResultType = 2;
 						}
 						else if (value is bool)
@@ -709,16 +709,16 @@ namespace BiffExport
 		{
 			if (xfIndex != 15)
 			{
-				xf = wb.ot.tg(formats[xfIndex]);
+				xf = wb.formats.Intern(formats[xfIndex]);
 				fmt = xf.NumberFormatIndex;
 
 				if (xf.FontRecordIndex > 4)
 				{
-					fnt = wb.os.sl(fonts[xf.FontRecordIndex - 1]);
+					fnt = wb.fonts.GetOrAdd(fonts[xf.FontRecordIndex - 1]);
 				}
 				else
 				{
-					fnt = wb.os.sl(fonts[xf.FontRecordIndex]);
+					fnt = wb.fonts.GetOrAdd(fonts[xf.FontRecordIndex]);
 				}
 			}
 		}
@@ -750,42 +750,42 @@ namespace BiffExport
 			int begindelta = 0;
 
 			byte[] bef = new byte[0];
-			if (base.eu != null &&
-				wb.op.Count > 0)
+			if (base.cachedData != null &&
+				wb.pendingRecords.Count > 0)
 			{
 				// Стадия: редактирование или сохранение на основе, сопровождаемое выбором таблицы
 
 				// Установка данных до записи
-				int n0 = wb.op[0].Count;
+				int n0 = wb.pendingRecords[0].Count;
 
 				begindelta = 1;
-				for (; wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.WINDOW1 &&
-					wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.FONT; begindelta++)
+				for (; wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.WINDOW1 &&
+					wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.FONT; begindelta++)
 				{
 				}
-				int n_03 = wb.op[begindelta].Count;
+				int n_03 = wb.pendingRecords[begindelta].Count;
 
 				bef = new byte[n_03 - n0];
-				Array.Copy(base.eu, n0, bef, 0, bef.Length);
+				Array.Copy(base.cachedData, n0, bef, 0, bef.Length);
 
 				this.writer.AppendBytes(bef);
 
 				// Стадия: сопровождаемое выбором таблицы
-				if (wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.WINDOW1)
+				if (wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.WINDOW1)
 				{
 					// Изменение активной таблицы
-					WindowRecord w = new WindowRecord(base.eu, (uint)wb.op[begindelta].Count);
-					w.ActiveTab = wb.pb;
+					WindowRecord w = new WindowRecord(base.cachedData, (uint)wb.pendingRecords[begindelta].Count);
+					w.ActiveTab = wb.ActiveSheetIndex;
 
-					this.writer.AppendBytes(w.xx());
+					this.writer.AppendBytes(w.GetRecordBytes());
 
 					begindelta++;
-					int n_05 = wb.op[begindelta].Count;
-					for (; wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.FONT; begindelta++);
-					int n_0l = wb.op[begindelta].Count;
+					int n_05 = wb.pendingRecords[begindelta].Count;
+					for (; wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.FONT; begindelta++);
+					int n_0l = wb.pendingRecords[begindelta].Count;
 
 					bef = new byte[n_0l - n_05];
-					Array.Copy(base.eu, n_05, bef, 0, bef.Length);
+					Array.Copy(base.cachedData, n_05, bef, 0, bef.Length);
 
 					this.writer.AppendBytes(bef);
 				}
@@ -800,20 +800,20 @@ namespace BiffExport
 				this.WriteFonts();
 
 				// Сохранение числовых форматов
-				this.WriteBuiltinNames(wb.ou);
+				this.WriteBuiltinNames(wb.recordSet);
 
 				// Сохранение расширенных форматов
 				this.WriteFormats();
 
 				// Стадия: резервирование расширенных форматов
-				for (; wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.STYLE; begindelta++);
-				n0 = wb.op[begindelta].Count;
+				for (; wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.STYLE; begindelta++);
+				n0 = wb.pendingRecords[begindelta].Count;
 
-				for (; wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.BOUNDSHEET; begindelta++);
-				n_03 = wb.op[begindelta].Count;
+				for (; wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.BOUNDSHEET; begindelta++);
+				n_03 = wb.pendingRecords[begindelta].Count;
 
 				bef = new byte[n_03 - n0];
-				Array.Copy(base.eu, n0, bef, 0, bef.Length);
+				Array.Copy(base.cachedData, n0, bef, 0, bef.Length);
 
 				this.writer.AppendBytes(bef);
 
@@ -835,7 +835,7 @@ namespace BiffExport
 				this.WriteFonts();
 
 				// Сохранение числовых форматов
-				this.WriteBuiltinNames(wb.ou);
+				this.WriteBuiltinNames(wb.recordSet);
 
 				// Сохранение расширенных форматов
 				this.WriteFormats();
@@ -857,65 +857,65 @@ namespace BiffExport
 			// Продолжение стадии резервирования расширенных форматов
 			if (begindelta != 0)
 			{
-				for (; wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.BOUNDSHEET; begindelta++)
+				for (; wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.BOUNDSHEET; begindelta++)
 				{
 				}
 
-				int n_04 = wb.op[begindelta].Count;
-				if (wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.COUNTRY)
+				int n_04 = wb.pendingRecords[begindelta].Count;
+				if (wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.COUNTRY)
 				{
 					begindelta++;
-					int n_05 = wb.op[begindelta].Count;
+					int n_05 = wb.pendingRecords[begindelta].Count;
 
 					bef = new byte[n_05 - n_04];
-					Array.Copy(base.eu, n_04, bef, 0, bef.Length);
+					Array.Copy(base.cachedData, n_04, bef, 0, bef.Length);
 
 					this.writer.AppendBytes(bef);
 				}
 			}
 
 			// Набор записей, под внешние смещения
-			if (wb.ow != null)
+			if (wb.externalSheetRecord != null)
 			{
-				for (int i = 0; i < wb.ov.Count; i++)
+				for (int i = 0; i < wb.nameRecords.Count; i++)
 				{
-					this.writer.AppendBytes(wb.ov[i].yh());
+					this.writer.AppendBytes(wb.nameRecords[i].ToBytes());
 				}
-				this.writer.AppendBytes(wb.ow.xx());
+				this.writer.AppendBytes(wb.externalSheetRecord.GetRecordBytes());
 			}
 
 			// Стадия: пост-резервирование расширенных форматов
 			if (begindelta != 0)
 			{
-				for (; wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.SUPBOOK ||
-					wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTERNSHEET ||
-					wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTERNNAME ||
-					wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XCT ||
-					wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.CRN; begindelta++)
+				for (; wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.SUPBOOK ||
+					wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTERNSHEET ||
+					wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTERNNAME ||
+					wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XCT ||
+					wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.CRN; begindelta++)
 				{
 				}
 
-				int n_04 = wb.op[begindelta].Count;
+				int n_04 = wb.pendingRecords[begindelta].Count;
 
-				for (; wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.SST && begindelta < wb.op.Count - 1; begindelta++)
+				for (; wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.SST && begindelta < wb.pendingRecords.Count - 1; begindelta++)
 				{
 				}
 
-				if (begindelta < wb.op.Count - 1)
+				if (begindelta < wb.pendingRecords.Count - 1)
 				{
-					int n_05 = wb.op[begindelta].Count;
+					int n_05 = wb.pendingRecords[begindelta].Count;
 
 					bef = new byte[n_05 - n_04];
-					Array.Copy(base.eu, n_04, bef, 0, bef.Length);
+					Array.Copy(base.cachedData, n_04, bef, 0, bef.Length);
 
 					this.writer.AppendBytes(bef);
 				}
 				else
 				{
-					int n_05 = wb.op[wb.op.Count - 1].Count;
+					int n_05 = wb.pendingRecords[wb.pendingRecords.Count - 1].Count;
 
 					bef = new byte[n_05 - n_04];
-					Array.Copy(base.eu, n_04, bef, 0, bef.Length);
+					Array.Copy(base.cachedData, n_04, bef, 0, bef.Length);
 
 					this.writer.AppendBytes(bef);
 					begindelta = 0;
@@ -928,39 +928,39 @@ namespace BiffExport
 			// Продолжение стадии пост-резервирования расширенных форматов
 			if (begindelta != 0)
 			{
-				for (; begindelta < wb.op.Count && wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTSST; begindelta++)
+				for (; begindelta < wb.pendingRecords.Count && wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EXTSST; begindelta++)
 				{
 				}
-				if (begindelta < wb.op.Count)
+				if (begindelta < wb.pendingRecords.Count)
 				{
-					int n_05 = wb.op[begindelta + 1].Count;
+					int n_05 = wb.pendingRecords[begindelta + 1].Count;
 
-					while (wb.op[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EOF)
+					while (wb.pendingRecords[begindelta].Index != (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.EOF)
 					{
-						if (wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XFCRC)
+						if (wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XFCRC)
 						{
-							int n0 = wb.op[begindelta].Count;
+							int n0 = wb.pendingRecords[begindelta].Count;
 							bef = new byte[n0 - n_05];
-							Array.Copy(base.eu, n_05, bef, 0, bef.Length);
+							Array.Copy(base.cachedData, n_05, bef, 0, bef.Length);
 
 							this.writer.AppendBytes(bef);
 
-							while (wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XFCRC ||
-								wb.op[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XFEXT)
+							while (wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XFCRC ||
+								wb.pendingRecords[begindelta].Index == (ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.XFEXT)
 							{
 								begindelta++;
 							}
-							n_05 = wb.op[begindelta].Count;
+							n_05 = wb.pendingRecords[begindelta].Count;
 						}
 						else
 						{
 							begindelta++;
 						}
 					}
-					int n0_2 = wb.op[begindelta].Count;
+					int n0_2 = wb.pendingRecords[begindelta].Count;
 
 					bef = new byte[n0_2 - n_05];
-					Array.Copy(base.eu, n_05, bef, 0, bef.Length);
+					Array.Copy(base.cachedData, n_05, bef, 0, bef.Length);
 
 					this.writer.AppendBytes(bef);
 				}
@@ -977,10 +977,10 @@ namespace BiffExport
 				WorksheetBiffWriter sheetWriter = new WorksheetBiffWriter(
 					wb.Worksheets[i],
 					(uint)writer.DataSize,
-					this.eu,
+					this.cachedData,
 					this.stringTable,
 					this.richTextConverter);
-				this.writer.AppendBytes(sheetWriter.zf());
+				this.writer.AppendBytes(sheetWriter.ToBytes());
 			}
 
 			if (writer.DataSize < 4096)
@@ -991,7 +991,7 @@ namespace BiffExport
 				writer.AppendBytes(padding);
 			}
 
-			base.ex(writer.ToBytes());
+			base.SetData(writer.ToBytes());
 		}
 
 
@@ -1145,7 +1145,7 @@ namespace BiffExport
 
 				for (int i = 0; i < this.stringTable.Count; i++)
 				{
-					byte[] bit = CellValueEncoder.hf(this.stringTable.Values[i]);
+					byte[] bit = CellValueEncoder.EncodeSharedString(this.stringTable.Values[i]);
 
 					if (lensst + bit.Length > 8228)
 					{
@@ -1205,7 +1205,7 @@ namespace BiffExport
 		internal void WriteSheetName(string name, int offset)
 		{
 			int len;
-			byte[] bit = CellValueEncoder.hc(name);
+			byte[] bit = CellValueEncoder.EncodeString(name);
 
 			len = 6 + bit.Length;
 
@@ -1239,7 +1239,7 @@ namespace BiffExport
 
 			ushort options = 56;
 			BitConverter.GetBytes(options).CopyTo(bit, 12);
-			BitConverter.GetBytes(wb.pb).CopyTo(bit, 14);
+			BitConverter.GetBytes(wb.ActiveSheetIndex).CopyTo(bit, 14);
 
 			BitConverter.GetBytes((ushort)0).CopyTo(bit, 16);
 
@@ -1291,7 +1291,7 @@ namespace BiffExport
 
 			c.AddRange(BitConverter.GetBytes((ushort)Bytescout.XLS.Constants.BIFFRECORDTYPE.FORMAT));
 
-			byte[] d = CellValueEncoder.he(txt);
+			byte[] d = CellValueEncoder.EncodeUnicode(txt);
 
 			c.AddRange(BitConverter.GetBytes((ushort)(d.Length + 2)));
 
@@ -1341,9 +1341,9 @@ namespace BiffExport
 			BitConverter.GetBytes((ushort)226).CopyTo(bit, 2);
 			BitConverter.GetBytes((ushort)56).CopyTo(bit, 4);
 
-			for (int i = 0; i < Bytescout.XLS.Constants.XLSPallette.ny.Length; i++)
+			for (int i = 0; i < Bytescout.XLS.Constants.XLSPallette.Palette.Length; i++)
 			{
-				long dat = (((long)Bytescout.XLS.Constants.XLSPallette.ny[i].R) << 24) + (((long)Bytescout.XLS.Constants.XLSPallette.ny[i].G) << 16) + (((long)Bytescout.XLS.Constants.XLSPallette.ny[i].B) << 8);
+				long dat = (((long)Bytescout.XLS.Constants.XLSPallette.Palette[i].R) << 24) + (((long)Bytescout.XLS.Constants.XLSPallette.Palette[i].G) << 16) + (((long)Bytescout.XLS.Constants.XLSPallette.Palette[i].B) << 8);
 				BitConverter.GetBytes((uint)dat).CopyTo(bit, 6 + i * 4);
 			}
 		}

@@ -5,6 +5,7 @@ using System.IO;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 using Bytescout.XLS;
+using Constants = Bytescout.XLS.Constants;
 
 namespace CompoundFile
 {
@@ -669,7 +670,6 @@ namespace CompoundFile
             entry.Storage = storage;
             entry.EntryName = name;
             entry.EntryType = type;
-            entries[entries.Count - 1].RightSiblingIndex = entries.Count;
             entries.Add(entry);
             return entries.Count - 1;
         }

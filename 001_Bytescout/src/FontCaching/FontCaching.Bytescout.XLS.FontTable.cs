@@ -57,13 +57,13 @@ namespace FontCaching
             for (int ws = 0; ws < this.xlsWorkBook.Worksheets.Count; ws++)
             {
                 for (int c = 0; c < this.xlsWorkBook.Worksheets[ws].Columns.Count; c++)
-                    this.xlsWorkBook.Worksheets[ws].Columns[c].qy.usageMark++;
+                    this.xlsWorkBook.Worksheets[ws].Columns[c].fontRecord.usageMark++;
                 for (int r = 0; r < this.xlsWorkBook.Worksheets[ws].Rows.Count; r++)
                 {
-                    this.xlsWorkBook.Worksheets[ws].Rows[r].qk.usageMark++;
-                    for (int cell = 0; cell < this.xlsWorkBook.Worksheets[ws].Rows[r].qm.Count; cell++)
+                    this.xlsWorkBook.Worksheets[ws].Rows[r].fontRecord.usageMark++;
+                    for (int cell = 0; cell < this.xlsWorkBook.Worksheets[ws].Rows[r].cells.Count; cell++)
                     {
-                        this.xlsWorkBook.Worksheets[ws].Rows[r].qm[cell].rm.usageMark++;
+                        this.xlsWorkBook.Worksheets[ws].Rows[r].cells[cell].font.usageMark++;
                     }
                 }
             }

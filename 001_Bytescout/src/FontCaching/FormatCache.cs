@@ -75,7 +75,7 @@ namespace FontCaching
 
                     for (int k = 0; k < workbook.Worksheets[j].Rows[i].cells.Count; k++)
                     {
-                        workbook.Worksheets[j].Rows[i].cells[k].rn.UseCount++;
+                        workbook.Worksheets[j].Rows[i].cells[k].format.UseCount++;
                     }
                 }
             }

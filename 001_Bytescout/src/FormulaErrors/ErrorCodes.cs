@@ -114,5 +114,10 @@ namespace FormulaErrors
 		}
 
 		public static byte DivZeroCode = 0x07;
+
+		/// <summary>
+		/// Number of error texts, the indexes ErrorIndexToText knows.
+		/// </summary>
+		public const byte Count = 7;
 	}
 }

@@ -3,8 +3,8 @@ using System.Collections.Generic;
 
 using Bytescout.XLS.Formula;
 using Bytescout.XLS.Constants;
-using ExternalRefs;
-using FormulaTables;
+using Bytescout.XLS.Records2;
+using FormulaErrors;
 
 namespace FormulaTokens
 {
@@ -311,7 +311,7 @@ namespace FormulaTokens
         {
 			List<byte> list = new List<byte>();
 			list.Add(23);
-			list.AddRange(CellValueEncoder.hd(y));
+			list.AddRange(CellValueEncoder.EncodeShortUnicode(y));
 			this.Length = (ushort)list.Count;
 			this.Data = list.ToArray();
 		}
@@ -531,7 +531,7 @@ namespace FormulaTokens
 								num3 = (ushort)(num3 + 9);
 								break;
 							case 16:
-								stringBuilder.Append(ErrorCodes.nw(this.Data[(int)num3 + 1]));
+								stringBuilder.Append(ErrorCodes.ErrorCodeToText(this.Data[(int)num3 + 1]));
 								this.values[i, j] = (FORMULAERROR)this.Data[(int)num3 + 1];
 								num3 = (ushort)(num3 + 9);
 								break;

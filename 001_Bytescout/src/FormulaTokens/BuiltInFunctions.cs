@@ -82,13 +82,13 @@ namespace FormulaTokens
                     {
                         for (int k = (int)area.FirstCol; k <= area.LastCol; k++)
                         {
-                            CellType Type = area.Sheet[j, k].ro;
+                            CellType Type = area.Sheet[j, k].cellType;
                             switch (Type)
                             {
                                 // A formula cell counts only when its rg field equals 5. Other
                                 // formula cells are not counted.
                                 case CellType.FORMULA:
-                                    if (area.Sheet[j, k].rg == 5) count++;
+                                    if (area.Sheet[j, k].formulaResultType == 5) count++;
                                     break;
                                 // NUMBER and RK cells are both numeric, so each one adds one to
                                 // the count.
@@ -104,11 +104,11 @@ namespace FormulaTokens
                     if (_obj[i] is CellReference)
                     {
                         CellReference cell = (CellReference)_obj[i];
-                        CellType Type = cell.Sheet[cell.Row, cell.Col].ro;
+                        CellType Type = cell.Sheet[(int)cell.Row, (int)cell.Col].cellType;
                         switch (Type)
                         {
                             case CellType.FORMULA:
-                                if (cell.Sheet[cell.Row, cell.Col].rg == 5) count++;
+                                if (cell.Sheet[(int)cell.Row, (int)cell.Col].formulaResultType == 5) count++;
                                 break;
                             case CellType.NUMBER:
                             case CellType.RK:

@@ -88,7 +88,7 @@ namespace FormulaTokens
                             case BIFFTOKENCODE.tNameV:
                                 // The defined-name index in the token is used directly as an index
                                 // into the owner workbook's Names collection.
-                                string name = cell.sheet.Owner.Names[(int)((DefinedNameToken)(object)t).NameIndex].Name;
+                                string name = cell.sheet.workBook.externalNameRecords[(int)((DefinedNameToken)(object)t).NameIndex].Name;
                                 stk.Push(name);
                                 break;
                             case BIFFTOKENCODE.tArrayR:
@@ -119,16 +119,16 @@ namespace FormulaTokens
                                 // The REF index picks an entry in the workbook's reference table.
                                 // That entry gives the index of the supporting book, which decides
                                 // how the name is written.
-                                ExternalRefs.SupBook externBook = cell.sheet.Owner.Books[cell.sheet.Owner.ReferenceSheets.GetBookIndex(((ExternalNameToken)(object)t).REFIndex)];
-                                if (externBook.SBType == ExternalRefs.SupBook.SupBookType.AddInFunctions)
+                                Bytescout.XLS.Records2.SupBook externBook = cell.sheet.workBook.nameRecords[cell.sheet.workBook.externalSheetRecord.GetSupBookIndex(((ExternalNameToken)(object)t).REFIndex)];
+                                if (externBook.SBType == Bytescout.XLS.Records2.SupBook.SupBookType.AddInFunctions)
                                 {
-                                    ExternalRefs.BiffRecord bookItem = externBook.GetItem(((ExternalNameToken)(object)t).NameIndex);
-                                    if (bookItem != null && bookItem is ExternalRefs.ExternalName)
+                                    Bytescout.XLS.Records2.BiffRecord bookItem = externBook.GetExternalName(((ExternalNameToken)(object)t).NameIndex);
+                                    if (bookItem != null && bookItem is Bytescout.XLS.Records2.ExternalName)
                                     {
-                                        tName.Append(((ExternalRefs.ExternalName)bookItem).Name);
+                                        tName.Append(((Bytescout.XLS.Records2.ExternalName)bookItem).Name);
                                     }
                                 }
-                                else if (externBook.SBType == ExternalRefs.SupBook.SupBookType.ExtReferences)
+                                else if (externBook.SBType == Bytescout.XLS.Records2.SupBook.SupBookType.ExtReferences)
                                 {
                                     // For external references the file name comes first, followed
                                     // by '!' and then the name. If the name belongs to a sheet
@@ -137,22 +137,22 @@ namespace FormulaTokens
                                     // SheetNameIndex is one-based, so 1 selects item 0.
                                     tName.Append(externBook.FileURL);
                                     tName.Append("!");
-                                    ExternalRefs.BiffRecord bookItem = externBook.GetItem(((ExternalNameToken)(object)t).NameIndex);
-                                    if (bookItem != null && bookItem is ExternalRefs.ExternalName)
+                                    Bytescout.XLS.Records2.BiffRecord bookItem = externBook.GetExternalName(((ExternalNameToken)(object)t).NameIndex);
+                                    if (bookItem != null && bookItem is Bytescout.XLS.Records2.ExternalName)
                                     {
-                                        int sheetNameIndex = ((ExternalRefs.ExternalName)bookItem).SheetNameIndex;
+                                        int sheetNameIndex = ((Bytescout.XLS.Records2.ExternalName)bookItem).SheetNameIndex;
                                         if (sheetNameIndex > 0)
                                         {
                                             tName.Insert(0, "[");
                                             tName.Insert(tName.Length - 1, "]");
-                                            tName.Insert(tName.Length - 1, externBook.GetItem(sheetNameIndex - 1));
+                                            tName.Insert(tName.Length - 1, externBook.GetSheetName(sheetNameIndex - 1));
                                         }
-                                        tName.Append(((ExternalRefs.ExternalName)bookItem).Name);
+                                        tName.Append(((Bytescout.XLS.Records2.ExternalName)bookItem).Name);
                                     }
                                 }
                                 else
                                 {
-                                    if (externBook.SBType == ExternalRefs.SupBook.SupBookType.DDE_OLELinks)
+                                    if (externBook.SBType == Bytescout.XLS.Records2.SupBook.SupBookType.DDE_OLELinks)
                                     {
                                         tName.Append(externBook.URL.Value);
 
@@ -176,10 +176,10 @@ namespace FormulaTokens
                                     // wrapped in single quotes. The quotes are added even when no
                                     // name record is found.
                                     tName.Append("'");
-                                    ExternalRefs.BiffRecord bookItem = externBook.GetItem(((ExternalNameToken)(object)t).NameIndex);
-                                    if (bookItem != null && bookItem is ExternalRefs.ExternalName)
+                                    Bytescout.XLS.Records2.BiffRecord bookItem = externBook.GetExternalName(((ExternalNameToken)(object)t).NameIndex);
+                                    if (bookItem != null && bookItem is Bytescout.XLS.Records2.ExternalName)
                                     {
-                                        tName.Append(((ExternalRefs.ExternalName)bookItem).Name);
+                                        tName.Append(((Bytescout.XLS.Records2.ExternalName)bookItem).Name);
                                     }
                                     tName.Append("'");
                                 }
@@ -193,7 +193,7 @@ namespace FormulaTokens
                                 // 3D references get their sheet prefix from the sheet's reference
                                 // table, followed by the token's own text for the cell or area
                                 // part.
-                                r3d.Append(cell.sheet.GetReferenceName(((Cell3DReference)(object)t).REFIndex));
+                                r3d.Append(cell.sheet.GetSheetReferencePrefix(((Cell3DReference)(object)t).REFIndex));
                                 r3d.Append(t.ToString());
                                 stk.Push(r3d);
                                 break;
@@ -201,7 +201,7 @@ namespace FormulaTokens
                             case BIFFTOKENCODE.tArea3dA:
                             case BIFFTOKENCODE.tArea3dV:
                                 StringBuilder a3d = new StringBuilder();
-                                a3d.Append(cell.sheet.GetReferenceName(((Area3DReference)(object)t).REFIndex));
+                                a3d.Append(cell.sheet.GetSheetReferencePrefix(((Area3DReference)(object)t).REFIndex));
                                 a3d.Append(t.ToString());
                                 stk.Push(a3d);
                                 break;
@@ -209,7 +209,7 @@ namespace FormulaTokens
                             case BIFFTOKENCODE.tRefErr3dA:
                             case BIFFTOKENCODE.tRefErr3dV:
                                 StringBuilder errr3d = new StringBuilder();
-                                errr3d.Append(cell.sheet.GetReferenceName(((Ref3DErrorToken)(object)t).REFIndex));
+                                errr3d.Append(cell.sheet.GetSheetReferencePrefix(((Ref3DErrorToken)(object)t).REFIndex));
                                 errr3d.Append(t.ToString());
                                 stk.Push(errr3d);
                                 break;
@@ -217,7 +217,7 @@ namespace FormulaTokens
                             case BIFFTOKENCODE.tAreaErr3dA:
                             case BIFFTOKENCODE.tAreaErr3dV:
                                 StringBuilder aErr3d = new StringBuilder();
-                                aErr3d.Append(cell.sheet.GetReferenceName(((Area3DErrorToken)(object)t).REFIndex));
+                                aErr3d.Append(cell.sheet.GetSheetReferencePrefix(((Area3DErrorToken)(object)t).REFIndex));
                                 aErr3d.Append(t.ToString());
                                 stk.Push(aErr3d);
                                 break;
@@ -834,19 +834,19 @@ namespace FormulaTokens
             // is -1 only in that case.
             extBookIndex = -1;
             xReferenceIndex = -1;
-			for (int i = 0; i < bookWorksheet.Books.Count; i++)
+			for (int i = 0; i < bookWorksheet.nameRecords.Count; i++)
             {
                 // Only the first internal-references book is searched. The method returns after it
                 // whether or not a matching REF entry was found.
-                if (bookWorksheet.Books[i].SBType == ExternalRefs.SupBook.SupBookType.IntReferences)
+                if (bookWorksheet.nameRecords[i].SBType == Bytescout.XLS.Records2.SupBook.SupBookType.IntReferences)
                 {
                     extBookIndex = i;
-                    for (ushort j = 0; j < bookWorksheet.ReferenceSheets.NumberREF; j++)
+                    for (ushort j = 0; j < bookWorksheet.externalSheetRecord.NumberREF; j++)
                     {
                         // A REF entry matches only if its book, first sheet and last sheet are all
                         // equal. A reversed range such as Sheet3:Sheet1 does not match
                         // Sheet1:Sheet3.
-                        if (bookWorksheet.ReferenceSheets.GetBookIndex(j) == i && bookWorksheet.ReferenceSheets.GetFirstSheet(j) == ixAllREF1 && bookWorksheet.ReferenceSheets.GetLastSheet(j) == ixAllREF2)
+                        if (bookWorksheet.externalSheetRecord.GetSupBookIndex(j) == i && bookWorksheet.externalSheetRecord.GetFirstSheetIndex(j) == ixAllREF1 && bookWorksheet.externalSheetRecord.GetLastSheetIndex(j) == ixAllREF2)
                         {
                             xReferenceIndex = j;
                             return;
@@ -900,21 +900,21 @@ namespace FormulaTokens
             }
             else if (externIndex > -1)
             {
-                bookWorksheet.ReferenceSheets.AddReference((ushort)externIndex, ixAllREF1, ixAllREF2);
+                bookWorksheet.externalSheetRecord.AddReference((ushort)externIndex, ixAllREF1, ixAllREF2);
 				
-                return new Area3DReference((ushort)(bookWorksheet.ReferenceSheets.NumberREF - 1), data);
+                return new Area3DReference((ushort)(bookWorksheet.externalSheetRecord.NumberREF - 1), data);
             }
             else
             {
                 // When there is no internal-references book yet, one is added for the current
                 // worksheet count, and the reference table is created if needed. The new book is
                 // the last one, so its index is Count - 1.
-                bookWorksheet.Books.Add(new ExternalRefs.SupBook((ushort)bookWorksheet.Worksheets.Count));
-                if (bookWorksheet.ReferenceSheets == null)
-                    bookWorksheet.ReferenceSheets = new ExternalRefs.ExternalRefTable();
-                bookWorksheet.ReferenceSheets.AddReference((ushort)(bookWorksheet.Books.Count - 1), ixAllREF1, ixAllREF2);
+                bookWorksheet.nameRecords.Add(new Bytescout.XLS.Records2.SupBook((ushort)bookWorksheet.Worksheets.Count));
+                if (bookWorksheet.externalSheetRecord == null)
+                    bookWorksheet.externalSheetRecord = new Bytescout.XLS.Records2.ExternalRefTable();
+                bookWorksheet.externalSheetRecord.AddReference((ushort)(bookWorksheet.nameRecords.Count - 1), ixAllREF1, ixAllREF2);
 				
-                return new Area3DReference((ushort)(bookWorksheet.ReferenceSheets.NumberREF - 1), data);
+                return new Area3DReference((ushort)(bookWorksheet.externalSheetRecord.NumberREF - 1), data);
             }
         }
         /// <summary>
@@ -936,16 +936,16 @@ namespace FormulaTokens
             }
             else if (externIndex > -1)
             {
-                bookWorksheet.ReferenceSheets.AddReference((ushort)externIndex, ixAllREF1, ixAllREF1);
-                return new Cell3DReference((ushort)(bookWorksheet.ReferenceSheets.NumberREF - 1), data);
+                bookWorksheet.externalSheetRecord.AddReference((ushort)externIndex, ixAllREF1, ixAllREF1);
+                return new Cell3DReference((ushort)(bookWorksheet.externalSheetRecord.NumberREF - 1), data);
             }
             else
             {
-                bookWorksheet.Books.Add(new ExternalRefs.SupBook((ushort)bookWorksheet.Worksheets.Count));
-                if (bookWorksheet.ReferenceSheets == null)
-                    bookWorksheet.ReferenceSheets = new ExternalRefs.ExternalRefTable();
-                bookWorksheet.ReferenceSheets.AddReference((ushort)(bookWorksheet.Books.Count - 1), ixAllREF1, ixAllREF1);
-                return new Cell3DReference((ushort)(bookWorksheet.ReferenceSheets.NumberREF - 1), data);
+                bookWorksheet.nameRecords.Add(new Bytescout.XLS.Records2.SupBook((ushort)bookWorksheet.Worksheets.Count));
+                if (bookWorksheet.externalSheetRecord == null)
+                    bookWorksheet.externalSheetRecord = new Bytescout.XLS.Records2.ExternalRefTable();
+                bookWorksheet.externalSheetRecord.AddReference((ushort)(bookWorksheet.nameRecords.Count - 1), ixAllREF1, ixAllREF1);
+                return new Cell3DReference((ushort)(bookWorksheet.externalSheetRecord.NumberREF - 1), data);
             }
         }
         /// <summary>
@@ -1004,12 +1004,12 @@ namespace FormulaTokens
                 string cellName = token.Substring(token.IndexOf('!') + 1);
                 if (bookSheetName.IndexOf(':') > -1 || cellName.IndexOf(':') > -1)
                 {
-                    token_out = ParseSheetAreaRef(bookSheetName, cellName, cell.sheet.Owner);
+                    token_out = ParseSheetAreaRef(bookSheetName, cellName, cell.sheet.workBook);
                     return true;
                 }
                 else
                 {
-                    token_out = ParseSheetCellRef(bookSheetName, cellName, cell.sheet.Owner);
+                    token_out = ParseSheetCellRef(bookSheetName, cellName, cell.sheet.workBook);
                     return true;
                 }
             }
@@ -1231,7 +1231,7 @@ namespace FormulaTokens
                             {
                                 string tmp = cols[j].Substring(1, cols[j].Length - 2);
                                 constData.Add(2);
-                                constData.AddRange(ExternalRefs.CellValueEncoder.EncodeString(tmp));
+                                constData.AddRange(Bytescout.XLS.Records2.CellValueEncoder.EncodeString(tmp));
                             }
                             else
                                 throw new Bytescout.XLS.XLSFormulaException("Error parsing formula");
@@ -1259,7 +1259,7 @@ namespace FormulaTokens
                                 throw new Bytescout.XLS.XLSFormulaException("Error parsing formula");
                             break;
                         case '#':
-                            byte err = FormulaTables.ErrorCodes.GetIndex(cols[j]);
+                            byte err = FormulaErrors.ErrorCodes.TextToErrorCode(cols[j]);
                             if (err != 0xff)
                             {
                                 constData.Add(16);
@@ -1341,20 +1341,20 @@ namespace FormulaTokens
                             throw new XLSFormulaException("Error parsing formula");
                         // The error text is compared against each known error code. If none match,
                         // the last pass of the loop throws.
-                        for (byte k = 0; k < FormulaTables.ErrorCodes.Count; k++)
+                        for (byte k = 0; k < FormulaErrors.ErrorCodes.Count; k++)
                         {
-                            string err = FormulaTables.ErrorCodes.GetString(k);
+                            string err = FormulaErrors.ErrorCodes.ErrorIndexToText(k);
                             if (i + err.Length <= formula.Length)
                             {
                                 string tmp = formula.Substring(i, err.Length);
                                 if (tmp == err)
                                 {
-                                    rpn.AddRange(new ErrorToken(FormulaTables.ErrorCodes.GetIndex(err)).ToByteList());
+                                    rpn.AddRange(new ErrorToken(FormulaErrors.ErrorCodes.TextToErrorCode(err)).ToByteList());
                                     i += err.Length;
                                     break;
                                 }
                             }
-                            if (k == FormulaTables.ErrorCodes.Count - 1)
+                            if (k == FormulaErrors.ErrorCodes.Count - 1)
                                 throw new XLSFormulaException("Error parsing formula");
 
                         }

@@ -119,11 +119,16 @@ namespace App.Xlsx
             colorScheme = new List<ColorSchemeElement>();
 
             // Загрузка темы
-            FileStream fs = new FileStream(extractFolder + @"\xl\theme\theme1.xml", FileMode.Open, FileAccess.Read);
+            FileStream fs;
+            // The theme part is optional: some writers leave it out.
+            if (File.Exists(extractFolder + @"\xl\theme\theme1.xml"))
+            {
+            fs = new FileStream(extractFolder + @"\xl\theme\theme1.xml", FileMode.Open, FileAccess.Read);
             // The theme is loaded before the styles because ReadColor resolves "theme" indices
             // against colorScheme.
             LoadTheme(fs);
             fs.Close();
+            }
 
             // Загрузка значений общих строк
             fs = new FileStream(extractFolder + @"\xl\sharedStrings.xml", FileMode.Open, FileAccess.Read);
@@ -453,12 +458,16 @@ namespace App.Xlsx
                         case "e":
                             // Error cells keep their error text, for example "#DIV/0!", which is
                             // handed to the error table lookup.
-                            cellSheet.Cell(iindex).Value = FormulaTables.ErrorCodes.nw(value);
+                            cellSheet.Cell(iindex).Value = FormulaErrors.ErrorCodes.TextToFormulaError(value);
                             break;
                         case "s":
                             // The value is a 0-based index into the shared string list; an index
                             // past the end throws.
                             cellSheet.Cell(iindex).Value = sharedStrings[int.Parse(value)];
+                            break;
+                        case "str":
+                            // Text result of a formula, held in the cell itself.
+                            cellSheet.Cell(iindex).Value = value;
                             break;
                         default:
                             // Any other type, including "n" and "b", is stored as a double. A
@@ -932,7 +941,7 @@ namespace App.Xlsx
             {
                 if (n.Name == "numFmt")
                 {
-                    wbook.ou.tu(ReadNumberFormat(n));
+                    wbook.recordSet.SetFormat(ReadNumberFormat(n));
                 }
             }
         }
@@ -1033,6 +1042,14 @@ namespace App.Xlsx
             return res;
         }
 
+        /// <summary>
+        /// An xsd:boolean attribute: "1" or "true" (as other writers put it) is true.
+        /// </summary>
+        private static bool ReadBoolean(string value)
+        {
+            return value == "1" || value == "true";
+        }
+
         private static Protection ReadProtection(XmlNode protectionNode)
         {
             Protection result = new Protection();
@@ -1041,12 +1058,10 @@ namespace App.Xlsx
                 switch (at.Name)
                 {
                     case "hidden":
-                        // The value is parsed as a number and then converted, so "0" and "1" work
-                        // but "true" throws.
-                        result.hidden = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.hidden = ReadBoolean(at.Value);
                         break;
                     case "locked":
-                        result.locked = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.locked = ReadBoolean(at.Value);
                         break;
                     default:
                         break;
@@ -1102,22 +1117,22 @@ namespace App.Xlsx
                 switch (at.Name)
                 {
                     case "applyAlignment":
-                        result.applyAlignment = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.applyAlignment = ReadBoolean(at.Value);
                         break;
                     case "applyBorder":
-                        result.applyBorder = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.applyBorder = ReadBoolean(at.Value);
                         break;
                     case "applyFill":
-                        result.applyFill = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.applyFill = ReadBoolean(at.Value);
                         break;
                     case "applyFont":
-                        result.applyFont = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.applyFont = ReadBoolean(at.Value);
                         break;
                     case "applyNumberFormat":
-                        result.applyNumberFormat = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.applyNumberFormat = ReadBoolean(at.Value);
                         break;
                     case "applyProtection":
-                        result.applyProtection = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.applyProtection = ReadBoolean(at.Value);
                         break;
                     case "borderId":
                         result.borderId = ushort.Parse(at.Value);
@@ -1132,10 +1147,10 @@ namespace App.Xlsx
                         result.numFmtId = ushort.Parse(at.Value);
                         break;
                     case "pivotButton":
-                        result.pivotButton = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.pivotButton = ReadBoolean(at.Value);
                         break;
                     case "quotePrefix":
-                        result.quotePrefix = Convert.ToBoolean(byte.Parse(at.Value));
+                        result.quotePrefix = ReadBoolean(at.Value);
                         break;
                     default:
                         break;

@@ -1,5 +1,6 @@
 using System.Drawing;
 using Bytescout.XLS;
+using Constants = Bytescout.XLS.Constants;
 namespace Bytescout.OpenXml
 {
     internal struct patternFill

@@ -189,7 +189,7 @@ namespace Bytescout.XLS
 
             #region find and fill font name
             //create data of a name: 'length' + 'setting unicode' + 'string'
-            byte[] name = ExternalRefs.CellValueEncoder.hc(this.FontName);
+            byte[] name = Bytescout.XLS.Records2.CellValueEncoder.EncodeString(this.FontName);
             // Record length = 14 header bytes after the 4-byte record header, plus the encoded
             // name.
             BitConverter.GetBytes((ushort)(name.Length + 14)).CopyTo(data, 2);//record length

@@ -50,7 +50,7 @@ namespace Bytescout.XLS
             {
                 for (int r = frow; r <= lrow; r++)
                     for (int c = fcol; c <= lcol; c++)
-                        worksheet.Cell(r, c).rp(value);
+                        worksheet.Cell(r, c).SetValue(value);
             }
         }
         /// <summary>
@@ -159,10 +159,10 @@ namespace Bytescout.XLS
                 // The format is passed through the workbook table once, before the loop, so every
                 // cell in the block points at the same shared ExtendedFormat instead of one lookup
                 // per cell.
-                ExtendedFormat xf = worksheet.workBook.ot.tg(value);
+                ExtendedFormat xf = worksheet.workBook.formats.Intern(value);
                 for (int r = frow; r <= lrow; r++)
                     for (int c = fcol; c <= lcol; c++)
-                        worksheet.Cell(r, c).rn = xf;
+                        worksheet.Cell(r, c).format = xf;
             }
         }
         /// <summary>
@@ -579,20 +579,20 @@ namespace Bytescout.XLS
             }
             //find cell with cell value {cell can be null}
             for (int r1 = this.frow;
-                worksheet.Cell(this.frow, this.fcol).rc == null &&
+                worksheet.Cell(this.frow, this.fcol).stringValue == null &&
                 r1 <= this.lrow;
                 r1++)
             {
                 for (int c = this.fcol; c <= this.lcol; c++)
                 {
-                    if (worksheet.Cell(r1, c).rc != null)
+                    if (worksheet.Cell(r1, c).stringValue != null)
                     {
                         // Moves the first non-empty cell's value, font and format into the
                         // top-left cell, which is the only cell that keeps content after the
                         // merge.
                         worksheet.Cell(this.frow, this.fcol).Value = worksheet.Cell(r1, c).Value;
-                        worksheet.Cell(this.frow, this.fcol).rm = worksheet.Cell(r1, c).rm;
-                        worksheet.Cell(this.frow, this.fcol).rn = worksheet.Cell(r1, c).rn;
+                        worksheet.Cell(this.frow, this.fcol).font = worksheet.Cell(r1, c).font;
+                        worksheet.Cell(this.frow, this.fcol).format = worksheet.Cell(r1, c).format;
                         break;
                     }
                 }
@@ -601,15 +601,15 @@ namespace Bytescout.XLS
             for (int c = this.fcol + 1; c <= this.lcol; c++)
             {
                 worksheet.Cell(this.frow, c).Clear();
-                worksheet.Cell(this.frow, c).rm = worksheet.workBook.os[0];
-                worksheet.Cell(this.frow, c).rn = worksheet.workBook.ot[0];
+                worksheet.Cell(this.frow, c).font = worksheet.workBook.fonts[0];
+                worksheet.Cell(this.frow, c).format = worksheet.workBook.formats[0];
             }
             for (int r = this.frow + 1; r <= this.lrow; r++)
                 for (int c = this.fcol; c <= this.lcol; c++)
                 {
                     worksheet.Cell(r, c).Clear();
-                    worksheet.Cell(r, c).rm = worksheet.workBook.os[0];
-                    worksheet.Cell(r, c).rn = worksheet.workBook.ot[0];
+                    worksheet.Cell(r, c).font = worksheet.workBook.fonts[0];
+                    worksheet.Cell(r, c).format = worksheet.workBook.formats[0];
                 }
                 
             //save new merged region

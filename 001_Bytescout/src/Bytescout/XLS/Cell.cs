@@ -35,8 +35,8 @@ namespace Bytescout.XLS
 		{
 			cellType = CellType.BLANK;
 			sheet = workingSheet;
-			font = workingSheet.workBook.os[0];
-			format = workingSheet.workBook.ot[0];
+			font = workingSheet.workBook.fonts[0];
+			format = workingSheet.workBook.formats[0];
 		}
 
 		internal Cell(string value, CellType type, Worksheet workingSheet):this(workingSheet)
@@ -112,7 +112,7 @@ namespace Bytescout.XLS
                 case "FORMULAERROR":
                     errorCode = (byte)val;
                     numericValue = errorCode;
-                    stringValue = FormulaTables.ErrorCodes.nw((byte)val);
+                    stringValue = FormulaErrors.ErrorCodes.ErrorCodeToText((byte)val);
 					cellType = CellType.BOOLERR;
                     break;
 				default: 
@@ -184,8 +184,8 @@ namespace Bytescout.XLS
 			numericValue = double.NaN;  
 			stringValue = null;          
 			cellType   = CellType.BLANK;	
-			font = sheet.workBook.os[0];
-			format = sheet.workBook.ot[0];
+			font = sheet.workBook.fonts[0];
+			format = sheet.workBook.formats[0];
 		}
 		/// <summary>
 		/// Gets/sets formatted as string LABEL value.
@@ -265,7 +265,7 @@ namespace Bytescout.XLS
 			// Font and format objects are shared workbook entries. Each setter builds a changed
 			// copy and passes it through the workbook table, which returns the entry the cell
 			// should point at, so other cells using the old entry are not affected.
-			set{ font = sheet.workBook.os.sl(new BiffFont( value, font )); }
+			set{ font = sheet.workBook.fonts.GetOrAdd(new BiffFont( value, font )); }
 		}
 		/// <summary>
 		/// Gets/sets used font color from appropriate EXCEL BIFF record.
@@ -273,7 +273,7 @@ namespace Bytescout.XLS
 		public Color FontColor
 		{
 			get{ return font.FontColor; }
-			set{ font = sheet.workBook.os.sl(new BiffFont( font, value )); }
+			set{ font = sheet.workBook.fonts.GetOrAdd(new BiffFont( font, value )); }
 		}
 		/// <summary>
 		/// Gets/sets used font color index from appropriate EXCEL BIFF record.
@@ -281,7 +281,7 @@ namespace Bytescout.XLS
 		public ushort FontColorIndex
 		{
 			get{ return font.ColorIndex;}
-			set{ font = sheet.workBook.os.sl(new BiffFont( font, value )); }
+			set{ font = sheet.workBook.fonts.GetOrAdd(new BiffFont( font, value )); }
 		}
 		/// <summary>
 		/// Gets/sets font escapement.
@@ -289,7 +289,7 @@ namespace Bytescout.XLS
 		public FontEscapementType FontEscapement
 		{ 
 			get {return font.Escapement;} 
-			set{ font = sheet.workBook.os.sl(new BiffFont( font, value )); } 
+			set{ font = sheet.workBook.fonts.GetOrAdd(new BiffFont( font, value )); } 
 		}
 
 		/// <summary>
@@ -298,7 +298,7 @@ namespace Bytescout.XLS
 		public FontUnderlineStyle FontUnderline			
 		{ 
 			get{ return font.Underline; } 
-			set{ font = sheet.workBook.os.sl(new BiffFont( font, value )); } 
+			set{ font = sheet.workBook.fonts.GetOrAdd(new BiffFont( font, value )); } 
 		}
 		/// <summary>
 		/// Gets/sets combined ExtendedFormat from appropriate EXCEL BIFF record.
@@ -308,7 +308,7 @@ namespace Bytescout.XLS
 			get{ return format;}
 			// The given format is routed through the workbook table like every other format
 			// change, so the cell stores the table's entry and not necessarily the passed object.
-			set{ format = sheet.workBook.ot.tg( value ); } 
+			set{ format = sheet.workBook.formats.Intern( value ); } 
 		}
 		/// <summary>
 		/// Gets/sets "locked cell" flag.
@@ -316,7 +316,7 @@ namespace Bytescout.XLS
 		public bool Locked
 		{ 
 			get{ return format.LockedCell;} 
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, value, format.HiddenFormula )); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, value, format.HiddenFormula )); }
 		}
 		/// <summary>
 		/// Gets/sets "hidden formula" flag.
@@ -324,7 +324,7 @@ namespace Bytescout.XLS
 		public bool HiddenFormula
 		{
 			get{ return format.HiddenFormula;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, format.LockedCell, value )); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, format.LockedCell, value )); }
 		}
 		/// <summary>
 		/// Gets/sets type of horizontal alignment.
@@ -332,7 +332,7 @@ namespace Bytescout.XLS
 		public AlignmentHorizontal  AlignmentHorizontal
 		{
 			get{ return format.HorAlignment;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, value )); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, value )); }
 		}
 		/// <summary>
 		/// Gets/sets type of verical alignment.
@@ -340,7 +340,7 @@ namespace Bytescout.XLS
 		public AlignmentVertical  AlignmentVertical
 		{
 			get{ return format.VertAlignment;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, value )); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, value )); }
 		}
 
 		/// <summary>
@@ -349,7 +349,7 @@ namespace Bytescout.XLS
 		public bool  Wrap
 		{
 			get{ return format.TextWrap;}
-			set{ format = sheet.workBook.ot.tg(new ExtendedFormat( format, value, format.Shrink, format.Merge) ); }
+			set{ format = sheet.workBook.formats.Intern(new ExtendedFormat( format, value, format.Shrink, format.Merge) ); }
 		}
 		/// <summary>
 		/// Gets/sets shrink to cell size option.
@@ -357,7 +357,7 @@ namespace Bytescout.XLS
 		public bool  ShrinkToFit
 		{
 			get{ return format.Shrink;}
-			set{ format = sheet.workBook.ot.tg(new ExtendedFormat( format, format.TextWrap, value, format.Merge) ); }
+			set{ format = sheet.workBook.formats.Intern(new ExtendedFormat( format, format.TextWrap, value, format.Merge) ); }
 		}
 		/// <summary>
 		/// Gets/sets rotation in degrees.
@@ -365,7 +365,7 @@ namespace Bytescout.XLS
 		public byte Rotation
 		{
 			get{ return format.Rotation;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, value , format.Indent) ); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, value , format.Indent) ); }
 		}
 		/// <summary>
 		/// Gets/sets indent size.
@@ -373,7 +373,7 @@ namespace Bytescout.XLS
 		public byte Indent
 		{
 			get{ return format.Indent;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, format.Rotation, value) ); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, format.Rotation, value) ); }
 		}
 		/// <summary>
 		/// Gets/sets direction of reading text. <see cref="TextDirection"/><see cref="ReadingOrder"/>
@@ -381,7 +381,7 @@ namespace Bytescout.XLS
 		public ReadingOrder TextDirection
 		{
 			get{ return format.ReadingOrder;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, value )); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, value )); }
 		}
 		/// <summary>
 		/// Gets/sets left border line style.
@@ -389,7 +389,7 @@ namespace Bytescout.XLS
 		public LineStyle  LeftBorderStyle
 		{
 			get{ return format.LeftBorderStyle;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, value, format.RightBorderStyle, format.TopBorderStyle, format.BottomBorderStyle) ); 
 			}
 		}
@@ -400,7 +400,7 @@ namespace Bytescout.XLS
 		public LineStyle  RightBorderStyle
 		{
 			get{ return format.RightBorderStyle;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.LeftBorderStyle, value, format.TopBorderStyle, format.BottomBorderStyle) ); 
 			}
 		}
@@ -410,7 +410,7 @@ namespace Bytescout.XLS
 		public LineStyle  TopBorderStyle
 		{
 			get{ return format.TopBorderStyle;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.LeftBorderStyle, format.RightBorderStyle, value, format.BottomBorderStyle) ); 
 			}
 		}
@@ -420,7 +420,7 @@ namespace Bytescout.XLS
 		public LineStyle  BottomBorderStyle
 		{
 			get{ return format.BottomBorderStyle;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.LeftBorderStyle, format.RightBorderStyle, format.TopBorderStyle, value) ); 
 			}
 		}
@@ -432,7 +432,7 @@ namespace Bytescout.XLS
 			get{ return format.DiagonalBorderStyle;}
 			// The diagonal setters rebuild from both direction flags plus style and color; each
 			// one passes every current value so that only one part changes.
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.IsDiagonalDownLine, format.IsDiagonalUpLine, value, format.DiagonalBorderColor) ); 
 			}
 		}
@@ -442,7 +442,7 @@ namespace Bytescout.XLS
 		public Color  LeftBorderColor
 		{
 			get{ return format.LeftBorderColor;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, value, format.RightBorderColor, format.TopBorderColor, format.BottomBorderColor) ); 
 			}
 		}
@@ -452,7 +452,7 @@ namespace Bytescout.XLS
 		public Color RightBorderColor
 		{
 			get{ return format.RightBorderColor;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.LeftBorderColor, value, format.TopBorderColor, format.BottomBorderColor) ); 
 			}
 		}
@@ -462,7 +462,7 @@ namespace Bytescout.XLS
 		public Color  TopBorderColor
 		{
 			get{ return format.TopBorderColor;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.LeftBorderColor, format.RightBorderColor, value, format.BottomBorderColor) ); 
 			}
 		}
@@ -472,7 +472,7 @@ namespace Bytescout.XLS
 		public Color  BottomBorderColor
 		{
 			get{ return format.BottomBorderColor;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.LeftBorderColor, format.RightBorderColor, format.TopBorderColor, value) ); 
 			}
 		}
@@ -482,7 +482,7 @@ namespace Bytescout.XLS
 		public Color  DiagonalBorderColor
 		{
 			get{ return format.DiagonalBorderColor;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.IsDiagonalDownLine, format.IsDiagonalUpLine,format.DiagonalBorderStyle, value) ); }
 		}
 		/// <summary>
@@ -491,7 +491,7 @@ namespace Bytescout.XLS
 		public bool IsDiagonalDownLine
 		{
 			get{ return format.IsDiagonalDownLine;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, value, format.IsDiagonalUpLine,format.DiagonalBorderStyle, format.DiagonalBorderColor) ); }
 		}
 		/// <summary>
@@ -500,7 +500,7 @@ namespace Bytescout.XLS
 		public bool IsDiagonalUpLine
 		{
 			get{ return format.IsDiagonalUpLine;}
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( 
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 				format, format.IsDiagonalDownLine, value,format.DiagonalBorderStyle, format.DiagonalBorderColor) ); }
 		}
 		/// <summary>
@@ -509,7 +509,7 @@ namespace Bytescout.XLS
 		public PatternStyle FillPattern
 		{
 			get{ return format.FillPattern; }
-			set{  format = sheet.workBook.ot.tg( new ExtendedFormat( format, value)); }
+			set{  format = sheet.workBook.formats.Intern( new ExtendedFormat( format, value)); }
 		}
 		/// <summary>
 		/// Gets/sets the background  color (used for solid fills).
@@ -517,7 +517,7 @@ namespace Bytescout.XLS
 		public Color FillPatternBackColor
 		{
 			get{ return format.PatternBackgroundColor; }
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, value, format.PatternForeColor)); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, value, format.PatternForeColor)); }
 		}
 		/// <summary>
 		/// Gets/sets the pattern foreground color.
@@ -525,7 +525,7 @@ namespace Bytescout.XLS
 		public Color FillPatternForeColor
 		{
 			get{ return format.PatternForeColor; }
-			set{ format = sheet.workBook.ot.tg( new ExtendedFormat( format, format.PatternBackgroundColor, value)); }
+			set{ format = sheet.workBook.formats.Intern( new ExtendedFormat( format, format.PatternBackgroundColor, value)); }
 		}
 
 		/// <summary>
@@ -622,15 +622,15 @@ namespace Bytescout.XLS
 		{
 			get
 			{
-				return sheet.workBook.ou.tv(format.NumberFormatIndex);
+				return sheet.workBook.recordSet.GetFormat(format.NumberFormatIndex);
 			}
 			set
 			{
 				// Stores the index in the cell's own field as well as in the new format.
 				// GetFormatType reads this field, not format.NumberFormatIndex, so it only
 				// reflects formats set through this property.
-				numberFormatIndex = sheet.workBook.ou.tu(value);
-				format = sheet.workBook.ot.tg( new ExtendedFormat( 
+				numberFormatIndex = sheet.workBook.recordSet.FindOrAddFormat(value);
+				format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 					format, format.FontRecordIndex, numberFormatIndex ));
 			}
 		}
@@ -665,9 +665,9 @@ namespace Bytescout.XLS
 					case 0x31 :
 						return FormatType.Text;
 					default:
-						if ( sheet.workBook.ou.tt.ContainsKey( numberFormatIndex ) )
+						if ( sheet.workBook.recordSet.CustomFormats.ContainsKey( numberFormatIndex ) )
 						{
-							string str = sheet.workBook.ou.tt[numberFormatIndex];
+							string str = sheet.workBook.recordSet.CustomFormats[numberFormatIndex];
 							StringBuilder sbp = new StringBuilder();
 							StringBuilder sb  = new StringBuilder();
 							bool openQuote = false; 

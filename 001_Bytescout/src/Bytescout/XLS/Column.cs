@@ -38,8 +38,8 @@ namespace Bytescout.XLS
         internal Column(Worksheet ParentSheet)
         {
             this.ws = ParentSheet;
-            this.fontRecord = ws.workBook.fontCollection[0];
-            this.formatRecord = ws.workBook.xfRecordCollection[0];
+            this.fontRecord = ws.workBook.fonts[0];
+            this.formatRecord = ws.workBook.formats[0];
             this.columnWidth = ws.DefaultColumnWidth2;
         }
         #endregion
@@ -52,11 +52,11 @@ namespace Bytescout.XLS
         {
             // Reading rounds columnWidth / 256 * defaultColWidth. For example, with
             // defaultColWidth 8 and columnWidth 2048, the result is 8.
-            get { return (uint)Math.Round(columnWidth / 256d * ws.workBook.defaultColWidth); }
+            get { return (uint)Math.Round(columnWidth / 256d * ws.workBook.zeroDigitWidth); }
             // Writing subtracts 5 after scaling, so a width written and read back can come out
             // slightly smaller. If defaultColWidth is an integer type, value / defaultColWidth
             // truncates before the multiplication.
-            set { columnWidth = (uint)Math.Round(value / ws.workBook.defaultColWidth * 256d) - 5; }
+            set { columnWidth = (uint)Math.Round(value / ws.workBook.zeroDigitWidth * 256d) - 5; }
         }
 
         /// <summary>
@@ -74,7 +74,7 @@ namespace Bytescout.XLS
                 if (Index < ws.Rows.Count) return ws.Rows[Index][this.columnIndex];
                 while (Index >= ws.Rows.Count)
                 {
-                    ws.Rows.AddRows(1);
+                    ws.Rows.AppendRows(1);
                 }
                 if (Index < ws.FirstRowIndex || ws.FirstRowIndex == -1) ws.FirstRowIndex = Index;
                 if (Index > ws.LastRowIndex) ws.LastRowIndex = Index;
@@ -96,7 +96,7 @@ namespace Bytescout.XLS
             // other setters below follow the same pattern.
             set
             {
-                fontRecord = ws.workBook.fontCollection.AddFont(new BiffFont(value, fontRecord));
+                fontRecord = ws.workBook.fonts.GetOrAdd(new BiffFont(value, fontRecord));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].Font = value;
@@ -112,7 +112,7 @@ namespace Bytescout.XLS
             get { return fontRecord.FontColor; }
             set
             {
-                fontRecord = ws.workBook.fontCollection.AddFont(new BiffFont(fontRecord, value));
+                fontRecord = ws.workBook.fonts.GetOrAdd(new BiffFont(fontRecord, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].FontColor = value;
@@ -128,7 +128,7 @@ namespace Bytescout.XLS
             get { return fontRecord.Underline; }
             set
             {
-                fontRecord = ws.workBook.fontCollection.AddFont(new BiffFont(fontRecord, value));
+                fontRecord = ws.workBook.fonts.GetOrAdd(new BiffFont(fontRecord, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].FontUnderline = value;
@@ -144,7 +144,7 @@ namespace Bytescout.XLS
             get { return formatRecord; }
             // This only changes the column's format record. Cells that already exist keep their
             // own formats.
-            set { formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(value); }
+            set { formatRecord = ws.workBook.formats.Intern(value); }
         }
 
         /// <summary>
@@ -156,7 +156,7 @@ namespace Bytescout.XLS
             // The current HiddenFormula is carried over so that only the locked flag changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value, formatRecord.HiddenFormula));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value, formatRecord.HiddenFormula));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].Locked = value;
@@ -173,7 +173,7 @@ namespace Bytescout.XLS
             // The current LockedCell is carried over so that only the hidden flag changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LockedCell, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LockedCell, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].HiddenFormula = value;
@@ -189,7 +189,7 @@ namespace Bytescout.XLS
             get { return formatRecord.HorAlignment; }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].AlignmentHorizontal = value;
@@ -205,7 +205,7 @@ namespace Bytescout.XLS
             get { return formatRecord.VertAlignment; }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].AlignmentVertical = value;
@@ -222,7 +222,7 @@ namespace Bytescout.XLS
             // The existing Shrink and Merge values are passed through so that only wrap changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value, formatRecord.Shrink, formatRecord.Merge));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value, formatRecord.Shrink, formatRecord.Merge));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].Wrap = value;
@@ -240,7 +240,7 @@ namespace Bytescout.XLS
             // changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.TextWrap, value, formatRecord.Merge));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.TextWrap, value, formatRecord.Merge));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].ShrinkToFit = value;
@@ -257,7 +257,7 @@ namespace Bytescout.XLS
             // The current Indent is carried over so that only rotation changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value, formatRecord.Indent));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value, formatRecord.Indent));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].Rotation = value;
@@ -274,7 +274,7 @@ namespace Bytescout.XLS
             // The current Rotation is carried over so that only the indent changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.Rotation, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.Rotation, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].Indent = value;
@@ -290,7 +290,7 @@ namespace Bytescout.XLS
             get { return formatRecord.ReadingOrder; }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].TextDirection = value;
@@ -311,7 +311,7 @@ namespace Bytescout.XLS
             // sides not being set copied from the current record.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.RightBorderStyle,
                                                                                     formatRecord.TopBorderStyle,
                                                                                     formatRecord.BottomBorderStyle));
@@ -334,7 +334,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
                                                                                     value,
                                                                                     formatRecord.TopBorderStyle,
                                                                                     formatRecord.BottomBorderStyle));
@@ -357,7 +357,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
                                                                                     formatRecord.RightBorderStyle,
                                                                                     value,
                                                                                     formatRecord.BottomBorderStyle));
@@ -379,7 +379,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
                                                                                     formatRecord.RightBorderStyle,
                                                                                     formatRecord.TopBorderStyle,
                                                                                     value));
@@ -403,7 +403,7 @@ namespace Bytescout.XLS
             // not being set are copied.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
                                                                                     formatRecord.IsDiagonalUpLine,
                                                                                     value,
                                                                                     formatRecord.DiagonalBorderColor));
@@ -427,7 +427,7 @@ namespace Bytescout.XLS
             // sides not being set copied.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.RightBorderColor,
                                                                                     formatRecord.TopBorderColor,
                                                                                     formatRecord.BottomBorderColor));
@@ -449,7 +449,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
                                                                                     value,
                                                                                     formatRecord.TopBorderColor,
                                                                                     formatRecord.BottomBorderColor));
@@ -471,7 +471,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
                                                                                     formatRecord.RightBorderColor,
                                                                                     value,
                                                                                     formatRecord.BottomBorderColor));
@@ -493,7 +493,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
                                                                                     formatRecord.RightBorderColor,
                                                                                     formatRecord.TopBorderColor,
                                                                                     value));
@@ -515,7 +515,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
                                                                                     formatRecord.IsDiagonalUpLine,
                                                                                     formatRecord.DiagonalBorderStyle,
                                                                                     value));
@@ -537,7 +537,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.IsDiagonalUpLine,
                                                                                     formatRecord.DiagonalBorderStyle,
                                                                                     formatRecord.DiagonalBorderColor));
@@ -559,7 +559,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
                                                                                     value,
                                                                                     formatRecord.DiagonalBorderStyle,
                                                                                     formatRecord.DiagonalBorderColor));
@@ -578,7 +578,7 @@ namespace Bytescout.XLS
             get { return formatRecord.FillPattern; }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
                     ws.Rows[x][columnIndex].FillPattern = value;
@@ -598,7 +598,7 @@ namespace Bytescout.XLS
             // The background and foreground pattern colors are rebuilt together, background first.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.PatternForeColor));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
@@ -618,7 +618,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.PatternBackgroundColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.PatternBackgroundColor,
                                                                                     value));
                 for (int x = 0; x < ws.Rows.Count; x++)
                 {
@@ -632,13 +632,13 @@ namespace Bytescout.XLS
         /// </summary>
         public string NumberFormat
         {
-            get { return ws.workBook.numberFormatCollection.GetNumberFormat(formatRecord.NumberFormatIndex); }
+            get { return ws.workBook.recordSet.GetFormat(formatRecord.NumberFormatIndex); }
             // Only the column's own format record changes, keeping its font index. Cells that
             // already exist are not updated.
             set
             {
-                this.numberFormatIndex = ws.workBook.numberFormatCollection.AddNumberFormat(value);
-                this.formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.FontRecordIndex,
+                this.numberFormatIndex = ws.workBook.recordSet.FindOrAddFormat(value);
+                this.formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.FontRecordIndex,
                                                                                             numberFormatIndex));
             }
         }

@@ -73,8 +73,8 @@ namespace Bytescout.XLS
                 // position, so inserted cells look like the rest of their row.
                 for (int i = Index; i < Index + ColumnCount; i++)
                 {
-                    if (ws.Rows[x].fontRecord != wb.fontCollection[0]) ws.Rows[x][i].font = ws.Rows[x].fontRecord;
-                    if (ws.Rows[x].formatRecord != wb.xfRecordCollection[0]) ws.Rows[x][i].format = ws.Rows[x].formatRecord;
+                    if (ws.Rows[x].fontRecord != wb.fonts[0]) ws.Rows[x][i].font = ws.Rows[x].fontRecord;
+                    if (ws.Rows[x].formatRecord != wb.formats[0]) ws.Rows[x][i].format = ws.Rows[x].formatRecord;
                 }
             }
             // When Index lies past the last column, the collection is padded up to Index +

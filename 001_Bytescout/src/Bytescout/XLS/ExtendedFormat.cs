@@ -21,7 +21,7 @@ namespace Bytescout.XLS
 
             Data = new byte[size + 4];
 
-			Byte[] buf = BitConverter.GetBytes((UInt16)XLSRecordType.XF);
+			Byte[] buf = BitConverter.GetBytes((UInt16)BIFFRECORDTYPE.XF);
 			buf.CopyTo(Data, 0);
 
 			buf = BitConverter.GetBytes((UInt16)size);

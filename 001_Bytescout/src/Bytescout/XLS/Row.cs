@@ -49,8 +49,8 @@ namespace Bytescout.XLS
             this.ws = ParentSheet;
             // Index 0 of the font and format collections is the default; the setters compare
             // references against it to decide whether a record was customised.
-            this.fontRecord = ws.workBook.fontCollection[0];
-            this.formatRecord = ws.workBook.xfRecordCollection[0];
+            this.fontRecord = ws.workBook.fonts[0];
+            this.formatRecord = ws.workBook.formats[0];
             this.rowHeight = ws.DefaultRowHeight;
         }
         #endregion
@@ -65,10 +65,10 @@ namespace Bytescout.XLS
             // Reading divides the stored value by 20 and by 74, then multiplies by the workbook
             // default row height and rounds up. For example, with defaultRowHeight 17 and
             // rowHeight 1480, 1480 / 20 / 74 * 17 = 17.
-            get { return (uint)Math.Ceiling(rowHeight / 20d / 74d * ws.workBook.defaultRowHeight); }
+            get { return (uint)Math.Ceiling(rowHeight / 20d / 74d * ws.workBook.dpiY); }
             // Writing multiplies by heightForBit instead of inverting the read formula, so a value
             // read back matches the one written only when those factors agree.
-            set { rowHeight = value * ws.workBook.heightForBit; }
+            set { rowHeight = value * ws.workBook.standardWidth; }
         }
 
         /// <summary>
@@ -104,8 +104,8 @@ namespace Bytescout.XLS
             // position; the column is looked up by the position of the new cell.
             if (ws.Columns.Count >= cells.Count)
             {
-                if (ws.Columns[last].fontRecord != ws.workBook.fontCollection[0]) cells[last].font = ws.Columns[last].fontRecord;
-                if (ws.Columns[last].formatRecord != ws.workBook.xfRecordCollection[0]) cells[last].format = ws.Columns[last].formatRecord;
+                if (ws.Columns[last].fontRecord != ws.workBook.fonts[0]) cells[last].font = ws.Columns[last].fontRecord;
+                if (ws.Columns[last].formatRecord != ws.workBook.formats[0]) cells[last].format = ws.Columns[last].formatRecord;
             }
             // These two assignments run last and unconditionally, so the row's font and format
             // always overwrite whatever the column step assigned above.
@@ -159,8 +159,8 @@ namespace Bytescout.XLS
         {
             for (int x = Index; x < ws.Columns.Count; x++)
             {
-                if (ws.Columns[x].fontRecord != ws.workBook.fontCollection[0]) cells[x].font = ws.Columns[x].fontRecord;
-                if (ws.Columns[x].formatRecord != ws.workBook.xfRecordCollection[0]) cells[x].format = ws.Columns[x].formatRecord;
+                if (ws.Columns[x].fontRecord != ws.workBook.fonts[0]) cells[x].font = ws.Columns[x].fontRecord;
+                if (ws.Columns[x].formatRecord != ws.workBook.formats[0]) cells[x].format = ws.Columns[x].formatRecord;
             }
 
             // Each blank cell is inserted at the same Index, pushing the earlier inserts and all
@@ -204,7 +204,7 @@ namespace Bytescout.XLS
             // is set one by one. Cells created later pick up the new record through SetCell.
             set
             {
-                fontRecord = ws.workBook.fontCollection.AddFont(new BiffFont(value, fontRecord));
+                fontRecord = ws.workBook.fonts.GetOrAdd(new BiffFont(value, fontRecord));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].Font = value;
@@ -222,7 +222,7 @@ namespace Bytescout.XLS
             // and each existing cell is recolored.
             set
             {
-                fontRecord = ws.workBook.fontCollection.AddFont(new BiffFont(fontRecord, value));
+                fontRecord = ws.workBook.fonts.GetOrAdd(new BiffFont(fontRecord, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].FontColor = value;
@@ -240,7 +240,7 @@ namespace Bytescout.XLS
             // underline, and each existing cell is updated.
             set
             {
-                fontRecord = ws.workBook.fontCollection.AddFont(new BiffFont(fontRecord, value));
+                fontRecord = ws.workBook.fonts.GetOrAdd(new BiffFont(fontRecord, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].FontUnderline = value;
@@ -256,7 +256,7 @@ namespace Bytescout.XLS
             get { return formatRecord; }
             // This only changes the row's format record. Cells that already exist keep their own
             // formats.
-            set { formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(value); }
+            set { formatRecord = ws.workBook.formats.Intern(value); }
         }
 
         /// <summary>
@@ -269,7 +269,7 @@ namespace Bytescout.XLS
             // carried over unchanged.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value, formatRecord.HiddenFormula));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value, formatRecord.HiddenFormula));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].Locked = value;
@@ -286,7 +286,7 @@ namespace Bytescout.XLS
             // The current LockedCell is carried over so that only the hidden flag changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LockedCell, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LockedCell, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].HiddenFormula = value;
@@ -304,7 +304,7 @@ namespace Bytescout.XLS
             // separately. The other alignment, border and fill setters follow this same pattern.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].AlignmentHorizontal = value;
@@ -320,7 +320,7 @@ namespace Bytescout.XLS
             get { return formatRecord.VertAlignment; }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].AlignmentVertical = value;
@@ -338,7 +338,7 @@ namespace Bytescout.XLS
             // are passed through.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value, formatRecord.Shrink, formatRecord.Merge));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value, formatRecord.Shrink, formatRecord.Merge));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].Wrap = value;
@@ -356,7 +356,7 @@ namespace Bytescout.XLS
             // changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.TextWrap, value, formatRecord.Merge));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.TextWrap, value, formatRecord.Merge));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].ShrinkToFit = value;
@@ -373,7 +373,7 @@ namespace Bytescout.XLS
             // Rotation and indent are rebuilt together, so the current Indent is preserved.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value, formatRecord.Indent));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value, formatRecord.Indent));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].Rotation = value;
@@ -390,7 +390,7 @@ namespace Bytescout.XLS
             // The current Rotation is preserved so that only the indent changes.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.Rotation, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.Rotation, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].Indent = value;
@@ -406,7 +406,7 @@ namespace Bytescout.XLS
             get { return formatRecord.ReadingOrder; }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].TextDirection = value;
@@ -428,7 +428,7 @@ namespace Bytescout.XLS
             // left, right, top, bottom.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.RightBorderStyle,
                                                                                     formatRecord.TopBorderStyle,
                                                                                     formatRecord.BottomBorderStyle));
@@ -451,7 +451,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
                                                                                     value,
                                                                                     formatRecord.TopBorderStyle,
                                                                                     formatRecord.BottomBorderStyle));
@@ -474,7 +474,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
                                                                                     formatRecord.RightBorderStyle,
                                                                                     value,
                                                                                     formatRecord.BottomBorderStyle));
@@ -496,7 +496,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderStyle,
                                                                                     formatRecord.RightBorderStyle,
                                                                                     formatRecord.TopBorderStyle,
                                                                                     value));
@@ -520,7 +520,7 @@ namespace Bytescout.XLS
             // the three values not being set are copied from the current record.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
                                                                                     formatRecord.IsDiagonalUpLine,
                                                                                     value,
                                                                                     formatRecord.DiagonalBorderColor));
@@ -544,7 +544,7 @@ namespace Bytescout.XLS
             // the untouched sides are copied.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.RightBorderColor,
                                                                                     formatRecord.TopBorderColor,
                                                                                     formatRecord.BottomBorderColor));
@@ -566,7 +566,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
                                                                                     value,
                                                                                     formatRecord.TopBorderColor,
                                                                                     formatRecord.BottomBorderColor));
@@ -588,7 +588,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
                                                                                     formatRecord.RightBorderColor,
                                                                                     value,
                                                                                     formatRecord.BottomBorderColor));
@@ -610,7 +610,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.LeftBorderColor,
                                                                                     formatRecord.RightBorderColor,
                                                                                     formatRecord.TopBorderColor,
                                                                                     value));
@@ -632,7 +632,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
                                                                                     formatRecord.IsDiagonalUpLine,
                                                                                     formatRecord.DiagonalBorderStyle,
                                                                                     value));
@@ -656,7 +656,7 @@ namespace Bytescout.XLS
             // four are rebuilt together.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.IsDiagonalUpLine,
                                                                                     formatRecord.DiagonalBorderStyle,
                                                                                     formatRecord.DiagonalBorderColor));
@@ -678,7 +678,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.IsDiagonalDownLine,
                                                                                     value,
                                                                                     formatRecord.DiagonalBorderStyle,
                                                                                     formatRecord.DiagonalBorderColor));
@@ -697,7 +697,7 @@ namespace Bytescout.XLS
             get { return formatRecord.FillPattern; }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value));
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
                     this.cells[x].FillPattern = value;
@@ -718,7 +718,7 @@ namespace Bytescout.XLS
             // background first.
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, value,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, value,
                                                                                     formatRecord.PatternForeColor));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
@@ -738,7 +738,7 @@ namespace Bytescout.XLS
             }
             set
             {
-                formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.PatternBackgroundColor,
+                formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.PatternBackgroundColor,
                                                                                     value));
                 for (int x = 0; x < this.cells.Count; x++)
                 {
@@ -752,14 +752,14 @@ namespace Bytescout.XLS
         /// </summary>
         public string NumberFormat
         {
-            get { return ws.workBook.numberFormatCollection.GetNumberFormat(formatRecord.NumberFormatIndex); }
+            get { return ws.workBook.recordSet.GetFormat(formatRecord.NumberFormatIndex); }
             // The returned index is stored in numberFormatIndex and placed in a new format record
             // that keeps the current font index. Unlike the other setters, this one does not loop
             // over the existing cells.
             set
             {
-                this.numberFormatIndex = ws.workBook.numberFormatCollection.AddNumberFormat(value);
-                this.formatRecord = ws.workBook.xfRecordCollection.AddXFRecord(new ExtendedFormat(formatRecord, formatRecord.FontRecordIndex,
+                this.numberFormatIndex = ws.workBook.recordSet.FindOrAddFormat(value);
+                this.formatRecord = ws.workBook.formats.Intern(new ExtendedFormat(formatRecord, formatRecord.FontRecordIndex,
                                                                                             numberFormatIndex));
             }
         }

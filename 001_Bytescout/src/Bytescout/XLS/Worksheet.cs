@@ -292,8 +292,8 @@ namespace Bytescout.XLS
         private Columns fColumns;
 
         internal XLSWorkBook workBook;
-        internal Dictionary<string, ExternalRefs.NameRecord> cellNameMap;
-        internal Dictionary<string, ExternalRefs.ExternalNameRecord> namedRangeMap;
+        internal Dictionary<string, Bytescout.XLS.Records2.NameRecord> cellNameMap;
+        internal Dictionary<string, Bytescout.XLS.Records2.ExternalNameRecord> namedRangeMap;
         internal List<Bytescout.XLS.BaseClasses.CellRangeAddress> mergedRanges;
 
 
@@ -314,7 +314,7 @@ namespace Bytescout.XLS
 
             mergedRanges = new List<Bytescout.XLS.BaseClasses.CellRangeAddress>();
         }
-        internal Worksheet(ExternalRefs.BoundSheetRecord bsr, XLSWorkBook b)
+        internal Worksheet(Bytescout.XLS.Records2.BoundSheetRecord bsr, XLSWorkBook b)
             : this(bsr.SheetName, b)
         {
             StreamOffset = bsr.StartOffset;
@@ -555,25 +555,25 @@ namespace Bytescout.XLS
             int Lx;
             try
             {
-                Lx = workBook.ExternSheet.GetExternSheetIndex(LinkIndex);
+                Lx = workBook.externalSheetRecord.GetSupBookIndex(LinkIndex);
 
-                if (workBook.ExternNames[Lx].SBType == ExternalRefs.SupBook.SupBookType.IntReferences)
+                if (workBook.nameRecords[Lx].SBType == Bytescout.XLS.Records2.SupBook.SupBookType.IntReferences)
                 {
-                    Result.Append(workBook.Worksheets[workBook.ExternSheet.GetExternSheetFirstIndex(LinkIndex)].Name);
-                    if (workBook.ExternSheet.GetExternSheetFirstIndex(LinkIndex) < workBook.ExternSheet.GetExternSheetLastIndex(LinkIndex))
+                    Result.Append(workBook.Worksheets[workBook.externalSheetRecord.GetFirstSheetIndex(LinkIndex)].Name);
+                    if (workBook.externalSheetRecord.GetFirstSheetIndex(LinkIndex) < workBook.externalSheetRecord.GetLastSheetIndex(LinkIndex))
                     {
                         Result.Append(":");
-                        Result.Append(workBook.Worksheets[workBook.ExternSheet.GetExternSheetLastIndex(LinkIndex)].Name);
+                        Result.Append(workBook.Worksheets[workBook.externalSheetRecord.GetLastSheetIndex(LinkIndex)].Name);
                     }
                     Result.Append("!");
                 }
-                else if (workBook.ExternNames[Lx].SBType == ExternalRefs.SupBook.SupBookType.ExtReferences)
+                else if (workBook.nameRecords[Lx].SBType == Bytescout.XLS.Records2.SupBook.SupBookType.ExtReferences)
                 {
                     // For an external book, the brackets go around the file name part only. When
                     // the path holds a backslash, the whole prefix is quoted. Example:
                     // "C:\d\b.xls" with sheet "S" gives 'C:\d\[b.xls]S!'. A bare "b.xls" gives
                     // [b.xls]S!.
-                    Result.Append(workBook.ExternNames[Lx].FileURL);
+                    Result.Append(workBook.nameRecords[Lx].FileURL);
                     int k = Result.ToString().LastIndexOf('\\');
                     if (k >= 0)
                     {
@@ -586,11 +586,11 @@ namespace Bytescout.XLS
                     }
 
                     Result.Append("]");
-                    Result.Append(workBook.ExternNames[Lx].GetSheetName(workBook.ExternSheet.GetExternSheetFirstIndex(LinkIndex)));
-                    if (workBook.ExternSheet.GetExternSheetFirstIndex(LinkIndex) < workBook.ExternSheet.GetExternSheetLastIndex(LinkIndex))
+                    Result.Append(workBook.nameRecords[Lx].GetSheetName(workBook.externalSheetRecord.GetFirstSheetIndex(LinkIndex)));
+                    if (workBook.externalSheetRecord.GetFirstSheetIndex(LinkIndex) < workBook.externalSheetRecord.GetLastSheetIndex(LinkIndex))
                     {
                         Result.Append(":");
-                        Result.Append(workBook.ExternNames[Lx].GetSheetName(workBook.ExternSheet.GetExternSheetLastIndex(LinkIndex)));
+                        Result.Append(workBook.nameRecords[Lx].GetSheetName(workBook.externalSheetRecord.GetLastSheetIndex(LinkIndex)));
                     }
 
                     if (k >= 0)
@@ -744,7 +744,7 @@ namespace Bytescout.XLS
 
             // Fills both lists from the workbook. Each format's FontRecordIndex indexes LeFonts,
             // and a format's list position is its class number.
-            workBook.GetXF(LeFonts, LeFormats);
+            workBook.RebuildFormatTables(LeFonts, LeFormats);
 
             SW.WriteLine("<html>");
             SW.WriteLine("<head>");
@@ -1028,16 +1028,16 @@ namespace Bytescout.XLS
             for (int i = 0; i <= this.LastColumn; i++)
             {
                 SW.Write("<col ");
-                if (Columns[i].ExtendedFormatIndex > 0)
+                if (Columns[i].defaultFormatIndex > 0)
                 {
-                    SW.Write("class=xl" + Columns[i].ExtendedFormatIndex.ToString("d2") + " ");
+                    SW.Write("class=xl" + Columns[i].defaultFormatIndex.ToString("d2") + " ");
                 }
                 SW.Write("width=" + Columns[i].Width.ToString() + " ");
 
-                SW.Write("style='mso-width-source:userset;mso-width-alt:" + Columns[i].AltWidth.ToString());
+                SW.Write("style='mso-width-source:userset;mso-width-alt:" + Columns[i].columnWidth.ToString());
                 // The pt width is Width times DefaultCharWidth divided by 20, rounded down.
                 // Example: Width 2000 with DefaultCharWidth 7 gives 700 pt.
-                SW.WriteLine(";width:" + ((uint)Math.Floor((double)Columns[i].Width * workBook.DefaultCharWidth / 20)).ToString() + "pt'>");
+                SW.WriteLine(";width:" + ((uint)Math.Floor((double)Columns[i].Width * workBook.zeroDigitWidth / 20)).ToString() + "pt'>");
             }
 
             for (int i = 0; i <= this.LastRow; i++)
@@ -1055,7 +1055,7 @@ namespace Bytescout.XLS
                 SW.Write(" style='height:" + (((double)fRows[i].rowHeight) / 20).ToString("F1", new System.Globalization.CultureInfo("en-US")) + "pt");
                 if (i == 0)
                 {
-                    SW.Write(";width:" + ((uint)Math.Floor((double)Columns[i].Width * workBook.DefaultCharWidth / 20)).ToString() + "pt'>");
+                    SW.Write(";width:" + ((uint)Math.Floor((double)Columns[i].Width * workBook.zeroDigitWidth / 20)).ToString() + "pt'>");
                 }
                 else
                 {
@@ -1079,7 +1079,7 @@ namespace Bytescout.XLS
                     }
                     if (i == 0)
                     {
-                        SW.Write(" style='width:" + ((uint)Math.Floor((double)Columns[i].Width * workBook.DefaultCharWidth / 20)).ToString() + "pt'>");
+                        SW.Write(" style='width:" + ((uint)Math.Floor((double)Columns[i].Width * workBook.zeroDigitWidth / 20)).ToString() + "pt'>");
                     }
                     else
                     {

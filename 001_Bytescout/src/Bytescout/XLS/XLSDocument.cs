@@ -82,7 +82,7 @@ namespace Bytescout.XLS
                     else if (s_Ext == ".ods")
                     {
                         OdsReader myOds = new OdsReader(F_Stream);
-                        currentWorkBook = myOds.gy();
+                        currentWorkBook = myOds.ReadWorkbook();
                     }
                 }
                 else if (BitConverter.ToUInt64(Sig, 0) == 0xE11AB1A1E011CFD0)
@@ -133,7 +133,7 @@ namespace Bytescout.XLS
                     // CSV is chosen by extension only, after both signature checks fail. The
                     // reader opens the file by name on its own.
                     CsvReader myCsv = new CsvReader(FileName);
-                    currentWorkBook = myCsv.xq();
+                    currentWorkBook = myCsv.ReadWorkbook();
                 }
                 // F_Stream is closed on every branch that reaches here.
                 F_Stream.Close();
@@ -209,8 +209,9 @@ namespace Bytescout.XLS
                 }
                 catch
                 {
+                    AStream.Seek(0, SeekOrigin.Begin);
                     OdsReader myOds = new OdsReader(AStream);
-                    currentWorkBook = myOds.gy();
+                    currentWorkBook = myOds.ReadWorkbook();
                 }
             }
             else
@@ -245,11 +246,11 @@ namespace Bytescout.XLS
             {
                 case StreamType.CSV:
                     CsvReader myCsv = new CsvReader(AStream);
-                    currentWorkBook = myCsv.xq();
+                    currentWorkBook = myCsv.ReadWorkbook();
                     break;
                 case StreamType.ODS:
                     OdsReader myOds = new OdsReader(AStream);
-                    currentWorkBook = myOds.gy();
+                    currentWorkBook = myOds.ReadWorkbook();
                     break;
                 case StreamType.XLSX:
                     XlsxWorkbookReader myXlsx = new XlsxWorkbookReader(AStream);

@@ -28,6 +28,10 @@ namespace Bytescout.XLS
         internal UInt16 fileFormatCode;
         internal List<IndexPair> pendingRecords = new List<IndexPair>();
         /// <summary>
+        /// Index of the selected sheet, the active tab of the WINDOW1 record.
+        /// </summary>
+        internal ushort ActiveSheetIndex;
+        /// <summary>
         /// Associated Sheet Collection
         /// </summary>
         private WorkSheets _workSheets;
@@ -46,7 +50,7 @@ namespace Bytescout.XLS
             _workSheets = new WorkSheets(this);
             // The font table and format cache each start with one default entry, so index 0 always
             // exists. DefaultFont reads fonts[0].
-            fonts = new FontTable(this);
+            fonts = new FontCaching.FontTable(this);
             fonts.GetOrAdd(new BiffFont());
             formats = new FormatCache(this);
             formats.Intern(new ExtendedFormat(default(XF_TYPE_PROT)));
@@ -209,7 +213,7 @@ namespace Bytescout.XLS
         /// <summary>
         /// Font Collection
         /// </summary>
-        internal FontTable fonts;
+        internal FontCaching.FontTable fonts;
         /// <summary>
         /// Extended format collection
         /// </summary>

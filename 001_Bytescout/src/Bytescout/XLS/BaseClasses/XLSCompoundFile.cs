@@ -19,7 +19,7 @@ namespace Bytescout.XLS.BaseClasses
         /// Directory entry of the workbook stream, set by CreateWorkbookStream when an existing
         /// file is read.
         /// </summary>
-        ab.DirectoryEntry _stream ;
+        CompoundFile.DirectoryEntry _stream ;
         /// <summary>
         /// Builder holding the workbook records. It is reused on save when the file was read first,
         /// and created on demand otherwise.
@@ -63,20 +63,20 @@ namespace Bytescout.XLS.BaseClasses
                 this._stream_excel.WriteWorkbook(workbook);
 
                 if (this.Entries == null)
-                    this.Entries = new ab.DirectoryTree();
+                    this.Entries = new CompoundFile.DirectoryTree();
 
                 // Workbook is appended first so it gets the entry id that the LeftSiblingSid value
                 // below refers to.
-                int index1 = this.Entries.Append(this._stream_excel, "Workbook", STGTY.STGTY_STREAM);
-                this.Entries.Items[index1].EntryColor = DECOLOR.DECOLOR_BLACK;
+                int index1 = this.Entries.AddEntry(this._stream_excel, "Workbook", STGTY.STGTY_STREAM);
+                this.Entries.entries[index1].EntryColor = DECOLOR.DECOLOR_BLACK;
 
-                int index = this.Entries.Append(new ab.PropertySetStream(workbook.Properties), "\x0005SummaryInformation", STGTY.STGTY_STREAM);
-                this.Entries.Items[index].EntryColor = DECOLOR.DECOLOR_BLACK;
+                int index = this.Entries.AddEntry(new CompoundFile.PropertySetStream(workbook.Properties), "\x0005SummaryInformation", STGTY.STGTY_STREAM);
+                this.Entries.entries[index].EntryColor = DECOLOR.DECOLOR_BLACK;
                 
                 // The hard-coded ids assume the root is entry 0, Workbook is 1 and
                 // SummaryInformation is 2. That makes SummaryInformation the root's child, with
                 // Workbook as its left sibling.
-                this.Entries.Items[index].LeftSiblingSid = 1;
+                this.Entries.entries[index].LeftSiblingSid = 1;
                 this.Entries.RootEntry.ChildSid = 2;
                 this.WriteNewFile(this.fileBuffer);
 
@@ -104,15 +104,15 @@ namespace Bytescout.XLS.BaseClasses
                 this._stream_excel.WriteWorkbook(workbook);
 
                 if (this.Entries == null)
-                    this.Entries = new ab.DirectoryTree();
+                    this.Entries = new CompoundFile.DirectoryTree();
 
-                int bookIndex = this.Entries.Append(this._stream_excel, "Workbook", STGTY.STGTY_STREAM);
-                this.Entries.Items[bookIndex].EntryColor = DECOLOR.DECOLOR_BLACK;
+                int bookIndex = this.Entries.AddEntry(this._stream_excel, "Workbook", STGTY.STGTY_STREAM);
+                this.Entries.entries[bookIndex].EntryColor = DECOLOR.DECOLOR_BLACK;
 
-                int infoIndex = this.Entries.Append(new ab.PropertySetStream(workbook.Properties), "\x0005SummaryInformation", STGTY.STGTY_STREAM);
-                this.Entries.Items[infoIndex].EntryColor = DECOLOR.DECOLOR_BLACK;
+                int infoIndex = this.Entries.AddEntry(new CompoundFile.PropertySetStream(workbook.Properties), "\x0005SummaryInformation", STGTY.STGTY_STREAM);
+                this.Entries.entries[infoIndex].EntryColor = DECOLOR.DECOLOR_BLACK;
 
-                this.Entries.Items[infoIndex].LeftSiblingSid = 1;
+                this.Entries.entries[infoIndex].LeftSiblingSid = 1;
                 this.Entries.RootEntry.ChildSid = 2;
                 // A new file is complete here, so the existing-file path below must not run.
                 this.WriteNewFile(output);
@@ -123,22 +123,24 @@ namespace Bytescout.XLS.BaseClasses
             this.FindWorkbookEntry().WriteData( this._stream_excel.writer.ToBytes());
 
             // Existing files may lack a summary stream, in which case one is appended below.
-            ab.DirectoryEntry sinfo = this.Entries.SummaryInformation;
+            CompoundFile.DirectoryEntry sinfo = this.Entries.SummaryInformation;
 
             if(sinfo != null)
             {
                 // Replacing the property set keeps the entry's place in the directory tree.
-                sinfo.SummaryInformationStruct = new ab.PropertySetStream( workbook.Properties);
+                sinfo.SummaryInformationStruct = new CompoundFile.PropertySetStream( workbook.Properties);
             }
             else
             {
-                int index = this.Entries.Append(new ab.PropertySetStream(workbook.Properties), "\x0005SummaryInformation", STGTY.STGTY_STREAM);
-                this.Entries.Items[index].EntryColor = DECOLOR.DECOLOR_BLACK;
+                int index = this.Entries.AddEntry(new CompoundFile.PropertySetStream(workbook.Properties), "\x0005SummaryInformation", STGTY.STGTY_STREAM);
+                this.Entries.entries[index].EntryColor = DECOLOR.DECOLOR_BLACK;
 
-                while(this.Entries.Items[index].LeftSiblingSid != 0xFFFFFFFF)
+                int leaf = (int)this.Entries.RootEntry.ChildSid;
+                while(this.Entries.entries[leaf].LeftSiblingSid != 0xFFFFFFFF)
                 {
+                    leaf = (int)this.Entries.entries[leaf].LeftSiblingSid;
                 }
-                this.Entries.Items[index].LeftSiblingSid = (uint)index;
+                this.Entries.entries[leaf].LeftSiblingSid = (uint)index;
             }
             this.WriteToFile2(output);
         }
@@ -166,19 +168,19 @@ namespace Bytescout.XLS.BaseClasses
 
         internal void LoadSummaryInformation( XLSWorkBook workbook)
         {
-            ab.DirectoryEntry summaryinformationentry = this.Entries.FindEntry("\x0005SummaryInformation");
+            CompoundFile.DirectoryEntry summaryinformationentry = this.Entries.FindEntry("\x0005SummaryInformation");
             if(summaryinformationentry != null)
             {
-                ab.PropertySetStream stream;
+                CompoundFile.PropertySetStream stream;
                 // The summary stream follows the same mini/regular sector rule as the workbook
                 // stream.
                 if(summaryinformationentry.StreamSize < this.HeaderBlock.MiniStreamCutoff)
                 {
-                    stream = new ab.PropertySetStream( this.MiniSAT, this.MiniFAT, this.HeaderBlock.MiniSectorSize, summaryinformationentry.StreamFirstSector);
+                    stream = new CompoundFile.PropertySetStream( this.MiniSAT, this.MiniFAT, this.HeaderBlock.MiniSectorSize, summaryinformationentry.StreamFirstSector);
                 }
                 else
                 {
-                    stream = new ab.PropertySetStream( this.fileBuffer, this.FAT, this.HeaderBlock.SectorSize, summaryinformationentry.StreamFirstSector);
+                    stream = new CompoundFile.PropertySetStream( this.fileBuffer, this.FAT, this.HeaderBlock.SectorSize, summaryinformationentry.StreamFirstSector);
                 }
 
                 // Properties stay unchanged when the file has no summary stream.
@@ -186,10 +188,10 @@ namespace Bytescout.XLS.BaseClasses
             }
         }
 
-		internal ab.DirectoryEntry FindWorkbookEntry()
+		internal CompoundFile.DirectoryEntry FindWorkbookEntry()
         {
             // The lookup tries "Workbook" first, then the upper-case spelling.
-            ab.DirectoryEntry wbk = this.Entries.FindEntry("Workbook");
+            CompoundFile.DirectoryEntry wbk = this.Entries.FindEntry("Workbook");
 
             if(wbk == null)
             {

@@ -18,7 +18,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public byte Value {
             get {
-                return this.hj(6);
+                return this.ReadByte(6);
             }
         }
 
@@ -27,7 +27,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public byte ValueType {
             get {
-                return this.hj(7);
+                return this.ReadByte(7);
             }
         }
     }

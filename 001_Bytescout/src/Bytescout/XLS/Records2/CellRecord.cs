@@ -18,7 +18,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort RowIndex {
             get {
-                return this.xy(0);
+                return this.ReadUInt16(0);
             }
         }
 
@@ -27,7 +27,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort ColumnIndex {
             get {
-                return this.xy(2);
+                return this.ReadUInt16(2);
             }
         }
 
@@ -36,7 +36,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort XFormat {
             get {
-                return this.xy(4);
+                return this.ReadUInt16(4);
             }
         }
     }

@@ -16,13 +16,13 @@ namespace Bytescout.XLS.Records2 {
 
         public ushort CRNCount {
             get {
-                return this.xy(0);
+                return this.ReadUInt16(0);
             }
         }
 
         public int SheetIndex {
             get {
-                return this.xy(2);
+                return this.ReadUInt16(2);
             }
         }
     }

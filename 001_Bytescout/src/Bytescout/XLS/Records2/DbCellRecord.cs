@@ -19,7 +19,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public int RowAddress {
             get {
-                return (this.Offset - this.yb(0));
+                return (this.Offset - this.ReadInt32(0));
             }
         }
 
@@ -31,7 +31,7 @@ namespace Bytescout.XLS.Records2 {
                 int baseAddress = (this.RowAddress + 20);
                 System.Collections.Generic.List<uint> addrList = new System.Collections.Generic.List<uint>();
                 for (int i = 4; (i < this.RecordSize); i = (i + 4)) {
-                    addrList.Add(((uint)((baseAddress + this.xy(i)))));
+                    addrList.Add(((uint)((baseAddress + this.ReadUInt16(i)))));
                 }
                 return addrList.ToArray();
             }

@@ -18,7 +18,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public uint FirstRow {
             get {
-                return this.hl(0);
+                return this.ReadUInt32(0);
             }
         }
 
@@ -27,7 +27,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public uint LastRow {
             get {
-                return this.hl(4);
+                return this.ReadUInt32(4);
             }
         }
 
@@ -36,7 +36,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort FirstColumn {
             get {
-                return this.xy(8);
+                return this.ReadUInt16(8);
             }
         }
 
@@ -45,7 +45,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort LastColumn {
             get {
-                return this.xy(16);
+                return this.ReadUInt16(16);
             }
         }
     }

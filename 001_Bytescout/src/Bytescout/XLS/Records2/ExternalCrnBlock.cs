@@ -18,9 +18,9 @@ namespace Bytescout.XLS.Records2 {
 
         public byte[] ToBytes() {
             System.Collections.Generic.List<byte> resultList = new System.Collections.Generic.List<byte>();
-            resultList.AddRange(this.header.xx());
+            resultList.AddRange(this.header.GetRecordBytes());
             for (int i = 0; (i < this.crns.Count); i++) {
-                resultList.AddRange(this.crns[i].xx());
+                resultList.AddRange(this.crns[i].GetRecordBytes());
             }
             return resultList.ToArray();
         }

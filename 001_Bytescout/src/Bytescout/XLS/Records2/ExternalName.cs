@@ -14,7 +14,7 @@ namespace Bytescout.XLS.Records2 {
 
         internal ExternalName(byte[] data, uint offset) : 
                 base(data, offset) {
-                    this.options = this.xy(0);
+                    this.options = this.ReadUInt16(0);
         }
 
         public SupBook.SupBookType SBType {
@@ -29,7 +29,7 @@ namespace Bytescout.XLS.Records2 {
         public int SheetNameIndex {
             get {
                 if ((this.supBookType == SupBook.SupBookType.ExtReferences)) {
-                    return this.xy(2);
+                    return this.ReadUInt16(2);
                 }
                 return -1;
             }
@@ -43,10 +43,10 @@ namespace Bytescout.XLS.Records2 {
 					return System.String.Empty;
 				}
                 if (((this.options & 1) == 1)) {
-                    Bytescout.XLS.Constants.BuiltInNames builtIn = ((Bytescout.XLS.Constants.BuiltInNames)(this.hj(8)));
+                    Bytescout.XLS.Constants.BuiltInNames builtIn = ((Bytescout.XLS.Constants.BuiltInNames)(this.ReadByte(8)));
                     return builtIn.ToString();
                 }
-                UnicodeString str = new UnicodeString(this.hh, ((uint)((this.hi + 6))), false);
+                UnicodeString str = new UnicodeString(this.buffer, ((uint)((this.bodyOffset + 6))), false);
                 return str.Value;
             }
         }
@@ -56,7 +56,7 @@ namespace Bytescout.XLS.Records2 {
                 if (((((this.options & 16) == 16) 
                             & (this.supBookType == SupBook.SupBookType.DDE_OLELinks)) 
                             == true)) {
-                    return this.hl(2);
+                    return this.ReadUInt32(2);
                 }
                 return 0;
             }
@@ -66,12 +66,12 @@ namespace Bytescout.XLS.Records2 {
             get {
                 if ((this.supBookType == SupBook.SupBookType.ExtReferences)) {
                     uint formulaOffset = 6;
-                    UnicodeString str = new UnicodeString(this.hh, ((uint)((this.hi + 6))), false);
+                    UnicodeString str = new UnicodeString(this.buffer, ((uint)((this.bodyOffset + 6))), false);
                     formulaOffset += str.Size;
                     uint size = ((uint)((this.RecordSize - formulaOffset)));
                     if ((size > 0)) {
                         byte[] bData = new byte[size];
-                        System.Buffer.BlockCopy(this.hh, ((int)((this.hi + formulaOffset))), bData, 0, ((int)(size)));
+                        System.Buffer.BlockCopy(this.buffer, ((int)((this.bodyOffset + formulaOffset))), bData, 0, ((int)(size)));
                         return bData;
                     }
                     return null;
@@ -86,7 +86,7 @@ namespace Bytescout.XLS.Records2 {
                             & (this.supBookType == SupBook.SupBookType.DDE_OLELinks)) 
                             == true)) {
                     uint formulaOffset = 6;
-                    UnicodeString str = new UnicodeString(this.hh, ((uint)(this.hi + 6)), false);
+                    UnicodeString str = new UnicodeString(this.buffer, ((uint)(this.bodyOffset + 6)), false);
                     formulaOffset += str.Size;
                     uint size = ((uint)((this.RecordSize - formulaOffset)));
                     if ((size > 0)) {
@@ -103,12 +103,12 @@ namespace Bytescout.XLS.Records2 {
                 if ((((this.options & 16) == 0) 
                             & (this.supBookType == SupBook.SupBookType.DDE_OLELinks))) {
                     uint formulaOffset = 6;
-                    UnicodeString str = new UnicodeString(this.hh, ((uint)((this.hi + 6))), false);
+                    UnicodeString str = new UnicodeString(this.buffer, ((uint)((this.bodyOffset + 6))), false);
                     formulaOffset += str.Size;
                     uint size = ((uint)((this.RecordSize - formulaOffset)));
                     if ((size > 0)) {
                         byte[] bData = new byte[size];
-                        System.Buffer.BlockCopy(this.hh, ((int)((this.hi + formulaOffset))), bData, 0, ((int)(size)));
+                        System.Buffer.BlockCopy(this.buffer, ((int)((this.bodyOffset + formulaOffset))), bData, 0, ((int)(size)));
                         return bData;
                     }
                     return null;

@@ -15,25 +15,25 @@ namespace Bytescout.XLS.Records2 {
 
         public ushort FirstRowIndex {
             get {
-                return this.xy(0);
+                return this.ReadUInt16(0);
             }
         }
 
         public ushort LastRowIndex {
             get {
-                return this.xy(2);
+                return this.ReadUInt16(2);
             }
         }
 
         public byte FirstColumnIndex {
             get {
-                return this.hj(4);
+                return this.ReadByte(4);
             }
         }
 
         public byte LastColumnIndex {
             get {
-                return this.hj(5);
+                return this.ReadByte(5);
             }
         }
     }

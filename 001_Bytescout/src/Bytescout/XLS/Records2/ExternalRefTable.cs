@@ -18,16 +18,16 @@ namespace Bytescout.XLS.Records2
         }
         internal ExternalRefTable()
         {
-            hh = new byte[6];
-            BitConverter.GetBytes((ushort)23).CopyTo(hh, 0);
-            BitConverter.GetBytes((ushort)2).CopyTo(hh, 2);
-            BitConverter.GetBytes((ushort)0).CopyTo(hh, 4);
+            buffer = new byte[6];
+            BitConverter.GetBytes((ushort)23).CopyTo(buffer, 0);
+            BitConverter.GetBytes((ushort)2).CopyTo(buffer, 2);
+            BitConverter.GetBytes((ushort)0).CopyTo(buffer, 4);
         }
         public ushort NumberREF
         {
             get
             {
-                return xy(0);
+                return ReadUInt16(0);
             }
         }
         /// <summary>
@@ -37,7 +37,7 @@ namespace Bytescout.XLS.Records2
         {
             if (index < NumberREF)
             {
-                return xy(index * 6 + 2);
+                return ReadUInt16(index * 6 + 2);
             }
             return -1;
         }
@@ -45,7 +45,7 @@ namespace Bytescout.XLS.Records2
         {
             if (index < NumberREF)
             {
-                return xy(index * 6 + 4);
+                return ReadUInt16(index * 6 + 4);
             }
             return -1;
         }
@@ -53,14 +53,14 @@ namespace Bytescout.XLS.Records2
         {
             if (index < NumberREF)
             {
-                return xy(index * 6 + 6);
+                return ReadUInt16(index * 6 + 6);
             }
             return -1;
         }
         public void AddReference(ushort supBookIndex, ushort firstSheet, ushort lastSheet)
         {
             byte[] buffer = new byte[Size + 6];
-            Buffer.BlockCopy(hh, Offset, buffer, 0, Size);
+            Buffer.BlockCopy(this.buffer, Offset, buffer, 0, Size);
             // The length field excludes the four leading bytes.
             BitConverter.GetBytes((ushort)(buffer.Length - 4)).CopyTo(buffer, 2);
             BitConverter.GetBytes((ushort)(NumberREF + 1)).CopyTo(buffer, 4);
@@ -68,7 +68,7 @@ namespace Bytescout.XLS.Records2
             BitConverter.GetBytes(supBookIndex).CopyTo(buffer, Size);
             BitConverter.GetBytes(firstSheet).CopyTo(buffer, Size + 2);
             BitConverter.GetBytes(lastSheet).CopyTo(buffer, Size + 4);
-            hh = buffer;
+            this.buffer = buffer;
         }
     }
 }

@@ -15,7 +15,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public uint FirstExistingRow {
             get {
-                return this.hl(4);
+                return this.ReadUInt32(4);
             }
         }
 
@@ -24,7 +24,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public uint LastExistingRow {
             get {
-                return this.hl(8);
+                return this.ReadUInt32(8);
             }
         }
 
@@ -40,7 +40,7 @@ namespace Bytescout.XLS.Records2 {
                 }
                 System.Collections.Generic.List<uint> offsets = new System.Collections.Generic.List<uint>((i - uStartPos) / 4);
                 for (int j = uStartPos; j < i; j = j + 4) {
-                    offsets.Add(this.hl(j));
+                    offsets.Add(this.ReadUInt32(j));
                 }
                 return offsets.ToArray();
             }

@@ -17,7 +17,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public uint Value {
             get {
-                return this.xy(6);
+                return this.ReadUInt16(6);
             }
         }
     }

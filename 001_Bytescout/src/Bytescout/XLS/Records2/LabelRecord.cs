@@ -30,7 +30,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public byte Length {
             get {
-                return this.hj(6);
+                return this.ReadByte(6);
             }
         }
 
@@ -39,7 +39,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public string Value {
             get {
-                return this.encoding.GetString(this.hj(8, (this.Length * (this.encoding.IsSingleByte ? 1 : 2))));
+                return this.encoding.GetString(this.ReadBytes(8, (this.Length * (this.encoding.IsSingleByte ? 1 : 2))));
             }
         }
     }

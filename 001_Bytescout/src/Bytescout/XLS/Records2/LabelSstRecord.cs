@@ -21,7 +21,7 @@ using System.Text;
 		/// </summary>
 		public uint SSTIndex {
 			get {
-				return this.hl(6);
+				return this.ReadUInt32(6);
 			}
 		}
 

@@ -17,15 +17,15 @@ namespace Bytescout.XLS.Records2
         {
             get
             {
-                return xy(0);
+                return ReadUInt16(0);
             }
         }
         public CellRangeAddress GetCellRange(ushort index)
         {
-            ushort firstRow = xy(2 + 8 * index);
-            ushort lastRow = xy(4 + 8 * index);
-            ushort firstColumn = xy(6 + 8 * index);
-            ushort lastColumn = xy(8 + 8 * index);
+            ushort firstRow = ReadUInt16(2 + 8 * index);
+            ushort lastRow = ReadUInt16(4 + 8 * index);
+            ushort firstColumn = ReadUInt16(6 + 8 * index);
+            ushort lastColumn = ReadUInt16(8 + 8 * index);
             return new Bytescout.XLS.BaseClasses.CellRangeAddress(firstRow, lastRow, firstColumn, lastColumn);
         }
     }

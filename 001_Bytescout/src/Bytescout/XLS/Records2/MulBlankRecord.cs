@@ -20,13 +20,13 @@ namespace Bytescout.XLS.Records2 {
             if ((i > (this.RecordSize - 2))) {
                 return 0;
             }
-            return this.xy(i);
+            return this.ReadUInt16(i);
         }
 
         // Last column index.
         public ushort LastColumnIndex {
             get {
-                return this.xy((this.RecordSize - 2));
+                return this.ReadUInt16((this.RecordSize - 2));
             }
         }
     }

@@ -13,20 +13,20 @@ namespace Bytescout.XLS.Records2 {
             if ((i > (this.RecordSize - 2))) {
                 return 0;
             }
-            return this.xy(i);
+            return this.ReadUInt16(i);
         }
         public double GetNumber(ushort column) {
             int i = 6 + 6 * (column - this.ColumnIndex);
             if ((i > this.RecordSize)) {
                 return 0;
             }
-            return RkRecord.DecodeRk(hl(i));
+            return RkRecord.DecodeRk(ReadUInt32(i));
         }
 
         // Last column index.
         public ushort LastColumnIndex {
             get {
-                return this.xy((this.RecordSize - 2));
+                return this.ReadUInt16((this.RecordSize - 2));
             }
         }
     }

@@ -13,7 +13,7 @@ namespace Bytescout.XLS.Records2 {
 
         internal NameRecord2(byte[] data, uint offset) : 
                 base(data, offset) {
-                    this.options = this.xy(0);
+                    this.options = this.ReadUInt16(0);
         }
 
         /// <summary>
@@ -21,7 +21,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort NameLength {
             get {
-                return this.hj(3);
+                return this.ReadByte(3);
             }
         }
 
@@ -30,7 +30,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort FormulaSize {
             get {
-                return this.xy(4);
+                return this.ReadUInt16(4);
             }
         }
 
@@ -39,7 +39,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort SheetIndex {
             get {
-                return this.xy(8);
+                return this.ReadUInt16(8);
             }
         }
 
@@ -48,7 +48,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public string Name {
             get {
-                UnicodeString nameStr = new UnicodeString(this.hh, ((uint)((this.hi + 14))), ((ushort)(this.NameLength)));
+                UnicodeString nameStr = new UnicodeString(this.buffer, ((uint)((this.bodyOffset + 14))), ((ushort)(this.NameLength)));
                 return nameStr.Value;
             }
         }
@@ -59,11 +59,11 @@ namespace Bytescout.XLS.Records2 {
         public byte[] FormulaData {
             get {
                 uint formulaOffset = 14;
-                UnicodeString nameStr = new UnicodeString(this.hh, ((uint)((this.hi + 14))), ((ushort)(this.NameLength)));
+                UnicodeString nameStr = new UnicodeString(this.buffer, ((uint)((this.bodyOffset + 14))), ((ushort)(this.NameLength)));
                 formulaOffset += nameStr.Size;
                 if ((this.FormulaSize > 0)) {
                     byte[] fmlaData = new byte[(this.FormulaSize + 2)];
-                    System.Buffer.BlockCopy(this.hh, ((int)((this.hi + formulaOffset))), fmlaData, 2, ((int)(this.FormulaSize)));
+                    System.Buffer.BlockCopy(this.buffer, ((int)((this.bodyOffset + formulaOffset))), fmlaData, 2, ((int)(this.FormulaSize)));
                     System.BitConverter.GetBytes(this.FormulaSize).CopyTo(fmlaData, 0);
                     return fmlaData;
                 }

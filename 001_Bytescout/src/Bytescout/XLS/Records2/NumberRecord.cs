@@ -18,7 +18,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public double Value {
             get {
-                return this.ye(6);
+                return this.ReadDouble(6);
             }
         }
     }

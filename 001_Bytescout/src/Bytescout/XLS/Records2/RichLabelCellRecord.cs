@@ -32,7 +32,7 @@ using System.Text;
         /// </summary>
         public byte Length {
             get {
-                return this.hj(6);
+                return this.ReadByte(6);
             }
         }
 
@@ -41,12 +41,12 @@ using System.Text;
         /// </summary>
         public string Value {
             get {
-                return this.encoding.GetString(this.hj(8, (this.Length * (this.encoding.IsSingleByte ? 1 : 2))));
+                return this.encoding.GetString(this.ReadBytes(8, (this.Length * (this.encoding.IsSingleByte ? 1 : 2))));
             }
         }
         public ushort FormatCount {
             get {
-                return this.hj(((6 + (this.Length * (this.encoding.IsSingleByte ? 1 : 2))) 
+                return this.ReadByte(((6 + (this.Length * (this.encoding.IsSingleByte ? 1 : 2))) 
                                 + 1));
             }
         }
@@ -61,8 +61,8 @@ using System.Text;
                                     * (this.encoding.IsSingleByte ? 1 : 2))) 
                                     + 2));
                 for (int i = 0; (i < this.FormatCount); i++) {
-                    ushort ich = this.hj(((int)((offsetFormatting + (i * 2)))));
-                    ushort ifnt = this.hj(((int)(((offsetFormatting + (i * 2)) + 1))));
+                    ushort ich = this.ReadByte(((int)((offsetFormatting + (i * 2)))));
+                    ushort ifnt = this.ReadByte(((int)(((offsetFormatting + (i * 2)) + 1))));
                     fr.Add(new Bytescout.XLS.Records.FormattingRun(ich, ifnt));
                 }
                 return fr.ToArray();

@@ -30,7 +30,7 @@ namespace Bytescout.XLS.Records2 {
         }
         public double Value {
             get {
-                return RkRecord.DecodeRk(this.hl(6));
+                return RkRecord.DecodeRk(this.ReadUInt32(6));
             }
         }
     }

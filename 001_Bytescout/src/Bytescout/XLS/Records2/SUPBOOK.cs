@@ -24,8 +24,8 @@ namespace Bytescout.XLS.Records2 {
 
         internal SupBook(byte[] data, uint offset) : 
                 base(data, offset) {
-                    ushort uCount = this.xy(0);
-                    ushort flag = this.xy(2);
+                    ushort uCount = this.ReadUInt16(0);
+                    ushort flag = this.ReadUInt16(2);
                     if ((uCount == 0)) {
                         this.type = SupBook.SupBookType.DDE_OLELinks;
                         return;
@@ -41,21 +41,22 @@ namespace Bytescout.XLS.Records2 {
                     }
                     this.type = SupBook.SupBookType.ExtReferences;
                     this.sheetNames = new System.Collections.Generic.List<UnicodeString>();
-                    uint thisOffset = ((uint)(((this.hi + 2) 
+                    uint thisOffset = ((uint)(((this.bodyOffset + 2) 
                                     + this.URL.Size)));
                     for (int i = 0; (i < this.SheetsNumber); i++) {
-                        this.sheetNames.Add(new UnicodeString(this.hh, thisOffset));
+                        this.sheetNames.Add(new UnicodeString(this.buffer, thisOffset));
                         thisOffset = ((uint)((thisOffset + this.sheetNames[i].Size)));
                     }
         }
 
         internal SupBook(ushort sheetCount) {
             // Builds a 'SUPBOOK' record for references inside the workbook
-            this.hh = new byte[8];
-            System.BitConverter.GetBytes(((ushort)(430))).CopyTo(this.hh, 0);
-            System.BitConverter.GetBytes(((ushort)(4))).CopyTo(this.hh, 2);
-            System.BitConverter.GetBytes(sheetCount).CopyTo(this.hh, 4);
-            System.BitConverter.GetBytes(((ushort)(1025))).CopyTo(this.hh, 6);
+            this.buffer = new byte[8];
+            System.BitConverter.GetBytes(((ushort)(430))).CopyTo(this.buffer, 0);
+            System.BitConverter.GetBytes(((ushort)(4))).CopyTo(this.buffer, 2);
+            System.BitConverter.GetBytes(sheetCount).CopyTo(this.buffer, 4);
+            System.BitConverter.GetBytes(((ushort)(1025))).CopyTo(this.buffer, 6);
+            this.type = SupBook.SupBookType.IntReferences;
         }
 
         public SupBook.SupBookType SBType {
@@ -71,7 +72,7 @@ namespace Bytescout.XLS.Records2 {
             get {
                 if (((this.type == SupBook.SupBookType.ExtReferences) 
                             || (this.type == SupBook.SupBookType.DDE_OLELinks))) {
-                    FilePathString fileName = new FilePathString(this.hh, ((uint)((this.hi + 2))));
+                    FilePathString fileName = new FilePathString(this.buffer, ((uint)((this.bodyOffset + 2))));
                     return fileName.Value;
                 }
                 return "";
@@ -82,8 +83,8 @@ namespace Bytescout.XLS.Records2 {
             get {
                 if (((this.type == SupBook.SupBookType.ExtReferences) 
                             || (this.type == SupBook.SupBookType.DDE_OLELinks))) {
-                    uint thisOffset = ((uint)((this.hi + 2)));
-                    return new UnicodeString(this.hh, thisOffset);
+                    uint thisOffset = ((uint)((this.bodyOffset + 2)));
+                    return new UnicodeString(this.buffer, thisOffset);
                 }
                 return null;
             }
@@ -93,7 +94,7 @@ namespace Bytescout.XLS.Records2 {
             get {
                 if (((this.type == SupBook.SupBookType.ExtReferences) 
                             || (this.type == SupBook.SupBookType.IntReferences))) {
-                    return this.xy(0);
+                    return this.ReadUInt16(0);
                 }
                 return 0;
             }
@@ -121,9 +122,9 @@ namespace Bytescout.XLS.Records2 {
         }
         public byte[] ToBytes() {
             System.Collections.Generic.List<byte> resultList = new System.Collections.Generic.List<byte>();
-            resultList.AddRange(this.xx());
+            resultList.AddRange(this.GetRecordBytes());
             for (int j = 0; (j < this.externalNames.Count); j++) {
-                resultList.AddRange(this.externalNames[j].xx());
+                resultList.AddRange(this.externalNames[j].GetRecordBytes());
             }
             for (int i = 0; (i < this.crnBlocks.Count); i++) {
                 resultList.AddRange(this.crnBlocks[i].ToBytes());

@@ -15,43 +15,43 @@ namespace Bytescout.XLS.Records2 {
 
         public ushort FirstRowIndex {
             get {
-                return this.xy(0);
+                return this.ReadUInt16(0);
             }
         }
 
         public ushort LastRowIndex {
             get {
-                return this.xy(2);
+                return this.ReadUInt16(2);
             }
         }
 
         public byte FirstColumnIndex {
             get {
-                return this.hj(4);
+                return this.ReadByte(4);
             }
         }
 
         public byte LastColumnIndex {
             get {
-                return this.hj(5);
+                return this.ReadByte(5);
             }
         }
 
         public byte NFormulaRec {
             get {
-                return this.hj(7);
+                return this.ReadByte(7);
             }
         }
 
         public ushort FormulaLength {
             get {
-                return this.xy(8);
+                return this.ReadUInt16(8);
             }
         }
 
         public byte[] Formula {
             get {
-                return this.hj(8, (this.RecordSize - 8));
+                return this.ReadBytes(8, (this.RecordSize - 8));
             }
         }
     }

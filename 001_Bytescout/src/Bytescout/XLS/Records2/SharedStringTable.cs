@@ -34,7 +34,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public uint Count {
             get {
-                return this.hl(0);
+                return this.ReadUInt32(0);
             }
         }
 
@@ -43,7 +43,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public uint UniqueCount {
             get {
-                return this.hl(4);
+                return this.ReadUInt32(4);
             }
         }
 
@@ -51,12 +51,12 @@ namespace Bytescout.XLS.Records2 {
         /// Internal: Parses all strings from the 'SST' record including all 'Continue' records. The parsed strings are returned by GetString and GetUnicodeString.
         /// </summary>
         public void ReadStrings() {
-            uint position = ((uint)((this.hi + 8)));
-            uint end = ((uint)((this.hi + this.RecordSize)));
+            uint position = ((uint)((this.bodyOffset + 8)));
+            uint end = ((uint)((this.bodyOffset + this.RecordSize)));
             int continueIndex = 0;
             uint remaining = this.UniqueCount;
             while ((position < end)) {
-                UnicodeString str = new UnicodeString(this.hh, position);
+                UnicodeString str = new UnicodeString(this.buffer, position);
                 uint headSize = str.HeadSize;
                 uint tailSize = str.TailSize;
                 uint charCount = str.CharacterCount;
@@ -67,17 +67,17 @@ namespace Bytescout.XLS.Records2 {
                         return;
                     }
                     uint nextAddress = this.continueOffsets[continueIndex];
-                    if ((((long)(nextAddress) + 5) > this.hh.Length) 
-                                || ((long)(size) > (2L * ((long)(this.hh.Length) - position)))) {
+                    if ((((long)(nextAddress) + 5) > this.buffer.Length) 
+                                || ((long)(size) > (2L * ((long)(this.buffer.Length) - position)))) {
                         return;
                     }
-                    byte ucode = System.Buffer.GetByte(this.hh, ((int)((nextAddress + 4))));
+                    byte ucode = System.Buffer.GetByte(this.buffer, ((int)((nextAddress + 4))));
                     byte[] newBytes = new byte[(size * 2)];
-                    System.Buffer.BlockCopy(this.hh, ((int)(position)), newBytes, 0, ((int)((end - position))));
+                    System.Buffer.BlockCopy(this.buffer, ((int)(position)), newBytes, 0, ((int)((end - position))));
                     if (((str.HasFormatting || str.HasExtString) 
                                 && ((position + size 
                                     - tailSize) <= end))) {
-                        System.Buffer.BlockCopy(this.hh, ((int)((nextAddress + 4))), newBytes, ((int)((end - position))), ((int)(((size - end) 
+                        System.Buffer.BlockCopy(this.buffer, ((int)((nextAddress + 4))), newBytes, ((int)((end - position))), ((int)(((size - end) 
                                         + position))));
                         position = ((uint)((((nextAddress + 4) 
                                         + size) 
@@ -90,10 +90,10 @@ namespace Bytescout.XLS.Records2 {
                                     - headSize 
                                     - position) 
                                     / 2);
-                        string thisStr = System.Text.Encoding.Default.GetString(this.hh, ((int)((nextAddress + 5))), ((int)(charCount)));
+                        string thisStr = System.Text.Encoding.Default.GetString(this.buffer, ((int)((nextAddress + 5))), ((int)(charCount)));
                         byte[] thisBStr = System.Text.Encoding.Unicode.GetBytes(thisStr);
                         System.Buffer.BlockCopy(thisBStr, 0, newBytes, ((int)((end - position))), thisBStr.Length);
-                        System.Buffer.BlockCopy(this.hh, ((int)((nextAddress + 5 + charCount))), newBytes, ((int)(((end - position) 
+                        System.Buffer.BlockCopy(this.buffer, ((int)((nextAddress + 5 + charCount))), newBytes, ((int)(((end - position) 
                                         + (charCount + charCount)))), ((int)(tailSize)));
                         position = ((uint)((((nextAddress + 5) 
                                         + (charCount + tailSize)))));
@@ -104,11 +104,11 @@ namespace Bytescout.XLS.Records2 {
                         charCount -= ((end 
                                     - position 
                                     - headSize));
-                        string thisWStr = System.Text.Encoding.Unicode.GetString(this.hh, ((int)((nextAddress + 5))), ((int)((charCount 
+                        string thisWStr = System.Text.Encoding.Unicode.GetString(this.buffer, ((int)((nextAddress + 5))), ((int)((charCount 
                                                 + charCount))));
                         byte[] thisWBStr = System.Text.Encoding.Default.GetBytes(thisWStr);
                         System.Buffer.BlockCopy(thisWBStr, 0, newBytes, ((int)((end - position))), thisWBStr.Length);
-                        System.Buffer.BlockCopy(this.hh, ((int)(((nextAddress + 5) 
+                        System.Buffer.BlockCopy(this.buffer, ((int)(((nextAddress + 5) 
                                         + (charCount + charCount)))), newBytes, ((int)(((end - position) 
                                         + charCount))), ((int)(tailSize)));
                         position = ((uint)((((nextAddress + 5) 
@@ -116,12 +116,12 @@ namespace Bytescout.XLS.Records2 {
                                             + tailSize)))));
                     }
                     else {
-                        System.Buffer.BlockCopy(this.hh, ((int)((nextAddress + 5))), newBytes, ((int)((end - position))), ((int)(((size - end) 
+                        System.Buffer.BlockCopy(this.buffer, ((int)((nextAddress + 5))), newBytes, ((int)((end - position))), ((int)(((size - end) 
                                         + position))));
                         position = ((uint)((((nextAddress + 5) 
                                         + ((size - end) + position)))));
                     }
-                    end = ((uint)((((nextAddress + 4) + System.BitConverter.ToUInt16(this.hh, ((int)((nextAddress + 2)))))))); // End of the 'Continue' record;
+                    end = ((uint)((((nextAddress + 4) + System.BitConverter.ToUInt16(this.buffer, ((int)((nextAddress + 2)))))))); // End of the 'Continue' record;
                     continueIndex++;
                     str = new UnicodeString(newBytes, 0);
                 }
@@ -131,7 +131,7 @@ namespace Bytescout.XLS.Records2 {
                         if ((continueIndex < this.continueOffsets.Count)) {
                             uint nextAddress = this.continueOffsets[continueIndex];
                             position = ((uint)((nextAddress + 4)));
-                            end = ((uint)((position + System.BitConverter.ToUInt16(this.hh, ((int)((nextAddress + 2)))))));
+                            end = ((uint)((position + System.BitConverter.ToUInt16(this.buffer, ((int)((nextAddress + 2)))))));
                             continueIndex++;
                         }
                         else {

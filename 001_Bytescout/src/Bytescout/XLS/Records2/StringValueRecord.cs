@@ -31,7 +31,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort Length {
             get {
-                return this.xy(0);
+                return this.ReadUInt16(0);
             }
         }
         /// <summary>
@@ -39,7 +39,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public string Value {
             get {
-                UnicodeString str = new UnicodeString(this.hh, ((uint)((this.hi))), true);
+                UnicodeString str = new UnicodeString(this.buffer, ((uint)((this.bodyOffset))), true);
                 return str.Value;
             }
         }

@@ -17,21 +17,21 @@ namespace Bytescout.XLS.Records2
         {
             get
             {
-                return this.hj(0);
+                return this.ReadByte(0);
             }
         }
         public ushort FirstColumn
         {
             get
             {
-                return this.hj(1);
+                return this.ReadByte(1);
             }
         }
         public ushort Row
         {
             get
             {
-                return xy(2);
+                return ReadUInt16(2);
             }
         }
         public byte[] CachedValues
@@ -42,7 +42,7 @@ namespace Bytescout.XLS.Records2
                 if (size > 0)
                 {
                     byte[] values = new byte[size];
-                    Buffer.BlockCopy(hh, hi + 4, values, 0, size);
+                    Buffer.BlockCopy(buffer, bodyOffset + 4, values, 0, size);
                     return values;
                 }
                 return null;

@@ -17,28 +17,28 @@ namespace Bytescout.XLS.Records2
         {
             get
             {
-                return xy(0);
+                return ReadUInt16(0);
             }
         }
         public ushort FirstVisibleRow
         {
             get
             {
-                return xy(2);
+                return ReadUInt16(2);
             }
         }
         public ushort FirstVisibleColumn
         {
             get
             {
-                return xy(4);
+                return ReadUInt16(4);
             }
         }
         public ushort GridLineColour
         {
             get
             {
-                return xy(6);
+                return ReadUInt16(6);
             }
         }
         /// <summary>
@@ -49,21 +49,21 @@ namespace Bytescout.XLS.Records2
         {
             get
             {
-                return xy(8);
+                return ReadUInt16(8);
             }
         }
         public ushort BreakPreview
         {
             get
             {
-                return xy(10);
+                return ReadUInt16(10);
             }
         }
         public ushort NormalView
         {
             get
             {
-                return xy(12);
+                return ReadUInt16(12);
             }
         }
     }

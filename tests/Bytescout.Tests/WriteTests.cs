@@ -1,0 +1,205 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using System.Text;
+using Bytescout.XLS;
+using Bytescout.XLS.Constants;
+using NPOI.HPSF;
+using NPOI.HSSF.UserModel;
+using NPOI.POIFS.FileSystem;
+using Xunit;
+
+namespace Bytescout.Tests
+{
+    /// <summary>
+    /// Writing .xls workbooks through XLSDocument, checked with NPOI as an independent reader and
+    /// with the raw bytes of the compound file and of the BIFF records.
+    /// </summary>
+    public class WriteTests
+    {
+        private static byte[] Save(XLSDocument document)
+        {
+            MemoryStream stream = new MemoryStream();
+            document.SaveToStream(stream);
+            return stream.ToArray();
+        }
+
+        private static byte[] WorkbookStream(byte[] file)
+        {
+            POIFSFileSystem fs = new POIFSFileSystem(new MemoryStream(file));
+            DocumentEntry entry = (DocumentEntry)fs.Root.GetEntry("Workbook");
+            byte[] data = new byte[entry.Size];
+            fs.CreateDocumentInputStream("Workbook").Read(data, 0, data.Length);
+            return data;
+        }
+
+        /// <summary>
+        /// The records of a BIFF stream as (id, body), up to the zero padding after the last EOF.
+        /// </summary>
+        private static List<KeyValuePair<int, byte[]>> Records(byte[] stream)
+        {
+            List<KeyValuePair<int, byte[]>> records = new List<KeyValuePair<int, byte[]>>();
+            for (int p = 0; p + 4 <= stream.Length && BitConverter.ToUInt16(stream, p) != 0; )
+            {
+                int length = BitConverter.ToUInt16(stream, p + 2);
+                records.Add(new KeyValuePair<int, byte[]>(BitConverter.ToUInt16(stream, p), stream.Skip(p + 4).Take(length).ToArray()));
+                p += 4 + length;
+            }
+            return records;
+        }
+
+        [Fact]
+        public void Written_workbook_is_read_back_by_npoi_with_values_formula_and_style()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Liste");
+            sheet.Cell("A1").Value = "Nom";
+            sheet.Cell("B1").Value = 12.5;
+            sheet.Cell(1, 1).Value = 7;
+            sheet.Cell(2, 1).Value = "=B1+B2";
+            sheet.Cell(0, 0).Font = new Font("Arial", 12, FontStyle.Bold);
+            sheet.Cell(0, 0).AlignmentHorizontal = AlignmentHorizontal.ahCENTERED;
+            sheet.Cell(0, 0).BottomBorderStyle = LineStyle.Thin;
+            sheet.Rows[1].Height = 30;
+            sheet.Columns[0].Width = 90;
+            string file = Path.Combine(Path.GetTempPath(), Guid.NewGuid() + ".xls");
+            try
+            {
+                document.SaveAs(file);
+                document.Close();
+
+                HSSFWorkbook workbook;
+                using (FileStream stream = File.OpenRead(file))
+                    workbook = new HSSFWorkbook(stream);
+                Assert.Equal(new[] { "Liste", "Bytescout XLS DEMO" }, new[] { workbook.GetSheetName(0), workbook.GetSheetName(1) });
+                var read = workbook.GetSheetAt(0);
+                Assert.Equal("Nom", read.GetRow(0).GetCell(0).StringCellValue);
+                Assert.Equal(12.5, read.GetRow(0).GetCell(1).NumericCellValue);
+                Assert.Equal(7, read.GetRow(1).GetCell(1).NumericCellValue);
+                Assert.Equal("B1+B2", read.GetRow(2).GetCell(1).CellFormula);
+                var style = read.GetRow(0).GetCell(0).CellStyle;
+                Assert.True(style.GetFont(workbook).IsBold);
+                Assert.Equal(12, style.GetFont(workbook).FontHeightInPoints);
+                Assert.Equal(NPOI.SS.UserModel.HorizontalAlignment.Center, style.Alignment);
+                Assert.Equal(NPOI.SS.UserModel.BorderStyle.Thin, style.BorderBottom);
+                Assert.True(read.GetRow(1).HeightInPoints > read.GetRow(0).HeightInPoints);
+                Assert.True(read.GetColumnWidth(0) > read.GetColumnWidth(1));
+                Assert.StartsWith("MADE WITH DEMO VERSION", workbook.GetSheetAt(1).GetRow(0).GetCell(0).StringCellValue);
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+        }
+
+        [Fact]
+        public void Sheet_is_saved_as_an_html_table_with_its_styles()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Liste");
+            sheet.Cell("A1").Value = "<Nom & prénom>";
+            sheet.Cell("B1").Value = 7;
+            sheet.Cell("A2").Value = "Dupont";
+            sheet.Cell(0, 0).Font = new Font("Arial", 12, FontStyle.Bold);
+
+            MemoryStream stream = new MemoryStream();
+            sheet.SaveAsHTML(stream);
+            string html = Encoding.Default.GetString(stream.ToArray());
+
+            Assert.Contains("<title>Liste</title>", html);
+            Assert.Contains(">&lt;Nom &amp; prénom&gt;</td>", html);
+            Assert.Contains(">7</td>", html);
+            Assert.Contains(">Dupont</td>", html);
+            Assert.Contains("font-weight:700", html);
+            Assert.Equal(2, html.Split(new[] { "<tr" }, StringSplitOptions.None).Length - 1);
+        }
+
+        [Fact]
+        public void Small_workbook_is_padded_to_4096_bytes_and_its_summary_goes_to_the_mini_stream()
+        {
+            XLSDocument document = new XLSDocument();
+            document.WorkBook.Worksheets.Add("Liste").Cell("A1").Value = 1;
+            byte[] file = Save(document);
+
+            Assert.Equal(0xE11AB1A1E011CFD0, BitConverter.ToUInt64(file, 0));
+            Assert.Equal(1u, BitConverter.ToUInt32(file, 64));   // one mini FAT sector
+            Assert.Equal(0u, BitConverter.ToUInt32(file, 72));   // no DIFAT
+            POIFSFileSystem fs = new POIFSFileSystem(new MemoryStream(file));
+            Assert.Equal(4096, ((DocumentEntry)fs.Root.GetEntry("Workbook")).Size);
+            DocumentEntry summary = (DocumentEntry)fs.Root.GetEntry("\u0005SummaryInformation");
+            Assert.True(summary.Size < 4096);
+            Assert.True(PropertySetFactory.Create(fs.CreateDocumentInputStream(summary.Name)).IsSummaryInformation);
+        }
+
+        [Fact]
+        public void Large_workbook_spans_fat_sectors_listed_by_the_difat()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Grand");
+            // 42000 rows of 10 numbers give a stream of more than 109 FAT sectors of 128 sectors.
+            for (int row = 0; row < 42000; row++)
+                for (int col = 0; col < 10; col++)
+                    sheet.Cell(row, col).Value = row * 10 + col;
+            byte[] file = Save(document);
+
+            Assert.True(BitConverter.ToUInt32(file, 44) > 109);  // FAT sectors
+            Assert.Equal(1u, BitConverter.ToUInt32(file, 72));   // DIFAT sectors
+            var read = new HSSFWorkbook(new MemoryStream(file)).GetSheetAt(0);
+            Assert.Equal(41999, read.LastRowNum);
+            Assert.Equal(419999, read.GetRow(41999).GetCell(9).NumericCellValue);
+        }
+
+        [Fact]
+        public void Repeated_texts_are_stored_once_in_a_shared_string_table_continued_past_8224_bytes()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Liste");
+            for (int row = 0; row < 1000; row++)
+            {
+                sheet.Cell(row, 0).Value = "Concurrent numéro " + row;
+                sheet.Cell(row, 1).Value = "même";
+            }
+            byte[] file = Save(document);
+
+            List<KeyValuePair<int, byte[]>> records = Records(WorkbookStream(file));
+            int sst = records.FindIndex(r => r.Key == 0xFC);
+            // 2000 labels here plus 15 equal ones on the DEMO sheet; 1000 + 1 + 1 different texts.
+            Assert.Equal(2015u, BitConverter.ToUInt32(records[sst].Value, 0));
+            Assert.Equal(1002u, BitConverter.ToUInt32(records[sst].Value, 4));
+            Assert.Equal(0x3C, records[sst + 1].Key);
+            Assert.True(records[sst].Value.Length <= 8224);
+            List<byte[]> labels = records.Where(r => r.Key == 0xFD).Select(r => r.Value).ToList();
+            Assert.Single(labels.Where(l => BitConverter.ToUInt16(l, 2) == 1).Select(l => BitConverter.ToUInt32(l, 6)).Distinct());
+
+            var read = new HSSFWorkbook(new MemoryStream(file)).GetSheetAt(0);
+            Assert.Equal("Concurrent numéro 999", read.GetRow(999).GetCell(0).StringCellValue);
+            Assert.Equal("même", read.GetRow(999).GetCell(1).StringCellValue);
+        }
+
+        [Fact]
+        public void Each_cell_type_is_written_as_its_record()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Liste");
+            sheet.Cell(0, 0).Value = "texte";
+            sheet.Cell(0, 1).Value = 2.5;
+            sheet.Cell(0, 2).Value = true;
+            sheet.Cell(0, 3).Value = "=B1*2";
+            sheet.Cell(1, 0).TopBorderStyle = LineStyle.Thin;
+            sheet.Cell(2, 0).TopBorderStyle = LineStyle.Thin;
+            sheet.Cell(2, 1).TopBorderStyle = LineStyle.Thin;
+            byte[] file = Save(document);
+
+            List<KeyValuePair<int, byte[]>> records = Records(WorkbookStream(file));
+            int bof = records.FindIndex(1, r => r.Key == 0x809);
+            int eof = records.FindIndex(bof, r => r.Key == 0x0A);
+            var cells = records.GetRange(bof, eof - bof)
+                .Where(r => new[] { 0xFD, 0x203, 0x205, 0x06, 0x201, 0xBE }.Contains(r.Key))
+                .Select(r => r.Key + "@" + BitConverter.ToUInt16(r.Value, 0) + "," + BitConverter.ToUInt16(r.Value, 2));
+            Assert.Equal(new[] { "253@0,0", "515@0,1", "517@0,2", "6@0,3", "513@1,0", "190@2,0" }, cells);
+            Assert.Equal(BitConverter.DoubleToInt64Bits(2.5), BitConverter.ToInt64(records.First(r => r.Key == 0x203).Value, 6));
+        }
+    }
+}
