@@ -1,0 +1,116 @@
+using System;
+using System.Globalization;
+using System.IO;
+using System.Runtime.CompilerServices;
+using Bytescout.XLS;
+using NPOI.HSSF.UserModel;
+using Xunit;
+
+namespace Bytescout.Tests
+{
+    /// <summary>
+    /// Opening spreadsheets written by other programs through XLSDocument. The .xls, .xlsx and .ods
+    /// in data/ were made by LibreOffice (--convert-to) from a sheet "Inscrits" (Nom/Voile, Dupont 123, Léa Müller 45.5,
+    /// C2 =A2&amp;"-"&amp;B2) and a sheet "Notes"; the other .xls files are written by NPOI.
+    /// </summary>
+    public class ReadTests
+    {
+        private static string Data(string name, [CallerFilePath] string source = "")
+        {
+            return Path.Combine(Path.GetDirectoryName(source), "data", name);
+        }
+
+        private static double Number(object value)
+        {
+            return Convert.ToDouble(value, CultureInfo.InvariantCulture);
+        }
+
+        [Theory]
+        [InlineData("sample.xls")]
+        [InlineData("sample.xlsx")]
+        [InlineData("sample.ods")]
+        public void Reads_a_workbook_of_another_program(string file)
+        {
+            XLSDocument document = new XLSDocument(Data(file));
+            Assert.Equal("Inscrits", document.WorkBook.Worksheets[0].Name);
+            Assert.Equal("Notes", document.WorkBook.Worksheets[1].Name);
+            Worksheet sheet = document.WorkBook.Worksheets[0];
+            Assert.Equal(2, sheet.LastRow);
+            Assert.Equal("Léa Müller", sheet.Cell("A3").Value);
+            Assert.Equal(123, Number(sheet.Cell(1, 1).Value));
+            Assert.Equal(45.5, Number(sheet.Cell("B3").Value));
+            Assert.Equal("fin", document.WorkBook.Worksheets[1].Cell(0, 0).Value);
+        }
+
+        [Fact]
+        public void Zip_stream_that_is_no_xlsx_is_read_again_as_ods()
+        {
+            XLSDocument document = new XLSDocument(new MemoryStream(File.ReadAllBytes(Data("sample.ods"))));
+            Assert.Equal("Inscrits", document.WorkBook.Worksheets[0].Name);
+        }
+
+        [Fact]
+        public void Reads_a_csv_file_with_quoted_fields()
+        {
+            XLSDocument document = new XLSDocument(Data("sample.csv"));
+            Worksheet sheet = document.WorkBook.Worksheets[0];
+            Assert.Equal("Sheet1", sheet.Name);
+            Assert.Equal(2, sheet.LastRow);
+            Assert.Equal("dit \"le rapide\", skipper", sheet.Cell("C2").Value);
+            Assert.Equal("Léa Müller", sheet.Cell("A3").Value);
+            Assert.Equal(45.5, Number(sheet.Cell("B3").Value));
+        }
+
+        [Fact]
+        public void Xls_formula_gives_the_text_of_its_string_record()
+        {
+            // The evaluated text result is written in a 'STRING' record after the 'FORMULA'.
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            NPOI.SS.UserModel.IRow row = npoi.CreateSheet("Calcul").CreateRow(0);
+            row.CreateCell(0).SetCellValue("Dupont");
+            row.CreateCell(1).SetCellValue(123);
+            row.CreateCell(2).SetCellFormula("A1&\"-\"&B1");
+            HSSFFormulaEvaluator.EvaluateAllFormulaCells(npoi);
+            npoi.Write(written);
+
+            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
+            Assert.Equal("Dupont-123", document.WorkBook.Worksheets[0].Cell("C1").Value);
+        }
+
+        [Fact]
+        public void Xls_shared_string_split_across_continue_records()
+        {
+            // 5000 16-bit characters (10000 bytes) overflow the 8224-byte SST record.
+            string longText = "Ω" + new string('w', 4999);
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet npoiSheet = npoi.CreateSheet("Longue");
+            npoiSheet.CreateRow(0).CreateCell(0).SetCellValue(longText);
+            npoiSheet.CreateRow(1).CreateCell(0).SetCellValue("après");
+            npoi.Write(written);
+
+            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
+            Worksheet sheet = document.WorkBook.Worksheets[0];
+            Assert.Equal(longText, sheet.Cell(0, 0).Value);
+            Assert.Equal("après", sheet.Cell(1, 0).Value);
+        }
+
+        [Fact]
+        public void Xls_summary_information_read_from_the_mini_stream()
+        {
+            // The property set is far below the 4096-byte cutoff, so it sits in the mini stream.
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            npoi.CreateSheet("Feuille");
+            npoi.CreateInformationProperties();
+            npoi.SummaryInformation.Title = "Régate de printemps";
+            npoi.SummaryInformation.Author = "Comité";
+            npoi.Write(written);
+
+            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
+            Assert.Equal("Régate de printemps", document.WorkBook.Properties.Title);
+            Assert.Equal("Comité", document.WorkBook.Properties.Author);
+        }
+    }
+}
