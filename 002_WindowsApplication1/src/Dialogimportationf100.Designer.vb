@@ -1,5 +1,5 @@
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
-Partial Class Dialogimportation
+Partial Class Dialogimportationf100
     Inherits System.Windows.Forms.Form
 
 
@@ -100,7 +100,7 @@ Partial Class Dialogimportation
         Me.RadioButton3.TabIndex = 9
         Me.RadioButton3.Text = "Importer comme nouvelle manche"
         '
-        'Dialogimportation
+        'Dialogimportationf100
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
@@ -113,7 +113,7 @@ Partial Class Dialogimportation
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "Dialogimportation"
+        Me.Name = "Dialogimportationf100"
         Me.ShowInTaskbar = False
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
         Me.Text = "WindPointage - Importation"

@@ -1,5 +1,5 @@
 Imports WindowsApplication1.declarations
-Public Class Dialogimportation
+Public Class Dialogimportationf100
     Private Sub Cancel_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Cancel_Button.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
@@ -14,11 +14,12 @@ Public Class Dialogimportation
         Me.Close()
     End Sub
 
-    Private Sub Dialogimportation_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+    Private Sub Dialogimportationf100_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
         Cancel_Button.Text = trans("Annuler")
         RadioButton1.Text = trans("RemplManActImport")
-        RadioButton2.Text = trans("ImporterManAutreNum")
-        RadioButton3.Text = trans("ImporterNouvMan")
+        ' The sheet of 100 either replaces its passages (RadioButton1) or adds the list after them.
+        RadioButton2.Text = trans("AjoutSuitePtgeMan")
+        RadioButton3.Visible = False
         ' Only the part after the fixed title prefix is translated.
         Me.Text = "WindPointage - " & trans("Import")
     End Sub

@@ -6,9 +6,8 @@ Public Class Dialogtirageausortclasses
         RadioButton1.Text = trans("UnSeulTirageTotCla")
         RadioButton2.Text = trans("UnTirageParCla")
         Me.Text = trans("UnSeulDepOuPlus")
-        ' nGroupe must select a row of groupeClasses before showing; columns 0 to 9 except 3 are
-        ' joined with " - ".
-        Label2.Text = groupeClasses(nGroupe, 0) & " - " & groupeClasses(nGroupe, 1) & " - " & groupeClasses(nGroupe, 2) & " - " & groupeClasses(nGroupe, 4) & " - " & groupeClasses(nGroupe, 5) & " - " & groupeClasses(nGroupe, 6) & " - " & groupeClasses(nGroupe, 7) & " - " & groupeClasses(nGroupe, 8) & " - " & groupeClasses(nGroupe, 9)
+        ' nGroupe must select a row of groupeClasses before showing; columns 0 to 9 are joined with " - ".
+        Label2.Text = groupeClasses(nGroupe, 0) & " - " & groupeClasses(nGroupe, 1) & " - " & groupeClasses(nGroupe, 2) & " - " & groupeClasses(nGroupe, 3) & " - " & groupeClasses(nGroupe, 4) & " - " & groupeClasses(nGroupe, 5) & " - " & groupeClasses(nGroupe, 6) & " - " & groupeClasses(nGroupe, 7) & " - " & groupeClasses(nGroupe, 8) & " - " & groupeClasses(nGroupe, 9)
     End Sub
 
     ''' <summary>

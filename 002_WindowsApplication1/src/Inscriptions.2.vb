@@ -50,7 +50,8 @@ Partial Public Class Inscriptions
         data(6) = inscrits(6, y)
         ' Slot 7 of inscrits is skipped, so grid column 7 (start places) shows slot 8.
         data(7) = inscrits(8, y)
-        DataGridView1.Rows.Add(data)
+        ' The row gets its cells before it joins the grid: under Mono a row added from values starts the edit of its first cell empty.
+        Dim ligne As New DataGridViewRow : ligne.CreateCells(DataGridView1, data) : DataGridView1.Rows.Add(ligne)
     End Sub
 
     Public Sub regenereDatagridView1()
@@ -112,7 +113,16 @@ Partial Public Class Inscriptions
     End Sub
 
     Private Sub DataGridView1_CellValueChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellValueChanged
+        ' Mono raises this for each cell of a row being added too, and when rows cleared or removed end an edit left
+        ' unchanged: only a change of the current cell from its value when its edit began is an edit.
+        If e.RowIndex <> DataGridView1.CurrentCellAddress.Y OrElse e.ColumnIndex <> DataGridView1.CurrentCellAddress.X _
+            OrElse StrComp(CStr(DataGridView1.CurrentCell.Value), valeurAvantEdition, CompareMethod.Binary) = 0 Then Exit Sub
         modifierlacellule()
+    End Sub
+
+    Private valeurAvantEdition As String
+    Private Sub DataGridView1_CellBeginEdit(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellCancelEventArgs) Handles DataGridView1.CellBeginEdit
+        valeurAvantEdition = CStr(DataGridView1.Item(e.ColumnIndex, e.RowIndex).Value)
     End Sub
 
 

@@ -542,14 +542,15 @@ Partial Public Class Inscriptions
     End Sub
 
     ''' <summary>
-    ''' This shifts slots x+1 to nbInscrits up one over columns 0 to 9 and blanks slot nbInscrits.
+    ''' This shifts slots x+1 to nbInscrits up one over columns 1 to 9 and blanks slot nbInscrits;
+    ''' column 0 stays, so each slot keeps its own number as its reference.
     ''' For example, with x = 3 and nbInscrits = 5, slot 4 goes to 3, 5 goes to 4, and 5 is cleared.
     ''' nbInscrits itself is not changed here.
     ''' </summary>
     Public Sub retireLigne(ByVal x As Integer)
         Dim ni, j As Integer
         For ni = x To nbInscrits - 1
-            For j = 0 To 9
+            For j = 1 To 9
                 inscrits(j, ni) = inscrits(j, ni + 1)
             Next j
         Next ni

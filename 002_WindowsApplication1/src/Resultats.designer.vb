@@ -373,7 +373,6 @@ Partial Class resultats
         'RadioButtonMini4
         '
         Me.RadioButtonMini4.AutoSize = True
-        Me.RadioButtonMini4.Checked = True
         Me.RadioButtonMini4.Location = New System.Drawing.Point(22, 17)
         Me.RadioButtonMini4.Name = "RadioButtonMini4"
         Me.RadioButtonMini4.Size = New System.Drawing.Size(53, 17)

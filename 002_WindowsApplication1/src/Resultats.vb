@@ -354,6 +354,8 @@ Public Class resultats
         ' Actualise l'affichage des résultats en fonction du type du classement et du choix du mode d'affichage
         '==========================================================================================================
         Dim compteur As Integer
+        ' The designer's checked radios call this before Load has made the round radios: nothing to show yet.
+        If RadioButtonManche(20) Is Nothing Then Exit Sub
         ' Windows counts Hide and Show calls, so every path must reach the Show at the end. An
         ' early exit would leave the cursor hidden.
         Cursor.Hide()
@@ -594,8 +596,8 @@ Public Class resultats
         LabelClasse.Text = (declarations.trans("Classe:") & " " & declarations.groupeClasses(declarations.nGroupe, 0) & "  " & declarations.groupeClasses(declarations.nGroupe, 1) & "  " & declarations.groupeClasses(declarations.nGroupe, 2) & "  " & declarations.groupeClasses(declarations.nGroupe, 3) & "  " & declarations.groupeClasses(declarations.nGroupe, 4) & "  " & declarations.groupeClasses(declarations.nGroupe, 5) & "  " & declarations.groupeClasses(declarations.nGroupe, 6) & "  " & declarations.groupeClasses(declarations.nGroupe, 7) & "  " & declarations.groupeClasses(declarations.nGroupe, 8) & "  " & declarations.groupeClasses(declarations.nGroupe, 9)).Trim(Chr(160))
         LabelGroupe.Text = declarations.trans("GroupeCla:") & " " & declarations.listeClasses(declarations.nGroupe)
 
-        ' Checking Blokart or Autres unchecks Mini 4, whose handler then stores 2 or 0 in
-        ' optRegleChar. Any value other than 1 or 2 comes out as 0.
+        ' The checked radio's handler stores 1, 2 or 0 in optRegleChar (no radio is checked before,
+        ' so the rule read from the file is kept). Any value other than 1 or 2 comes out as 0.
         Select Case declarations.optRegleChar
             Case 1
                 RadioButtonMini4.Checked = True
@@ -892,7 +894,7 @@ Public Class resultats
         indivOuEquipe()
     End Sub
 
-    Private Sub RadioButtonAutres_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonBlokart.CheckedChanged
+    Private Sub RadioButtonAutres_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles RadioButtonAutres.CheckedChanged
         If RadioButtonMini4.Checked Then
             declarations.optRegleChar = 1
         Else

@@ -177,9 +177,9 @@ restart:
                 Dim Histo_Element2 As String
 
                 ' Field 12 lists the grid's entrant indices, separated by commas, in display
-                ' order. Every item must parse as an integer.
+                ' order; a grid that was empty gives no item.
                 Histo_Element2 = ElementsHisto(12)
-                ElementsHisto2 = Histo_Element2.Split(separateur2)
+                ElementsHisto2 = Histo_Element2.Split(New Char() {separateur2}, StringSplitOptions.RemoveEmptyEntries)
 
                 Inscriptions.DataGridView1.Rows.Clear()
                 For a = 0 To ElementsHisto2.GetUpperBound(0)
@@ -187,12 +187,8 @@ restart:
                 Next
 
             Case "regroupe"
-                ' Walks downward so each passage is copied before it is overwritten. The value in
-                ' slot 3999 is dropped. The sail reference from field 8 is then put back at
-                ' passage field 1 of manche field 13.
-                For ind = 3998 To CInt(ElementsHisto(1)) Step -1
-                    pointageManche(ind + 1, ElementsHisto(13), NumeroDeGroupe(ElementsHisto(6))) = pointageManche(ind, ElementsHisto(13), NumeroDeGroupe(ElementsHisto(6)))
-                Next
+                ' The merge replaced the passage in place: the sail reference from field 8 is put
+                ' back at passage field 1 of manche field 13.
                 pointageManche(ElementsHisto(1), ElementsHisto(13), NumeroDeGroupe(ElementsHisto(6))) = VoileVersReference(ElementsHisto(8), NumeroDeGroupe(ElementsHisto(6)))
 
                 ' Passage and manche are stored 0-based and logged 1-based, so a stored 0 is
@@ -247,7 +243,7 @@ restart:
                 ' Every occupied row gets its record number reset to its index. Empty rows convert
                 ' to 0 and are skipped.
                 For k = 1 To 250
-                    If CInt(inscrits(0, k)) > 0 Then
+                    If Val(inscrits(0, k)) > 0 Then
                         inscrits(0, k) = k
                     End If
                 Next

@@ -44,7 +44,7 @@ Module chercher
             If inscrits(1, i) Like nbInscrits And inscrits(2, i) Like entree And inscrits(3, i) Like [type] And inscrits(4, i) Like Categ And inscrits(5, i) Like Club And inscrits(6, i) Like Passage Then
                 ' Grid column 7 shows entrant column 8. Column 7 is not displayed.
                 Dim row1 As Object() = New Object() {inscrits(0, i), inscrits(1, i), inscrits(2, i), inscrits(3, i), inscrits(4, i), inscrits(5, i), inscrits(6, i), inscrits(8, i)}
-                Inscriptions.DataGridView1.Rows.Add(row1)
+                Dim ligne As New DataGridViewRow : ligne.CreateCells(Inscriptions.DataGridView1, row1) : Inscriptions.DataGridView1.Rows.Add(ligne)
             End If
         Next
         Application.DoEvents()

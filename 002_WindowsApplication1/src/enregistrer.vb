@@ -198,7 +198,7 @@ Module enregistrer
         'vider pointageManche()
         For j = 0 To 9
             For i = 0 To 19
-                For k = 0 To 4000
+                For k = 0 To 3999
                     pointageManche(k, i, j) = Nothing
                 Next
             Next

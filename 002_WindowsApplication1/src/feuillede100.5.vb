@@ -216,9 +216,8 @@ Partial Public Class feuillede100
                 Exit For
             End If
         Next
-        ' Hor2 moves in step with LeD, so each entry is compared only with entries two or more
-        ' positions later. Two consecutive crossings of the same boat are never reported.
-        Hor2 = premiereLigne + 2
+        ' Hor2 moves in step with LeD, so each entry is compared with every later entry.
+        Hor2 = premiereLigne + 1
         For LeD = premiereLigne To derniereLigne
             For LeH = Hor2 To derniereLigne
                 ' Under Option Compare Text, Like ignores case. Characters such as * ? # [ in the
@@ -295,7 +294,7 @@ Partial Public Class feuillede100
             Dim reponse As New IO.StreamWriter(fichierchoisi, False, System.Text.Encoding.Default)
             ' The export covers the whole manche after MesureListemanche, not only the page shown.
             ' The file is overwritten and written in the system ANSI code page.
-            For t = 0 To pointage.numeroSuivant
+            For t = 0 To pointage.numeroSuivant - 2
                 Chauf = inscrits(5, pointageManche(t, nManche, nGroupe))
                 ' Each entry goes on its own line, followed by the separator character. The caller
                 ' passes 9, a tab.
@@ -341,7 +340,7 @@ Partial Public Class feuillede100
             dataObj = CType(Clipboard.GetDataObject(), DataObject)
             pointage.MesureListemanche()
             ' Entries are joined with LF only, one per line, for the whole manche.
-            For t = 0 To pointage.numeroSuivant
+            For t = 0 To pointage.numeroSuivant - 2
                 Chauf = Chauf & inscrits(5, pointageManche(t, nManche, nGroupe)) & vbLf
             Next
             Clipboard.SetDataObject(Chauf)

@@ -237,7 +237,7 @@ Public Class principal
 
         ' The folder is created only after lg.txt and messages.txt have been looked for in it, so
         ' on a machine without WP-data both "not found" messages appear first.
-        If Not FileIO.FileSystem.DirectoryExists(FileIO.SpecialDirectories.MyDocuments & "\WP-data\").ToString Then _
+        If Not FileIO.FileSystem.DirectoryExists((FileIO.SpecialDirectories.MyDocuments & "\WP-data\").ToString) Then _
             FileIO.FileSystem.CreateDirectory((FileIO.SpecialDirectories.MyDocuments & "\WP-data\").ToString)
         marqQuitter = False
 

@@ -86,6 +86,7 @@ Module serialisation
             Dim Str As Stream = System.IO.File.Create(nomfich)
             Dim sf1 As New SoapFormatter
             sf1.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
+            sf1.SurrogateSelector = substituts(sf1)
             sf1.Serialize(Str, ensemble)
             Str.Close()
         Catch ex As Exception
@@ -97,11 +98,35 @@ Module serialisation
     Public Sub chargertout(ByVal nomfichier As String)
         Dim sf1 As New SoapFormatter
         sf1.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
+        sf1.SurrogateSelector = substituts(sf1)
         Dim Str As Stream = System.IO.File.OpenRead(nomfichier)
         ensemble = sf1.Deserialize(Str)
         Str.Close()
         Application.DoEvents()
     End Sub
+
+    ' Mono ne relit pas un Date dans une structure sérialisée : laCompet passe par ce substitut, ses dates en ticks
+    Private Function substituts(ByVal sf1 As SoapFormatter) As Runtime.Serialization.SurrogateSelector
+        substituts = New Runtime.Serialization.SurrogateSelector
+        substituts.AddSurrogate(GetType(competition), sf1.Context, New substitutCompet)
+    End Function
+
+    Private Class substitutCompet
+        Implements Runtime.Serialization.ISerializationSurrogate
+        Public Sub GetObjectData(ByVal obj As Object, ByVal info As Runtime.Serialization.SerializationInfo, ByVal context As Runtime.Serialization.StreamingContext) Implements Runtime.Serialization.ISerializationSurrogate.GetObjectData
+            Dim c As competition = obj
+            info.AddValue("date1", c.date1.Ticks) : info.AddValue("date2", c.date2.Ticks)
+            info.AddValue("nom", c.nom) : info.AddValue("titre", c.titre) : info.AddValue("ville", c.ville)
+            info.AddValue("club", c.club) : info.AddValue("classes", c.classes) : info.AddValue("categories", c.categories)
+        End Sub
+        Public Function SetObjectData(ByVal obj As Object, ByVal info As Runtime.Serialization.SerializationInfo, ByVal context As Runtime.Serialization.StreamingContext, ByVal selector As Runtime.Serialization.ISurrogateSelector) As Object Implements Runtime.Serialization.ISerializationSurrogate.SetObjectData
+            Dim c As competition
+            c.date1 = New Date(info.GetInt64("date1")) : c.date2 = New Date(info.GetInt64("date2"))
+            c.nom = info.GetString("nom") : c.titre = info.GetString("titre") : c.ville = info.GetString("ville")
+            c.club = info.GetString("club") : c.classes = info.GetString("classes") : c.categories = info.GetString("categories")
+            Return c
+        End Function
+    End Class
 
     Public Sub diviser()
         inscrits = ensemble(0)
