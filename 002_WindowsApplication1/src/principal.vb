@@ -579,9 +579,9 @@ Public Class principal
 
         ' Insertion sort: each key that is smaller than the one before it is swapped backwards
         ' until it is in order, so tMess ends up sorted by cle. Equal keys are reported to the
-        ' user, not merged.
+        ' user, not merged. Keys compare case-sensitively, as trans matches them.
         For i = 1 To nbMess - 1
-            k = StrComp(tMess(i).cle, tMess(i - 1).cle)
+            k = StrComp(tMess(i).cle, tMess(i - 1).cle, CompareMethod.Binary)
             If k < 0 Then
                 'un erreur : l'ordre est faux
                 For j = i To 1 Step -1
@@ -591,7 +591,7 @@ Public Class principal
                     ' At j = 1 the swapped entry is at index 0, so there is no tMess(j - 2) to
                     ' compare with.
                     If j = 1 Then Exit For
-                    k = StrComp(tMess(j - 2).cle, tMess(j - 1).cle)
+                    k = StrComp(tMess(j - 2).cle, tMess(j - 1).cle, CompareMethod.Binary)
                     If k = 0 Then
                         'deux messages avec la même cle
                         MsgBox("messages.txt has two identical keys: " & tMess(j - 1).cle)
