@@ -44,6 +44,7 @@ Public Class IdentiteCompetTests
         pilote.Dispose()
         DetailNomFichier = ""
         optRegleChar = 0
+        laCompet = Nothing
         Directory.Delete(dossier, True)
         If tailleJournal >= 0 Then Using s As New FileStream(journal, FileMode.Open) : s.SetLength(tailleJournal) : End Using
     End Sub
