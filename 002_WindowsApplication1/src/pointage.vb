@@ -662,7 +662,7 @@ Public Class pointage
         For loop1 As Integer = 1 To 250
 
             If inscrits(5, loop1) = UCase(char_remplacant) AndAlso (inscrits(3, loop1) = groupeClasses(nGroupe, 0) Or inscrits(3, loop1) = groupeClasses(nGroupe, 1) Or inscrits(3, loop1) = groupeClasses(nGroupe, 2) Or inscrits(3, loop1) = groupeClasses(nGroupe, 3) Or inscrits(3, loop1) = groupeClasses(nGroupe, 4) Or inscrits(3, loop1) = groupeClasses(nGroupe, 5) Or inscrits(3, loop1) = groupeClasses(nGroupe, 6) Or inscrits(3, loop1) = groupeClasses(nGroupe, 7) Or inscrits(3, loop1) = groupeClasses(nGroupe, 8) Or inscrits(3, loop1) = groupeClasses(nGroupe, 9)) Then
-                pointageManche(refrempl - 1, nManche, nGroupe) = VoileVersReference(char_remplacant, nGroupe)
+                pointageManche(refrempl - 1, nManche, nGroupe) = VoileVersReference(UCase(char_remplacant), nGroupe)
 
                 listemontantecomplete()
 
