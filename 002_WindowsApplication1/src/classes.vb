@@ -75,15 +75,19 @@ Public Class classes
         ListClasse5.Items.Clear()
 
 
-        ' Rows 0 to 4 map to listclasse1 to listclasse5, reading columns 0 to 9. Single-class rows
-        ' written by valider are also loaded here as one-item lists.
+        ' A row holding a single class, rows 5 to 9 included, goes to listclasse0 in row order, so
+        ' valider writes the rows back in the same order.
+        For C = 0 To 9
+            If groupeClasses(C, 0) <> Nothing And groupeClasses(C, 1) = Nothing Then ListClasse0.Items.Add(groupeClasses(C, 0))
+        Next
+        ' Rows 0 to 4 holding a group map to listclasse1 to listclasse5, reading columns 0 to 9.
         For C = 0 To 9
 
-            If groupeClasses(0, C) <> Nothing Then ListClasse1.Items.Add(groupeClasses(0, C))
-            If groupeClasses(1, C) <> Nothing Then ListClasse2.Items.Add(groupeClasses(1, C))
-            If groupeClasses(2, C) <> Nothing Then ListClasse3.Items.Add(groupeClasses(2, C))
-            If groupeClasses(3, C) <> Nothing Then ListClasse4.Items.Add(groupeClasses(3, C))
-            If groupeClasses(4, C) <> Nothing Then ListClasse5.Items.Add(groupeClasses(4, C))
+            If groupeClasses(0, 1) <> Nothing And groupeClasses(0, C) <> Nothing Then ListClasse1.Items.Add(groupeClasses(0, C))
+            If groupeClasses(1, 1) <> Nothing And groupeClasses(1, C) <> Nothing Then ListClasse2.Items.Add(groupeClasses(1, C))
+            If groupeClasses(2, 1) <> Nothing And groupeClasses(2, C) <> Nothing Then ListClasse3.Items.Add(groupeClasses(2, C))
+            If groupeClasses(3, 1) <> Nothing And groupeClasses(3, C) <> Nothing Then ListClasse4.Items.Add(groupeClasses(3, C))
+            If groupeClasses(4, 1) <> Nothing And groupeClasses(4, C) <> Nothing Then ListClasse5.Items.Add(groupeClasses(4, C))
 
         Next
 
@@ -108,8 +112,7 @@ Public Class classes
 
         griserboutons()
 
-        ' Moves the one-item lists loaded above back to the separate list. It also rewrites
-        ' groupeClasses before the user presses Continuer.
+        ' This rewrites groupeClasses before the user presses Continuer.
         valider()
 
     End Sub
