@@ -102,7 +102,9 @@ Public Class impressionsresultatsindiv
         Dim y As Integer = 140
         i = 60
 
-        Dim derlig As Integer = resultats.DataGridViewResultats.RowCount - 1
+        ' The rows come from compilManches, which holds the individual ranking whatever view the grid
+        ' shows (Proclaim prints it from the team view too), so its count is nombreAClasser.
+        Dim derlig As Integer = nombreAClasser - 1
         j = 0
         ' More races need a smaller font (dix), a narrower column unit (coef) and a shorter line
         ' step (vingt), which fits more lines on each page.

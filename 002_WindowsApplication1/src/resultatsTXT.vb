@@ -123,19 +123,19 @@ Module resultatsTXT
                     ' as well.
                     champmanches = Nothing
                     For iman = 1 To nombreManches
-                        ' Round columns sit between the four fixed columns and the totals. With 3
-                        ' rounds, rounds are columns 4 to 6, total is 7, penalties 8 and club 9.
+                        ' Round columns sit between the four fixed columns and the totals. Round m
+                        ' is column 3 + m; total, penalties and club stay in columns 24, 25 and 26.
                         Namanches(iman) = Resultats.DataGridViewResultats.Item(3 + iman, nligne).Value
                         champmanches = champmanches + Chr(separateur) + Namanches(iman)
                     Next
-                    champTotalLabel = Resultats.DataGridViewResultats.Item(4 + nombreManches, nligne).Value
-                    champPenalitesLabel = Resultats.DataGridViewResultats.Item(5 + nombreManches, nligne).Value
+                    champTotalLabel = Resultats.DataGridViewResultats.Item(24, nligne).Value
+                    champPenalitesLabel = Resultats.DataGridViewResultats.Item(25, nligne).Value
                     ' Grid row nligne is also used as row nligne of compilManches, so both must
                     ' list competitors in the same order, or classe and categorie land on the
                     ' wrong sailor.
                     champClasseLabel = inscrits(C_CLASSE, compilManches(nligne, 0))
                     champCategorieLabel = inscrits(C_CATEG, compilManches(nligne, 0))
-                    champClubLabel = Resultats.DataGridViewResultats.Item(6 + nombreManches, nligne).Value
+                    champClubLabel = Resultats.DataGridViewResultats.Item(26, nligne).Value
                     ' Column 3 is written before column 2, matching the header's Nom-then-Prenom
                     ' order.
                     champLigneTXT = champPlaceLabel + Chr(separateur) + champNumLabel + Chr(separateur) _

@@ -371,13 +371,14 @@ Module resultatsXLS
             ' If the associated application cannot be started, the folder is shown instead. A
             ' failure of that fallback is not caught here and reaches the caller's handler after
             ' the file is already saved.
+            ' The folder is given with the system's separator: Mono reads a backslash in the arguments as an escape.
             If My.Settings.LanceAutoApp Then
                 Process.Start(fileName)
             Else
-                Process.Start("explorer.exe", My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\")
+                Process.Start("explorer.exe", IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "WP-data"))
             End If
         Catch ex As Exception
-            Process.Start("explorer.exe", My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\")
+            Process.Start("explorer.exe", IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "WP-data"))
             enregistrevenement(trans("EchecOuvLogAssFic") + " " + fileName + trans(":") + " " + ex.Message)
         End Try
     End Sub
