@@ -6,7 +6,8 @@ Imports WindowsApplication1.My.MyProject
 ''' Grouping the classes, the draw of start places and its erasing, deleting a race, the about box
 ''' and the preference for opening exports, started from the main window's buttons and menus as a
 ''' click does. A UI timer plays the user: the window under test through the test's action,
-''' message boxes (their text noted) with Yes where offered, else the test's answer.
+''' message boxes (their text noted) with Yes where offered, else the test's answer. A window is
+''' played once its Load is over: the grouping window's Load pumps messages through DoEvents.
 ''' </summary>
 Public Class MiscJobsTests
     Implements IDisposable
@@ -31,7 +32,7 @@ Public Class MiscJobsTests
                                         If f.GetType().Name = "MessageBoxForm" Then
                                             boites.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
                                             f.DialogResult = If(f.Controls.OfType(Of Button)().Any(Function(b) b.Text = "Yes"), DialogResult.Yes, reponse)
-                                        ElseIf Not vues.Contains(f.Name) Then
+                                        ElseIf Not vues.Contains(f.Name) AndAlso Not New Diagnostics.StackTrace().GetFrames().Any(Function(p) p.GetMethod().Name = "OnLoad") Then
                                             vues.Add(f.Name)
                                             agir(f)
                                         End If
@@ -75,7 +76,7 @@ Public Class MiscJobsTests
         Next
     End Sub
 
-    <Fact(Skip:="depends on test order: the grouping window keeps its lists between tests (see the issue note)")>
+    <Fact>
     Public Sub DeuxClassesGroupeesDepuisLeMenuCourentEnsembleEtLaTroisiemeSeule()
         Inscrire(1, 2, "LASER") : Inscrire(3, 1, "OPTIMIST") : Inscrire(4, 1, "MINI")
         agir = Sub(f)
@@ -108,7 +109,7 @@ Public Class MiscJobsTests
         Assert.Equal("C1", Rangee(9))
     End Sub
 
-    <Fact(Skip:="depends on test order: the grouping window keeps its lists between tests (see the issue note)")>
+    <Fact>
     Public Sub SeptClassesSepareesGardentLeursRangeesQuandOnRouvreLeGroupement()
         For i = 1 To 7
             Inscrire(i, 1, "C" & i)
