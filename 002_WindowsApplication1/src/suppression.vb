@@ -158,6 +158,8 @@ Public Class suppression
 
     Public Sub gestionDesBoutons()
         compterlesmanches()
+        ' The buttons are made in Load; the sheet of 100 deletes a race without showing this window.
+        If BoutonManche(0) Is Nothing Then Exit Sub
         For k = 0 To nombreManches - 1
             BoutonManche(k).Visible = True
         Next

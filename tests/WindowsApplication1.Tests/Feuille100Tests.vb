@@ -178,6 +178,16 @@ Public Class Feuille100Tests
     End Sub
 
     <Fact>
+    Public Sub SupprimerLeSeulPassageDUneMancheSupprimeLaMancheEtFaitRemonterLaSuivante()
+        Pointer(1, "104") : Pointer(2, COURSE2)
+        Feuille(1, 0).Button4.PerformClick()                                ' race 2
+        Feuille(1, 0).SupprimerToolStripMenuItem.PerformClick()
+
+        Assert.Equal({COURSE1, COURSE2, ""}, {Manche(0), Manche(1), Manche(2)})
+        Assert.False(Forms.feuillede100.Visible)
+    End Sub
+
+    <Fact>
     Public Sub UnRemplacementOuUneDisqualificationDansLaMancheOuLaCourseSeDefaitEnUneFois()
         Pointer(2, "104")
         Dim etats As New List(Of String)
