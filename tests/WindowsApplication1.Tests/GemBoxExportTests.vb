@@ -21,9 +21,6 @@ Public Class GemBoxExportTests
         laCompet = New competition With {.club = "CV Test", .ville = "Brest", .nom = "Coupe", .titre = "Finale"}
         an = "2024" : mois = "05" : jour = "12" : NomFichierSeul = "gemboxtest" : nGroupe = 0 : optRegleChar = 0
         groupeClasses(0, 0) = "FW"
-        ' resultats is made before any race exists: its designer checks RadioButtonIndiv, whose
-        ' handler reads the round radios that only Load creates (fails once a race is scored).
-        fm.resultats.Hide()
         Dim e = {({"DUPONT", "Jean", "F12", "CV Brest", "2"}), ({"MARTIN", "Anne", "F7", "CV Nantes", ""}), ({"DURAND", "Luc", "F31", "CV Brest", ""})}
         For i = 1 To 3
             inscrits(0, i) = CStr(i) : inscrits(1, i) = e(i - 1)(0) : inscrits(2, i) = e(i - 1)(1)
