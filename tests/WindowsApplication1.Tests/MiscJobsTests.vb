@@ -291,6 +291,10 @@ Public Class MiscJobsTests
     Public Sub LOuvertureAutomatiqueDesExportsCocheeEstGardeePourLeProchainDemarrage()
         Dim reglages = Global.WindowsApplication1.My.Settings
         Dim avant = reglages.LanceAutoApp
+        For Each f In Directory.GetFiles(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "user.config", SearchOption.AllDirectories).Where(Function(c) c.Contains("WindowsApplication1.Tests"))
+            File.Delete(f) ' as at a first start: no setting saved yet
+        Next
+        reglages.Reload()
         Dim menu = Forms.principal.LancementAutomatiqueDesApplicationsLorsDesExportsToolStripMenuItem
         Try
             menu.Checked = False
@@ -299,6 +303,7 @@ Public Class MiscJobsTests
             reglages.Save()
             reglages.Reload()
             Assert.True(reglages.LanceAutoApp)
+            Assert.Equal("A"c, reglages.touche1) ' a setting left unread is saved with its default
             menu.PerformClick()
             Assert.False(reglages.LanceAutoApp)
         Finally
