@@ -166,4 +166,18 @@ Public Class PointageTests
         Assert.False(f.Visible OrElse pointagEnCours)
         Assert.Equal({"3"}, Passages())
     End Sub
+    <Fact>
+    Public Sub LeSimulateurNeRepointeAucunCharAvantLesDeuxTiersDuGroupeEtLeChronometreTourne()
+        f.Simulation200numérosToolStripMenuItem.PerformClick()
+        Dim p = Passages()
+        Assert.Equal(200, p.Length)
+        Assert.All(Enumerable.Range(0, 199), Sub(i) Assert.NotEqual(p(i), p(i + 1))) ' 2 passages in a row, 2/3 of 3 entrants, differ
+
+        f.Button4.PerformClick()
+        Dim fin = Now.AddSeconds(1.5)
+        Do While Now < fin
+            Application.DoEvents()
+        Loop
+        Assert.Equal("0:00:01", f.Label6.Text)
+    End Sub
 End Class
