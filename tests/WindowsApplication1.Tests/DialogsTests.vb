@@ -11,12 +11,11 @@ Public Class DialogsTests
 
     Private ReadOnly dossier As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "WP-data")
     Private ReadOnly fichiersAvant As String() = {}
-    Private ReadOnly tailleLog As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private pilote As Timer
 
     Public Sub New()
         If Directory.Exists(dossier) Then fichiersAvant = Directory.GetFiles(dossier)
-        If File.Exists(Path.Combine(dossier, "logmessages.wpt")) Then tailleLog = New FileInfo(Path.Combine(dossier, "logmessages.wpt")).Length
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
         Array.Clear(pointageManche, 0, pointageManche.Length)
@@ -31,7 +30,7 @@ Public Class DialogsTests
         For Each f In Directory.GetFiles(dossier).Except(fichiersAvant)
             File.Delete(f)
         Next
-        If tailleLog >= 0 Then Using s As New FileStream(Path.Combine(dossier, "logmessages.wpt"), FileMode.Open) : s.SetLength(tailleLog) : End Using
+        journal.Dispose()
     End Sub
 
     Private Sub Piloter(agir As Action(Of Form))

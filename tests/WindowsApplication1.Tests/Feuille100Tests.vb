@@ -14,8 +14,7 @@ Public Class Feuille100Tests
     Private Shared ReadOnly Voiles As String() = {"101", "102", "103", "104", "201", "202"}
     Private Const COURSE1 As String = "101 102 103 201 104 202 101 102 103 201 104 101 102 202 103 201 104 202"
     Private Const COURSE2 As String = "101 201 102 101 201 102 104"
-    Private ReadOnly journal As String = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "WP-data", "logmessages.wpt")
-    Private ReadOnly tailleJournal As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private ReadOnly fichier As String = Path.Combine(Path.GetTempPath(), "feuille100 manche.txt")
     Private ReadOnly pilote As New Timer With {.Interval = 50}
     Private ReadOnly saisies As New Queue(Of String)
@@ -23,8 +22,6 @@ Public Class Feuille100Tests
     Private erreur As Exception
 
     Public Sub New()
-        Directory.CreateDirectory(Path.GetDirectoryName(journal))
-        If File.Exists(journal) Then tailleJournal = New FileInfo(journal).Length
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
         Array.Clear(pointageManche, 0, pointageManche.Length)
@@ -44,7 +41,7 @@ Public Class Feuille100Tests
         pilote.Dispose()
         Forms.feuillede100 = Nothing : Forms.tourpartour = Nothing
         File.Delete(fichier)
-        If tailleJournal >= 0 Then Using s As New FileStream(journal, FileMode.Open) : s.SetLength(tailleJournal) : End Using
+        journal.Dispose()
         If erreur IsNot Nothing Then Throw erreur
     End Sub
 
@@ -67,7 +64,7 @@ Public Class Feuille100Tests
         For Each d In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToArray()
             Dim boutons = d.Controls.OfType(Of Button)().ToList()
             If d.GetType().Name = "MessageBoxForm" Then
-                boites.Add(CStr(d.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(d)))
+                boites.Add(TexteDeLaBoite(d))
                 d.DialogResult = DialogResult.OK
             ElseIf d.GetType().Name = "DialogForm" Then ' save dialog
                 d.Controls.OfType(Of ComboBox)().ElementAt(1).Text = fichier

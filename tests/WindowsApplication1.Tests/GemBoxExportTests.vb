@@ -10,6 +10,7 @@ Public Class GemBoxExportTests
     Private WithEvents closer As New Timer With {.Interval = 150}
     Private ReadOnly fm As Global.WindowsApplication1.My.MyProject.MyForms = Global.WindowsApplication1.My.MyProject.Forms
     Private ReadOnly written As New List(Of String)
+    Private ReadOnly journal As New GardeJournal
 
     Public Sub New()
         Global.WindowsApplication1.My.Settings.LanceAutoApp = False
@@ -38,6 +39,7 @@ Public Class GemBoxExportTests
         For Each f In written
             If File.Exists(f) Then File.Delete(f)
         Next
+        journal.Dispose()
     End Sub
 
     ' Accepts the modal window on top (file dialog or message box).

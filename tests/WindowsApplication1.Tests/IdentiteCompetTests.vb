@@ -9,12 +9,10 @@ Public Class IdentiteCompetTests
     Implements IDisposable
 
     Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "compet test")
-    Private ReadOnly journal As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "WP-data", "logmessages.wpt")
-    Private ReadOnly tailleJournal As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private ReadOnly pilote As Timer
 
     Public Sub New()
-        If File.Exists(journal) Then tailleJournal = New FileInfo(journal).Length
         Directory.CreateDirectory(dossier)
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
@@ -46,7 +44,7 @@ Public Class IdentiteCompetTests
         optRegleChar = 0
         laCompet = Nothing
         Directory.Delete(dossier, True)
-        If tailleJournal >= 0 Then Using s As New FileStream(journal, FileMode.Open) : s.SetLength(tailleJournal) : End Using
+        journal.Dispose()
     End Sub
 
     Private Shared Function Texte(tableau As Array) As String

@@ -11,16 +11,13 @@ Public Class InscriptionsTests
     Implements IDisposable
 
     Private ReadOnly dossier As String = Path.Combine(Path.GetTempPath(), "inscriptions test")
-    Private ReadOnly journal As String = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "WP-data", "logmessages.wpt")
-    Private ReadOnly tailleJournal As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private ReadOnly pilote As New Timer With {.Interval = 50}
     Private fichier As String, typeFichier As Integer, saisie As String
     Private ReadOnly boites As New List(Of String)
     Private ReadOnly f As Inscriptions = Forms.Inscriptions
 
     Public Sub New()
-        Directory.CreateDirectory(Path.GetDirectoryName(journal))
-        If File.Exists(journal) Then tailleJournal = New FileInfo(journal).Length
         Directory.CreateDirectory(dossier)
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
@@ -36,7 +33,7 @@ Public Class InscriptionsTests
         pilote.Dispose()
         f.viderLigneSaisie()
         Directory.Delete(dossier, True)
-        If tailleJournal >= 0 Then Using s As New FileStream(journal, FileMode.Open) : s.SetLength(tailleJournal) : End Using
+        journal.Dispose()
     End Sub
 
     Private Sub Jouer(sender As Object, e As EventArgs)

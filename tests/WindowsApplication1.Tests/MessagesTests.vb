@@ -30,7 +30,7 @@ Public Class MessagesTests
         Next
         AddHandler pilote.Tick, Sub()
                                     For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToArray()
-                                        boites.Add(CStr(If(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f), f.Text)))
+                                        boites.Add(If(TexteDeLaBoite(f), f.Text))
                                         f.AcceptButton.PerformClick()
                                     Next
                                 End Sub

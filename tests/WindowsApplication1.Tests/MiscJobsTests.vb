@@ -12,8 +12,7 @@ Imports WindowsApplication1.My.MyProject
 Public Class MiscJobsTests
     Implements IDisposable
 
-    Private ReadOnly journal As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "WP-data", "logmessages.wpt")
-    Private ReadOnly tailleJournal As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private ReadOnly pilote As New Timer With {.Interval = 50}
     Private ReadOnly boites As New List(Of String)
     Private ReadOnly vues As New List(Of String)
@@ -21,8 +20,6 @@ Public Class MiscJobsTests
     Private agir As Action(Of Form) = Sub(f) f.Close()
 
     Public Sub New()
-        Directory.CreateDirectory(Path.GetDirectoryName(journal))
-        If File.Exists(journal) Then tailleJournal = New FileInfo(journal).Length
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
         Array.Clear(pointageManche, 0, pointageManche.Length)
@@ -30,7 +27,7 @@ Public Class MiscJobsTests
         AddHandler pilote.Tick, Sub()
                                     For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToArray()
                                         If f.GetType().Name = "MessageBoxForm" Then
-                                            boites.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(f)))
+                                            boites.Add(TexteDeLaBoite(f))
                                             f.DialogResult = If(f.Controls.OfType(Of Button)().Any(Function(b) b.Text = "Yes"), DialogResult.Yes, reponse)
                                         ElseIf Not vues.Contains(f.Name) AndAlso Not New Diagnostics.StackTrace().GetFrames().Any(Function(p) p.GetMethod().Name = "OnLoad") Then
                                             vues.Add(f.Name)
@@ -43,7 +40,7 @@ Public Class MiscJobsTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         pilote.Dispose()
-        If tailleJournal >= 0 Then Using s As New FileStream(journal, FileMode.Open) : s.SetLength(tailleJournal) : End Using
+        journal.Dispose()
     End Sub
 
     ' A click on a button of the main window, through the Click event its handler is joined to.

@@ -19,7 +19,7 @@ Public Class PointageTests
     Private ReadOnly bureau As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
     Private ReadOnly bureauCree As Boolean = Not Directory.Exists(bureau)
     Private ReadOnly fichiersAvant As String()
-    Private ReadOnly tailleJournal As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private ReadOnly pilote As New Timer With {.Interval = 50}
     Private ReadOnly reponses As New Queue(Of DialogResult)
     Private fichier As String, saisie As String
@@ -30,7 +30,6 @@ Public Class PointageTests
         Directory.CreateDirectory(dossier)
         Directory.CreateDirectory(bureau)
         fichiersAvant = Directory.GetFiles(donnees)
-        If File.Exists(Path.Combine(donnees, "logmessages.wpt")) Then tailleJournal = New FileInfo(Path.Combine(donnees, "logmessages.wpt")).Length
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
         Array.Clear(pointageManche, 0, pointageManche.Length)
@@ -58,7 +57,7 @@ Public Class PointageTests
         For Each fi In Directory.GetFiles(donnees).Except(fichiersAvant)
             File.Delete(fi)
         Next
-        If tailleJournal >= 0 Then Using s As New FileStream(Path.Combine(donnees, "logmessages.wpt"), FileMode.Open) : s.SetLength(tailleJournal) : End Using
+        journal.Dispose()
     End Sub
 
     Private Sub Jouer(sender As Object, e As EventArgs)

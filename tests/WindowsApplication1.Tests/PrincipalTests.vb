@@ -35,7 +35,7 @@ Public Class PrincipalTests
         laCompet = New competition
         AddHandler pilote.Tick, Sub()
                                     For Each f In Application.OpenForms.Cast(Of Form)().Where(Function(x) x.Modal AndAlso x.Visible).ToArray()
-                                        boites.Add(CStr(f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(f)))
+                                        boites.Add(TexteDeLaBoite(f))
                                         f.DialogResult = DialogResult.OK
                                     Next
                                 End Sub

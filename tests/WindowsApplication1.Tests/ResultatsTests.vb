@@ -11,7 +11,7 @@ Public MustInherit Class CompetitionTests
 
     Protected ReadOnly Dossier As String = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "WP-data")
     Private ReadOnly fichiersAvant As String()
-    Private ReadOnly tailleLog As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private ReadOnly pathAvant As String = Environment.GetEnvironmentVariable("PATH")
     Private ReadOnly autoAvant As Boolean = Global.WindowsApplication1.My.Settings.LanceAutoApp
     Protected ReadOnly Boites As New HashSet(Of Form)
@@ -21,7 +21,6 @@ Public MustInherit Class CompetitionTests
     Protected Sub New()
         Directory.CreateDirectory(Dossier)
         fichiersAvant = Directory.GetFiles(Dossier)
-        If File.Exists(Path.Combine(Dossier, "logmessages.wpt")) Then tailleLog = New FileInfo(Path.Combine(Dossier, "logmessages.wpt")).Length
         Global.WindowsApplication1.My.Settings.LanceAutoApp = False
         Dim racine = AppDomain.CurrentDomain.BaseDirectory
         Do Until File.Exists(Path.Combine(racine, "stubs", "explorer", "explorer.exe"))
@@ -38,7 +37,7 @@ Public MustInherit Class CompetitionTests
         For Each f In Directory.GetFiles(Dossier).Except(fichiersAvant)
             File.Delete(f)
         Next
-        If tailleLog >= 0 Then Using s As New FileStream(Path.Combine(Dossier, "logmessages.wpt"), FileMode.Open) : s.SetLength(tailleLog) : End Using
+        journal.Dispose()
         Environment.SetEnvironmentVariable("PATH", pathAvant)
         Global.WindowsApplication1.My.Settings.LanceAutoApp = autoAvant
     End Sub

@@ -11,7 +11,7 @@ Public Class WindowsTests
 
     Private ReadOnly dossier As String = Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "WP-data")
     Private ReadOnly fichiersAvant As String() = {}
-    Private ReadOnly tailleLog As Long = -1
+    Private ReadOnly journal As New GardeJournal
     Private pilote As Timer
     Private erreur As Exception
     Private chargements As Integer
@@ -20,7 +20,6 @@ Public Class WindowsTests
     Public Sub New()
         Directory.CreateDirectory(dossier)
         fichiersAvant = Directory.GetFiles(dossier)
-        If File.Exists(Path.Combine(dossier, "logmessages.wpt")) Then tailleLog = New FileInfo(Path.Combine(dossier, "logmessages.wpt")).Length
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
         Array.Clear(pointageManche, 0, pointageManche.Length)
@@ -45,7 +44,7 @@ Public Class WindowsTests
         For Each f In Directory.GetFiles(dossier).Except(fichiersAvant)
             File.Delete(f)
         Next
-        If tailleLog >= 0 Then Using s As New FileStream(Path.Combine(dossier, "logmessages.wpt"), FileMode.Open) : s.SetLength(tailleLog) : End Using
+        journal.Dispose()
         If erreur IsNot Nothing Then Throw erreur
     End Sub
 
