@@ -36,10 +36,10 @@ Module resultatsWPF
         ReDim tablotemp(10, 10)
         Dim NumClasses As Integer = 0
 
-        If resultats.ListBoxClasses.SelectedValue Is trans("Scratch") Then
+        If resultats.ListBoxClasses.SelectedItem = trans("Scratch") Then
             For Each ListX In resultats.ListBoxClasses.Items
 
-                If CStr(ListX) = trans("Scratch") Then
+                If CStr(ListX) <> trans("Scratch") Then
 
                     tablotemp(0, NumClasses) = CStr(ListX)
                     NumClasses = NumClasses + 1
@@ -84,27 +84,26 @@ Module resultatsWPF
         Next
 
         'création des numeros
-        For K2 = 1 To 250
+        For iNumManche = 0 To 19
+            For Y = 0 To 3999
+                For K2 = 1 To 250
 
-            If Not (tablo_temp(0, K2) = Nothing) Then
+                    If sauvepointageManche(Y, iNumManche, 0) = tablo_temp(0, K2) And Not (tablo_temp(0, K2) = Nothing) Then
 
-                For iNumManche = 0 To 19
-                    For Y = 0 To 3999
+                        ' Each kept finish takes the grid row number of the boat it holds, once, so
+                        ' the third grid row exports as boat 3.
+                        sauvepointageManche(Y, iNumManche, 0) = K2
+                        Exit For
 
-                        If sauvepointageManche(Y, iNumManche, 0) = tablo_temp(0, K2) Then
+                    End If
 
-                            ' Each kept finish takes the boat's grid row number, so the third grid
-                            ' row exports as boat 3.
-                            sauvepointageManche(Y, iNumManche, 0) = K2
-
-                        End If
-
-                    Next
                 Next
-                ' This renumbering must come after the race loop, because that loop still matches
-                ' on the old reference.
-                tablo_temp(0, K2) = K2
-            End If
+            Next
+        Next
+        ' This renumbering must come after the race loop, because that loop still matches on the
+        ' old reference.
+        For K2 = 1 To 250
+            If Not (tablo_temp(0, K2) = Nothing) Then tablo_temp(0, K2) = K2
         Next
 
         For iNumManche = 0 To nombreManches - 1

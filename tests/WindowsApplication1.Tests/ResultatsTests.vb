@@ -190,6 +190,27 @@ Public Class ResultatsTests
     End Sub
 
     <Fact>
+    Public Sub LeFichierDesPilotesAffichesRendLeClassementEtLesPlacesDeChaqueManche()
+        Preparer("LASER OPTIMIST", {"LASER C1 Senior", "OPTIMIST C1 Senior", "LASER C2 Senior", "OPTIMIST C2 Senior"}, "4 3 2 1", "4 3 1 2", "4 3 2 1")
+        Dim avant As String() = Nothing
+        Afficher(Forms.resultats, Sub(r)
+                                      avant = Lignes(r, 0, 1, 4, 5, 6) ' Scratch shown: 14, 13, 12, 11
+                                      r.CréerUnNouveauFichierWindPointageToolStripMenuItem.PerformClick()
+                                  End Sub)
+        Dim fichier = Path.Combine(Dossier, "coupe LASER  OPTIMIST.wpf") ' named after the classes kept
+        Assert.True(File.Exists(fichier))
+        Forms.identitecompet.chargerfichier(fichier)
+
+        ' The ranking's first pilot is entrant 1 of the new file, and so on.
+        Assert.Equal({"1 2 3 4", "1 2 4 3", "1 2 3 4"}, Enumerable.Range(0, 3).Select(Function(m) String.Join(" ", Enumerable.Range(0, 4).Select(Function(k) pointageManche(k, m, 0)))))
+        Assert.Equal({"LASER", "OPTIMIST", Nothing}, {groupeClasses(0, 0), groupeClasses(0, 1), groupeClasses(0, 2)})
+        Forms.resultats = Nothing
+        Dim apres As String() = Nothing
+        Afficher(Forms.resultats, Sub(r) apres = Lignes(r, 0, 1, 4, 5, 6))
+        Assert.Equal(avant, apres)
+    End Sub
+
+    <Fact>
     Public Sub LaCopieEtLesExportsHTMLEtTXTReprennentLeClassementAffiche()
         Preparer("MINI4", Quatre, "1 2 3 4", "3 1 4 2")
         Dim copie As String = Nothing
