@@ -171,7 +171,7 @@ Module enregistrer
         MessageBox.Show(trans("ChargtTerm"), "WindPointage - " & trans("Import"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     End Sub
     ''' <summary>
-    ''' Loads a .wp2 file. Its header and group lines are read and skipped.
+    ''' Loads a .wp2 file written by sauvemanchestxt. Its header and group lines are read and skipped.
     ''' </summary>
     Public Sub importermanchestxt()
         Dim reponse1 As String = identitecompet.OpenFileDialog2.ShowDialog()
@@ -203,19 +203,23 @@ Module enregistrer
                 Next
             Next
         Next
-        For m = 0 To 100
+        For m = 0 To 3999
             limanche = Fichemanches.ReadLine.ToString
             Dim telmanchecour2() As String = limanche.Split(Chr(9))
-            For n = 1 To 250
-                ' The first field of the line is matched against column 5 of entrants 1 to 250,
-                ' and the first match goes into slot (m,0,0). Column 5 therefore has to be unique
-                ' for each entrant.
-                If inscrits(5, n) = telmanchecour2(0) Then
-                    '###### point critique (la zone utilisée..) le remplissage de chaque colonne par les concurrents, en fonction des tournants, se redupliquera de manière identique à chaque tour de groupe
-                    pointageManche(m, 0, 0) = n
-                    Application.DoEvents()
-                    Exit For
-                End If
+            For f = 0 To 99
+                If telmanchecour2(f) = Nothing Then Continue For
+                For n = 1 To 250
+                    ' Field f of line m is race f Mod 10 of group f \ 10, as sauvemanchestxt lays
+                    ' them out. It is matched against column 5 of entrants 1 to 250, and the first
+                    ' match goes into slot (m, race, group). Column 5 therefore has to be unique for
+                    ' each entrant.
+                    If inscrits(5, n) = telmanchecour2(f) Then
+                        '###### point critique (la zone utilisée..) le remplissage de chaque colonne par les concurrents, en fonction des tournants, se redupliquera de manière identique à chaque tour de groupe
+                        pointageManche(m, f Mod 10, f \ 10) = n
+                        Application.DoEvents()
+                        Exit For
+                    End If
+                Next
             Next
         Next
         MessageBox.Show(trans("ChargtTerm"), "WindPointage - " & trans("Import"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -2,7 +2,7 @@ Imports WindowsApplication1.My.MyProject
 
 ''' <summary>
 ''' The competition file of identitecompet: save and open again from the command line, autosave with
-''' no file named, and the .wp1 text export read back through the form's buttons. Modal boxes are
+''' no file named, and the .wp1/.wp2 text export read back through the form's buttons. Modal boxes are
 ''' answered by a UI timer pressing their default button.
 ''' </summary>
 Public Class IdentiteCompetTests
@@ -83,17 +83,28 @@ Public Class IdentiteCompetTests
     End Sub
 
     <Fact>
-    Public Sub ExportTexteWp1PuisImport()
-        Dim avant = {Texte(inscrits), Texte(groupeClasses)}
+    Public Sub ExportTexteWp1Wp2PuisImport()
+        ' A second group (entrant 3) and a second race in each group
+        For i = 0 To 9
+            inscrits(i, 3) = "c" & i
+        Next
+        groupeClasses(1, 0) = "c3"
+        pointageManche(0, 1, 0) = "1"
+        pointageManche(1, 1, 0) = "2"
+        pointageManche(0, 0, 1) = "3"
+        pointageManche(0, 1, 1) = "3"
+        Dim avant = {Texte(inscrits), Texte(groupeClasses), Texte(pointageManche)}
         Forms.identitecompet.Show()
         Forms.identitecompet.ButtonExporter.PerformClick()
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
+        Array.Clear(pointageManche, 0, pointageManche.Length)
         Forms.identitecompet.OpenFileDialog2.FileName = DetailNomFichier & ".wp1"
         Forms.identitecompet.ButtonImporterInscrits.PerformClick()
+        Forms.identitecompet.OpenFileDialog2.FileName = DetailNomFichier & ".wp2"
+        Forms.identitecompet.ButtonImporterManches.PerformClick()
         Forms.identitecompet.Close()
 
-        Assert.Equal(avant, {Texte(inscrits), Texte(groupeClasses)})
-        Assert.True(File.Exists(DetailNomFichier & ".wp2"))
+        Assert.Equal(avant, {Texte(inscrits), Texte(groupeClasses), Texte(pointageManche)})
     End Sub
 End Class
