@@ -131,6 +131,7 @@ Partial Class Inscriptions
         '
         'Menufichiers
         '
+        Me.Menufichiers.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.Menufichiers.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ImporterToolStripMenuItem, Me.XporterToolStripMenuItem, Me.AnnulationToolStripMenuItem, Me.ToolStripMenuItem1, Me.PlacesDeDépartToolStripMenuItem, Me.TSBenregistrer, Me.TSMretour, Me.TSBimprimer})
         Me.Menufichiers.Location = New System.Drawing.Point(0, 0)
         Me.Menufichiers.Name = "Menufichiers"

@@ -276,6 +276,7 @@ Partial Class pointage
         '
         'MenuStrip1
         '
+        Me.MenuStrip1.Font = New System.Drawing.Font("Segoe UI", 9.0!)
         Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SimulateurToolStripMenuItem, Me.ImportationToolStripMenuItem, Me.PersonnaliserToolStripMenuItem, Me.AnnulationToolStripMenuItem, Me.OptionToolStripMenuItem, Me.TSBenregistrer})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"

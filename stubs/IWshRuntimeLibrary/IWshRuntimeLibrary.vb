@@ -1,12 +1,13 @@
 ' Stand-in for the Windows Script Host shell object model (IWshRuntimeLibrary), which this machine
 ' does not have: only the members the program's first-run install calls. SpecialFolders gives the
-' user's real folders; a shortcut is written as a small text file naming its target and icon.
+' user's real folders, made when missing (the Windows shell always has them); a shortcut is written
+' as a small text file naming its target and icon.
 Namespace IWshRuntimeLibrary
     Public Class WshShell
         Public ReadOnly Property SpecialFolders(ByVal name As String) As String
             Get
                 Dim dossier As Environment.SpecialFolder = CType([Enum].Parse(GetType(Environment.SpecialFolder), name, True), Environment.SpecialFolder)
-                Return Environment.GetFolderPath(dossier)
+                Return IO.Directory.CreateDirectory(Environment.GetFolderPath(dossier)).FullName
             End Get
         End Property
 
