@@ -18,10 +18,6 @@ Public Class MessagesTests
     Private ReadOnly fenetre As New principal()
     Private ReadOnly chargeTraduc As MethodInfo = GetType(principal).GetMethod("chargeTraduc", BindingFlags.Instance Or BindingFlags.NonPublic)
 
-    Private Shared Function Racine(d As String) As String
-        Return If(Directory.Exists(Path.Combine(d, "002_WindowsApplication1")), d, Racine(Path.GetDirectoryName(d.TrimEnd("/"c, "\"c))))
-    End Function
-
     Public Sub New()
         Directory.CreateDirectory(dossier)
         For Each f In {"messages.txt", "lg.txt"}

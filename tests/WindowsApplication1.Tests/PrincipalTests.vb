@@ -17,10 +17,6 @@ Public Class PrincipalTests
     Private ReadOnly pilote As New Timer With {.Interval = 50}
     Private ReadOnly fenetre As New principal()
 
-    Private Shared Function Racine(d As String) As String
-        Return If(Directory.Exists(Path.Combine(d, "002_WindowsApplication1")), d, Racine(Path.GetDirectoryName(d.TrimEnd("/"c, "\"c))))
-    End Function
-
     Public Sub New()
         Directory.CreateDirectory(dossier)
         For Each f In fichiers.Where(Function(x) File.Exists(Path.Combine(dossier, x)))

@@ -22,15 +22,12 @@ Public MustInherit Class CompetitionTests
         Directory.CreateDirectory(Dossier)
         fichiersAvant = Directory.GetFiles(Dossier)
         Global.WindowsApplication1.My.Settings.LanceAutoApp = False
-        Dim racine = AppDomain.CurrentDomain.BaseDirectory
-        Do Until File.Exists(Path.Combine(racine, "stubs", "explorer", "explorer.exe"))
-            racine = Path.GetDirectoryName(racine.TrimEnd("/"c))
-        Loop
+        Dim depot = Racine(AppDomain.CurrentDomain.BaseDirectory)
         Directory.CreateDirectory(Ouvertures)
         File.Delete(Path.Combine(Ouvertures, "vu"))
         File.WriteAllText(Path.Combine(Ouvertures, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$@"" >> """ & Ouvertures & "/vu""" & vbLf)
         Diagnostics.Process.Start("chmod", "+x """ & Path.Combine(Ouvertures, "xdg-open") & """").WaitForExit()
-        Environment.SetEnvironmentVariable("PATH", Path.Combine(racine, "stubs", "explorer") & ":" & Ouvertures & ":" & pathAvant)
+        Environment.SetEnvironmentVariable("PATH", Path.Combine(depot, "stubs", "explorer") & ":" & Ouvertures & ":" & pathAvant)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose

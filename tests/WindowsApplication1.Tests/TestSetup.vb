@@ -24,6 +24,11 @@ Friend NotInheritable Class GardeJournal
 End Class
 
 Friend Module AidesDeTest
+    ''' <summary>The repository folder: the first of d and its parents that holds 002_WindowsApplication1.</summary>
+    Friend Function Racine(d As String) As String
+        Return If(Directory.Exists(Path.Combine(d, "002_WindowsApplication1")), d, Racine(Path.GetDirectoryName(d.TrimEnd("/"c, "\"c))))
+    End Function
+
     ''' <summary>The text of a Mono message box window; Nothing for another window.</summary>
     Friend Function TexteDeLaBoite(boite As Form) As String
         Return CStr(boite.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)?.GetValue(boite))
