@@ -131,11 +131,18 @@ namespace App.Xlsx
             }
 
             // Загрузка значений общих строк
-            fs = new FileStream(extractFolder + @"\xl\sharedStrings.xml", FileMode.Open, FileAccess.Read);
-            // Shared strings are loaded before any worksheet, since cells of type "s" index into
-            // this list.
-            sharedStrings = LoadSharedStrings(fs);
-            fs.Close();
+            if (File.Exists(extractFolder + @"\xl\sharedStrings.xml"))
+            {
+                fs = new FileStream(extractFolder + @"\xl\sharedStrings.xml", FileMode.Open, FileAccess.Read);
+                // Shared strings are loaded before any worksheet, since cells of type "s" index into
+                // this list.
+                sharedStrings = LoadSharedStrings(fs);
+                fs.Close();
+            }
+            else
+            {
+                sharedStrings = new ArrayList();
+            }
 
             // Загрузка стилей
             fs = new FileStream(extractFolder + @"\xl\styles.xml", FileMode.Open, FileAccess.Read);
@@ -201,7 +208,10 @@ namespace App.Xlsx
                         // The hex value is parsed as a single 32-bit ARGB integer. With eight
                         // digits the first two are alpha, for example FF4F81BD gives opaque
                         // R=0x4F, G=0x81, B=0xBD.
-                        colorScheme.Add(new ColorSchemeElement(n.Value, Color.FromArgb(int.Parse(colorNode.Attributes["val"].Value, System.Globalization.NumberStyles.HexNumber))));
+                        // With six digits there is no alpha, and the colour is taken as opaque.
+                        int argb = int.Parse(colorNode.Attributes["val"].Value, System.Globalization.NumberStyles.HexNumber);
+                        if (colorNode.Attributes["val"].Value.Length <= 6) argb |= unchecked((int)0xFF000000);
+                        colorScheme.Add(new ColorSchemeElement(n.Value, Color.FromArgb(argb)));
                         break;
                     case "a:scrgbClr":
                         r = int.Parse(colorNode.Attributes["r"].Value);
@@ -466,7 +476,9 @@ namespace App.Xlsx
                             cellSheet.Cell(iindex).Value = sharedStrings[int.Parse(value)];
                             break;
                         case "str":
-                            // Text result of a formula, held in the cell itself.
+                        case "d":
+                            // Text result of a formula, or a date written as text, held in the
+                            // cell itself.
                             cellSheet.Cell(iindex).Value = value;
                             break;
                         default:
@@ -508,9 +520,11 @@ namespace App.Xlsx
                         result = XLSPallette.Colour(ushort.Parse(colorNode.Attributes[0].Value));
                         break;
                     case "theme":
-                        // The theme index is a position in colorScheme, so the theme must already
-                        // be loaded.
-                        result = colorScheme[ushort.Parse(colorNode.Attributes[0].Value)].color;
+                        // The theme index is a position in colorScheme, with 0/1 and 2/3 swapped
+                        // (light before dark), so the theme must already be loaded.
+                        int themeIndex = ushort.Parse(colorNode.Attributes[0].Value);
+                        if (themeIndex < 4) themeIndex ^= 1;
+                        result = colorScheme[themeIndex].color;
                         break;
                     default:
                         return Color.White;
