@@ -160,7 +160,7 @@ namespace BiffExport {
 														{
 															string SizeStr;
                                                             // A "pt" suffix gives the point size directly, e.g.
-                                                            // 12pt becomes 12; the value must fit a byte.
+                                                            // 12pt becomes 12; fractional sizes are kept.
                                                             if(abc[1].Length >= 2 && abc[1].Substring(abc[1].Length-2, 2) == "pt")
                                                             {
                                                                 SizeStr = abc[1].Substring(0, abc[1].Length - 2);
@@ -195,7 +195,7 @@ namespace BiffExport {
                                                                         break;
                                                                 }
                                                             }
-															currentFont = new BiffFont(currentFont, (float)Convert.ToByte(SizeStr));
+															currentFont = new BiffFont(currentFont, Convert.ToSingle(SizeStr, System.Globalization.CultureInfo.InvariantCulture));
 														}
                                                     }
                                                     break;
