@@ -313,6 +313,7 @@ namespace BiffExport
 		/// </summary>
 		public void ReadWorksheet(Bytescout.XLS.XLSWorkBook wb, Bytescout.XLS.Worksheet wsh, int ord)
 		{
+			this.sharedFormulas = new Dictionary<string, byte[]>();
 			this.Seek(wsh.StreamOffset, SeekOrigin.Begin);
 			if (ord < wb.Worksheets.Count - 1)
 			{
@@ -531,6 +532,7 @@ namespace BiffExport
 
 			if (dbCellAddresses.Length == 0)
 			{
+				this.sharedFormulas.Clear();
 				// Если нет записи индекса - читаем ячейки подряд				
 				this.Seek(wsh.StreamOffset, SeekOrigin.Begin);
 
@@ -558,6 +560,15 @@ namespace BiffExport
 							CellRecord cellRecord = br as CellRecord;
 							if (cellRecord != null)
 							{
+								if (cellRecord.ID == Bytescout.XLS.Constants.BIFFRECORDTYPE.FORMULA && ((FormulaRecord)cellRecord).SharedFormula)
+								{
+									ExpToken token = (ExpToken)BiffToken.Create(((FormulaRecord)cellRecord).Formula, (ushort)2);
+									if (!sharedFormulas.ContainsKey(token.Row + "," + token.Col))
+									{
+										SharedFormulaRecord sharedRecord = this.ReadRecord() as SharedFormulaRecord;
+										sharedFormulas.Add(token.Row + "," + token.Col, sharedRecord.Formula);
+									}
+								}
 								this.ReadCell(wsh, cellRecord);
 							}
 							break;
