@@ -38,7 +38,7 @@ namespace Bytescout.MSCompoundFile
         {
             get
             {
-                long ft = ((long)EditFILETIME.dwHighDateTime << 32) + EditFILETIME.dwLowDateTime;
+                long ft = ((long)EditFILETIME.dwHighDateTime << 32) + (uint)EditFILETIME.dwLowDateTime;
                 return DateTime.FromFileTimeUtc(ft);
             }
             set
@@ -56,7 +56,7 @@ namespace Bytescout.MSCompoundFile
         {
             get
             {
-                long ft = ((long)LastPrintedFILETIME.dwHighDateTime << 32) + LastPrintedFILETIME.dwLowDateTime;
+                long ft = ((long)LastPrintedFILETIME.dwHighDateTime << 32) + (uint)LastPrintedFILETIME.dwLowDateTime;
                 return DateTime.FromFileTimeUtc(ft);
             }
             set
@@ -74,7 +74,7 @@ namespace Bytescout.MSCompoundFile
         {
             get
             {
-                long ft = ((long)CreateFILETIME.dwHighDateTime << 32) + CreateFILETIME.dwLowDateTime;
+                long ft = ((long)CreateFILETIME.dwHighDateTime << 32) + (uint)CreateFILETIME.dwLowDateTime;
                 return DateTime.FromFileTimeUtc(ft);
             }
             set
@@ -92,7 +92,7 @@ namespace Bytescout.MSCompoundFile
         {
             get
             {
-                long ft = ((long)LastSavedFILETIME.dwHighDateTime << 32) + LastSavedFILETIME.dwLowDateTime;
+                long ft = ((long)LastSavedFILETIME.dwHighDateTime << 32) + (uint)LastSavedFILETIME.dwLowDateTime;
                 return DateTime.FromFileTimeUtc(ft);
             }
             set
