@@ -453,16 +453,15 @@ namespace Bytescout.XLS
                     fs |= System.Drawing.FontStyle.Strikeout;
                 return fs;
             }
-            // Only turns flags on. Clearing a style bit in the value leaves bold, italic or
-            // strikeout as it was.
+            // Sets bold, italic and strikeout to match the value; the weight is rewritten only
+            // when boldness changes.
             set
             {
-                if ((value & System.Drawing.FontStyle.Bold) == System.Drawing.FontStyle.Bold)
-                    this.Bold = true;
-                if ((value & System.Drawing.FontStyle.Italic) == System.Drawing.FontStyle.Italic)
-                    this.Italic = true;
-                if ((value & System.Drawing.FontStyle.Strikeout) == System.Drawing.FontStyle.Strikeout)
-                    this.StruckOut = true;
+                bool bold = (value & System.Drawing.FontStyle.Bold) == System.Drawing.FontStyle.Bold;
+                if (bold != this.Bold)
+                    this.Bold = bold;
+                this.Italic = (value & System.Drawing.FontStyle.Italic) == System.Drawing.FontStyle.Italic;
+                this.StruckOut = (value & System.Drawing.FontStyle.Strikeout) == System.Drawing.FontStyle.Strikeout;
             }
         }
 
