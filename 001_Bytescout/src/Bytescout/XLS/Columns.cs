@@ -87,7 +87,7 @@ namespace Bytescout.XLS
             }
 
             // A range that strictly contains Index is widened by ColumnCount. A range starting
-            // exactly at Index is moved right by ColumnCount. Ranges that end before Index are
+            // at or after Index is moved right by ColumnCount. Ranges that end before Index are
             // left alone.
             for (int d = 0; d < ws.mergedRanges.Count; d++)
             {
@@ -99,7 +99,7 @@ namespace Bytescout.XLS
                         range.LastColumn = ws.mergedRanges[d].LastColumn + ColumnCount;
                         ws.mergedRanges[d] = range;
                     }
-                    else if (Index == ws.mergedRanges[d].FirstColumn)
+                    else if (Index <= ws.mergedRanges[d].FirstColumn)
                     {
                         CellRangeAddress range = ws.mergedRanges[d];
                         range.FirstColumn = ws.mergedRanges[d].FirstColumn + ColumnCount;
@@ -140,8 +140,10 @@ namespace Bytescout.XLS
                 }
             }
 
+            if (First < columnCollection.Count) columnCollection.RemoveRange(First, Math.Min(Last, columnCollection.Count - 1) - First + 1);
+
             // The ranges are walked backwards so that RemoveAt does not skip the entry after a
-            // removed one. Only ranges overlapping First..Last are changed.
+            // removed one. Ranges overlapping First..Last are changed; ranges after Last are moved left.
             for (int d = ws.mergedRanges.Count - 1; d >= 0; d--)
             {
                 if (First <= ws.mergedRanges[d].LastColumn &&
@@ -164,6 +166,13 @@ namespace Bytescout.XLS
                         ws.mergedRanges[d] = range;
                     }
                     else { ws.mergedRanges.RemoveAt(d); }
+                }
+                else if (ws.mergedRanges[d].FirstColumn > Last)
+                {
+                    CellRangeAddress range = ws.mergedRanges[d];
+                    range.FirstColumn = range.FirstColumn - (Last - First + 1);
+                    range.LastColumn = range.LastColumn - (Last - First + 1);
+                    ws.mergedRanges[d] = range;
                 }
             }
         }
