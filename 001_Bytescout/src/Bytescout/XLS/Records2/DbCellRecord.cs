@@ -30,7 +30,7 @@ namespace Bytescout.XLS.Records2 {
             get {
                 int baseAddress = (this.RowAddress + 20);
                 System.Collections.Generic.List<uint> addrList = new System.Collections.Generic.List<uint>();
-                for (int i = 4; (i < this.RecordSize); i = (i + 4)) {
+                for (int i = 4; (i < this.RecordSize); i = (i + 2)) {
                     addrList.Add(((uint)((baseAddress + this.ReadUInt16(i)))));
                 }
                 return addrList.ToArray();
