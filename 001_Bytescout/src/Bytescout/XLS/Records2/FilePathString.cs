@@ -28,7 +28,7 @@ namespace Bytescout.XLS.Records2 {
                         int r;
                         bool fDrive = false;
                         bool bUNCs = false;
-                        for (int i = 0; i < (this.IsMultiByte ? this.ByteCount - 2 : this.ByteCount - 1); i++) {
+                        for (int i = 0; i < (this.IsMultiByte ? (this.ByteCount - 2) / 2 : this.ByteCount - 1); i++) {
                             r = this.IsMultiByte ? (System.BitConverter.ToUInt16(this.ie, ((int)((begin + (i * 2)))))) : (this.ie[begin + i]);
                             string strChr;
                             switch (r) {
