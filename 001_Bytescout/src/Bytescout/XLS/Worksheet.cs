@@ -1158,11 +1158,11 @@ namespace Bytescout.XLS
             SW.WriteLine(" <Worksheet ss:Name=\"" + EncodeMarkup(Name) + "\">");
             SW.WriteLine("  <Table>");
 
-            // Starts at FirstRow. That is -1 on a sheet with no data, so fRows[-1] would throw and
-            // the export fails on an empty sheet.
-            for (int i = this.FirstRow; i <= this.LastRow; i++)
+            // Starts at FirstRow. That is -1 on a sheet with no data, and then no rows are
+            // written.
+            for (int i = this.FirstRow; i >= 0 && i <= this.LastRow; i++)
             {
-                SW.WriteLine("  <Row>");
+                SW.WriteLine("  <Row ss:Index=\"" + (i + 1).ToString() + "\">");
                 // colMin of -1 marks a row with no cells, which is written as an empty Row
                 // element.
                 if (fRows[i].colMin > -1)
@@ -1173,11 +1173,11 @@ namespace Bytescout.XLS
                         {
                             Type T = this.Cell(i, j).Value.GetType();
                             // Picks the Data type from the runtime type of the value. A type not
-                            // listed still gets the closing tags but no opening ones.
+                            // listed is written as a String.
                             switch (T.ToString())
                             {
                                 case "System.String":
-                                    SW.Write("   <Cell><Data ss:Type=\"String\">" + EncodeMarkup(this.Cell(i, j).Value.ToString()));
+                                    SW.Write("   <Cell ss:Index=\"" + (j + 1).ToString() + "\"><Data ss:Type=\"String\">" + EncodeMarkup(this.Cell(i, j).Value.ToString()));
                                     break;
                                 case "System.Int16":
                                 case "System.Int32":
@@ -1185,11 +1185,14 @@ namespace Bytescout.XLS
                                 case "System.Byte":
                                 case "System.Decimal":
                                 case "System.Double":
-                                    SW.Write("    <Cell><Data ss:Type=\"Number\">" + this.Cell(i, j).Value.ToString());
+                                    SW.Write("    <Cell ss:Index=\"" + (j + 1).ToString() + "\"><Data ss:Type=\"Number\">" + this.Cell(i, j).Value.ToString());
 									
                                     break;
                                 case "System.DBNull":
-                                    SW.Write("    <Cell><Data ss:Type=\"String\">");
+                                    SW.Write("    <Cell ss:Index=\"" + (j + 1).ToString() + "\"><Data ss:Type=\"String\">");
+                                    break;
+                                default:
+                                    SW.Write("    <Cell ss:Index=\"" + (j + 1).ToString() + "\"><Data ss:Type=\"String\">" + EncodeMarkup(this.Cell(i, j).Value.ToString()));
                                     break;
                             }
                             SW.WriteLine("</Data></Cell>");
@@ -1207,15 +1210,14 @@ namespace Bytescout.XLS
         /// <summary>Save the sheet to MSO Excel 2003 ML file</summary>
         public void SaveAsXML(Stream stream)
         {
-            StreamWriter sw = new StreamWriter(stream, Encoding.Default);
+            StreamWriter sw = new StreamWriter(stream, Encoding.UTF8);
             SaveAsXml(sw);
             sw.Flush();
         }
         /// <summary>Save the sheet to MSO Excel 2003 ML file</summary>
         public void SaveAsXML(string FileName)
         {
-            // The file overload writes UTF-8, while the stream overload uses the system default
-            // encoding, although the XML declaration names no encoding.
+            // Both overloads write UTF-8, which matches the XML declaration naming no encoding.
             StreamWriter sw = new StreamWriter(FileName, false, Encoding.UTF8);
             try
             {
@@ -1281,7 +1283,7 @@ namespace Bytescout.XLS
             {
                 // Merged ranges are adjusted only after the rows are inserted. A range that ends
                 // above Index is untouched. A range that strictly contains Index grows by
-                // RowCount. A range starting at Index shifts down whole. Example: merge rows 3..5,
+                // RowCount. A range starting at or below Index shifts down whole. Example: merge rows 3..5,
                 // Insert(4, 2) gives 3..7, and Insert(3, 2) gives 5..7.
                 if (Index <= fWorksheet.mergedRanges[i].LastRow)
                 {
@@ -1293,7 +1295,7 @@ namespace Bytescout.XLS
                         Temp.LastRow += RowCount;
                         fWorksheet.mergedRanges[i] = Temp;
                     }
-                    else if (Index == fWorksheet.mergedRanges[i].FirstRow)
+                    else
                     {
                         BaseClasses.CellRangeAddress Temp = fWorksheet.mergedRanges[i];
                         Temp.FirstRow += RowCount;
@@ -1326,9 +1328,16 @@ namespace Bytescout.XLS
             // Runs backwards so that RemoveAt does not skip the range that slides into slot i.
             for (int i = fWorksheet.mergedRanges.Count - 1; i >= 0; i--)
             {
-                // Only ranges that overlap the deleted span First..Last are touched. A range lying
-                // wholly below the span keeps its row numbers.
-                if (First <= fWorksheet.mergedRanges[i].LastRow && Last >= fWorksheet.mergedRanges[i].FirstRow)
+                // Ranges that overlap the deleted span First..Last are trimmed or dropped. A range
+                // lying wholly below the span moves up by the span's height.
+                if (fWorksheet.mergedRanges[i].FirstRow > Last)
+                {
+                    BaseClasses.CellRangeAddress Temp = fWorksheet.mergedRanges[i];
+                    Temp.FirstRow -= Last - First + 1;
+                    Temp.LastRow -= Last - First + 1;
+                    fWorksheet.mergedRanges[i] = Temp;
+                }
+                else if (First <= fWorksheet.mergedRanges[i].LastRow && Last >= fWorksheet.mergedRanges[i].FirstRow)
                 {
                     // A range that starts above First survives and is trimmed. Any other
                     // overlapping range loses its first row and is dropped.
