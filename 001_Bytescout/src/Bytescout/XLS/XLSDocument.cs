@@ -307,9 +307,9 @@ namespace Bytescout.XLS
             }
             else
             {
-                FStream = new FileStream(FileName, FileMode.CreateNew, FileAccess.ReadWrite);
-                this.compoundFile.SaveWorkbook(FStream, currentWorkBook);
-                FStream.Close();
+                FileStream SaveStream = new FileStream(FileName, FileMode.CreateNew, FileAccess.ReadWrite);
+                this.compoundFile.SaveWorkbook(SaveStream, currentWorkBook);
+                SaveStream.Close();
             }
         }
 
