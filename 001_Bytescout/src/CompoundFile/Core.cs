@@ -702,14 +702,15 @@ namespace CompoundFile
                         byte[] padding = new byte[paddingBy - (entries[i].Storage.Length % paddingBy)];
                         rootStorage.AppendData(padding);
                     }
-                    entries[i].StreamFirstSector = (uint)index;
+                    entries[i].StreamFirstSector = entries[i].Storage.Length > 0 ? (uint)index : 0xFFFFFFFE;
                     entries[i].StreamSize = (uint)entries[i].Storage.Length;
                     int sectors = BiffExport.MathHelper.CeilDivide((int)entries[i].StreamSize, paddingBy);
                     for (int j = 0; j < sectors - 1; ++j)
                     {
                         fat.AddSector((uint)(index + j + 1));
                     }
-                    fat.AddSector(0xFFFFFFFE);
+                    if (sectors > 0)
+                        fat.AddSector(0xFFFFFFFE);
                     index += sectors;
                 }
             }
