@@ -438,7 +438,7 @@ namespace FormulaTokens
 			this.Length = 9;
 			this.Data = new byte[(int)this.Length];
 			this.Data[0] = 31;
-			double value = double.Parse(y);
+			double value = double.Parse(y, System.Globalization.CultureInfo.InvariantCulture);
 			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
 		internal override object GetValue()
@@ -447,7 +447,7 @@ namespace FormulaTokens
 		}
 		public override string ToString()
         {
-			return base.ReadDouble(1).ToString();
+			return base.ReadDouble(1).ToString(System.Globalization.CultureInfo.InvariantCulture);
 		}
 	}
 	class ArrayToken : ConstantToken {
@@ -490,11 +490,11 @@ namespace FormulaTokens
 				{
 					throw new Bytescout.XLS.XLSException("Invalid array constant");
 				}
-				this.values = new object[(int)num, (int)num2];
+				this.values = new object[(int)num2, (int)num];
 				System.Text.StringBuilder stringBuilder = new System.Text.StringBuilder();
-				for (int i = 0; i < (int)num; i++)
+				for (int i = 0; i < (int)num2; i++)
 				{
-					for (int j = 0; j < (int)num2; j++)
+					for (int j = 0; j < (int)num; j++)
 					{
 						ushort entryStart = num3;
 						switch (this.Data[(int)num3])
@@ -503,7 +503,7 @@ namespace FormulaTokens
 								num3 = (ushort)(num3 + 9);
 								break;
 							case 1:
-								stringBuilder.Append(BitConverter.ToDouble(this.Data, (int)(num3 + 1)));
+								stringBuilder.Append(BitConverter.ToDouble(this.Data, (int)(num3 + 1)).ToString(System.Globalization.CultureInfo.InvariantCulture));
 								this.values[i, j] = BitConverter.ToDouble(this.Data, (int)(num3 + 1));
 								num3 = (ushort)(num3 + 9);
 								break;
@@ -550,12 +550,12 @@ namespace FormulaTokens
 						}
 						// Items are shown comma-separated within a row and rows separated by
 						// semicolons, e.g. {1,2;3,4}.
-						if (j < (int)(num2 - 1))
+						if (j < (int)(num - 1))
 						{
 							stringBuilder.Append(",");
 						}
 					}
-					if (i < (int)(num - 1))
+					if (i < (int)(num2 - 1))
 					{
 						stringBuilder.Append(";");
 					}
