@@ -358,7 +358,7 @@ namespace FormulaTokens
                ,new XLSFunc("LOOKUP",2,3)
                ,new XLSFunc("INDEX",2,4)
                ,new XLSFunc("REPT",2)
-               ,new XLSFunc("MID ",3)
+               ,new XLSFunc("MID",3)
                ,new XLSFunc("LEN",1)
                ,new XLSFunc("VALUE",1)
                ,new XLSFunc("TRUE")
