@@ -152,9 +152,9 @@ namespace FormulaTokens
 			object right = ((arg1 is OperandToken) ? ((OperandToken)arg1).GetValue() : arg1);
 			object left = ((arg2 is OperandToken) ? ((OperandToken)arg2).GetValue() : arg2);
 			// Equality uses Equals on the boxed values, so 1 (int) and 1.0 (double) compare
-			// unequal, unlike the numeric conversion used by the ordering operators. A null right
-			// operand throws here.
-			return right.Equals(left);
+			// unequal, unlike the numeric conversion used by the ordering operators. A null on
+			// either side yields a boolean.
+			return object.Equals(right, left);
 		}
 		public override string ToString()
 		{
@@ -217,7 +217,7 @@ namespace FormulaTokens
 		{
 			object right = ((arg1 is OperandToken) ? ((OperandToken)arg1).GetValue() : arg1);
 			object left = ((arg2 is OperandToken) ? ((OperandToken)arg2).GetValue() : arg2);
-			// Unlike EqualOperator, this uses the static object.Equals, so it tolerates null on
+			// Like EqualOperator, this uses the static object.Equals, so it tolerates null on
 			// either side.
 			return !object.Equals(left, right);
 		}
@@ -1110,6 +1110,7 @@ namespace FormulaTokens
 		}
 		internal FunctionBaseToken(byte y) : base(y)
 		{
+			base.TokenKind = Bytescout.XLS.Formula.TokenTypes.FunctionOperator;
 		}
 	}
 
@@ -1136,6 +1137,7 @@ namespace FormulaTokens
 			this.Data = new byte[3];
 			this.Data[0] = 65;
 			System.BitConverter.GetBytes(nameIndex).CopyTo(this.Data, 1);
+			this.nameIndex = nameIndex;
 		}
 	}
 
@@ -1151,9 +1153,9 @@ namespace FormulaTokens
 			}
 			set
 			{
-				// Only the buffer is written. The nArg field that the getter reads is not updated,
-				// so the getter keeps returning the value read when the token was built.
+				// The buffer and the nArg field that the getter reads are both updated.
 				this.Data[this.Offset + 1] = value;
+				this.nArg = value;
 			}
 		}
 		public ushort FuncIndex
@@ -1179,6 +1181,7 @@ namespace FormulaTokens
 			// The index is written at byte 2. Byte 1, the argument count, stays 0 until NArguments
 			// is set.
 			System.BitConverter.GetBytes(nameIndex).CopyTo(this.Data, 2);
+			this.nameIndex = nameIndex;
 		}
 	}
 
@@ -1247,11 +1250,11 @@ namespace FormulaTokens
 			{
 				this.Length += 2;
 			}
-			// The mask 65 tests bits 0 and 6 together. When both are set, 2 more bytes are added
-			// on top of the 2 each already added.
+			// The mask 65 tests bits 0 and 6 together. When both are set, they share one 2-byte
+			// payload, so 2 of the bytes added for them are taken back.
 			if ((this.compareType & 65) == 65)
 			{
-				this.Length += 2;
+				this.Length -= 2;
 			}
 		}
 		public byte TypeFlag
