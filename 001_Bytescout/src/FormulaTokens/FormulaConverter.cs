@@ -552,6 +552,13 @@ namespace FormulaTokens
             else
                 return o;
         }
+        static private bool FollowsOperand(string formula, int i)
+        {
+            int j = i - 1;
+            while (j >= 0 && formula[j] == ' ')
+                j--;
+            return j >= 0 && (formula[j] == ')' || !IsDelimiter(formula[j]));
+        }
         static private bool IsDelimiter(char c)
         {
             for (int i = 0; i < Delimiters.Length; i++)
@@ -949,7 +956,8 @@ namespace FormulaTokens
             }
         }
         /// <summary>
-        /// Letters are read as base-26 digits with 'A' as 0, and the result is a byte. For example,
+        /// Letters are read as base-26 digits with 'A' as 1, except the last letter where 'A' is 0,
+        /// and the result is a byte. For example,
         /// "C" gives 2. Values above 255 wrap.
         /// </summary>
         static internal byte ColumnLetterToIndex(string column)
@@ -959,7 +967,7 @@ namespace FormulaTokens
 			
 			for(int i = column.Length; i > 0 ;i--)
             {
-                count += (byte)(((byte)column[i - 1]-z) * Math.Pow(26,(column.Length - i)));
+                count += (byte)(((byte)column[i - 1]-z + (i < column.Length ? 1 : 0)) * Math.Pow(26,(column.Length - i)));
             }
 			return count;
 		}
@@ -1029,7 +1037,7 @@ namespace FormulaTokens
                         token_out = new BoolToken(false);
                         return true;
                     }
-                    break;
+                    goto default;
                 case 'T':
                 case 't':
                     if (token.ToUpper() == "TRUE")
@@ -1037,7 +1045,7 @@ namespace FormulaTokens
                         token_out = new BoolToken(true);
                         return true;
                     }
-                    break;
+                    goto default;
                 default:
                     // Numbers that fit in Int16 become integer tokens. Others, including "40000"
                     // or "1.5", fall back to a double token through ParseDouble.
@@ -1297,6 +1305,13 @@ namespace FormulaTokens
 
             for (int i = 0; i < formula.Length; i++)
             {
+                // A string, array or error literal right after a function's '(' counts as its
+                // first argument.
+                if (fine && (formula[i] == '\"' || formula[i] == '{' || formula[i] == '#') && fArgumentsCount.Count > 0)
+                {
+                    fArgumentsCount.Push((byte)(fArgumentsCount.Pop() + 1));
+                    fine = false;
+                }
                 switch (formula[i])
                 {
                     // String, array and error literals are read first and move i past the literal.
@@ -1369,15 +1384,15 @@ namespace FormulaTokens
                     {
                         case '+':
                             // '+' and '-' are binary only if an operand was just read or the
-                            // previous character is ')'. Otherwise they are unary, so "-A1" is
-                            // negation while "B1-A1" is subtraction.
-                            if (text.Length > 0 || (i > 0 && formula[i - 1] == ')'))
+                            // previous non-space character is ')' or ends an operand. Otherwise
+                            // they are unary, so "-A1" is negation while "B1-A1" is subtraction.
+                            if (text.Length > 0 || FollowsOperand(formula, i))
                                 token = new AddToken();
                             else
                                 token = new UnaryPlusOperator();
                             break;
                         case '-':
-                            if (text.Length > 0 || (i > 0 && formula[i - 1] == ')'))
+                            if (text.Length > 0 || FollowsOperand(formula, i))
                                 token = new SubtractToken();
                             else
                                 token = new NegateOperator();
@@ -1442,10 +1457,12 @@ namespace FormulaTokens
                     if (text.Length > 0)
                     {
                         // Text directly before '(' is treated as a function name. A name not in
-                        // FunctionTable leaves the text to be dropped without a token.
+                        // FunctionTable throws.
                         if (token != null && token.Code == BIFFTOKENCODE.tOpenParen)
                         {
-                            int index = FindFunction(text.ToString());
+                            int index = FindFunction(text.ToString().ToUpperInvariant());
+                            if (index < 0)
+                                throw new XLSFormulaException("Error parsing formula");
                             if (index > -1)
                             {
                                 // A fixed-argument token is used only for functions that always
@@ -1680,7 +1697,7 @@ namespace FormulaTokens
             new XLSFunc("COS", 1), new XLSFunc("TAN", 1), new XLSFunc("ARCTAN", 1), new XLSFunc("PI"),
             new XLSFunc("SQRT", 1), new XLSFunc("EXP", 1), new XLSFunc("LN", 1), new XLSFunc("LOG10", 1),
             new XLSFunc("ABS", 1), new XLSFunc("INT", 1), new XLSFunc("SIGN", 1), new XLSFunc("ROUND", 2),
-            new XLSFunc("LOOKUP", 2, 3), new XLSFunc("INDEX", 2, 4), new XLSFunc("REPT", 2), new XLSFunc("MID ", 3),
+            new XLSFunc("LOOKUP", 2, 3), new XLSFunc("INDEX", 2, 4), new XLSFunc("REPT", 2), new XLSFunc("MID", 3),
             new XLSFunc("LEN", 1), new XLSFunc("VALUE", 1), new XLSFunc("TRUE"), new XLSFunc("FALSE"),
             new XLSFunc("AND", 1, 30), new XLSFunc("OR", 1, 30), new XLSFunc("NOT", 1), new XLSFunc("MOD", 2),
             new XLSFunc("DCOUNT", 2, 3), new XLSFunc("DSUM", 3, 3), new XLSFunc("DAVERAGE", 3, 3), new XLSFunc("DMIN", 3, 3),
