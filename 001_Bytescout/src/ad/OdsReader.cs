@@ -163,6 +163,10 @@ namespace ad
 					}
 					break;
 				default:
+					if (xmlAttribute2 == null)
+					{
+						xmlAttribute2 = xmlNode1.Attributes["office:" + value + "-value"];
+					}
 					if (xmlAttribute2 != null)
 					{
 						worksheet4.Cell(int2, int3).Value = xmlAttribute2.Value;
