@@ -179,6 +179,21 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Formula_text_is_compiled_with_its_columns_spaces_and_function_names()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Calcul");
+            sheet.Cell(0, 0).Formula = "=F1 + AA1";
+            sheet.Cell(1, 0).Formula = "=mid(T1,1,2)";
+            sheet.Cell(2, 0).Formula = "=CONCATENATE(\"a\",T1)";
+
+            var read = new HSSFWorkbook(new MemoryStream(Save(document))).GetSheetAt(0);
+            Assert.Equal("F1+AA1", read.GetRow(0).GetCell(0).CellFormula);
+            Assert.Equal("MID(T1,1,2)", read.GetRow(1).GetCell(0).CellFormula);
+            Assert.Equal("CONCATENATE(\"a\",T1)", read.GetRow(2).GetCell(0).CellFormula);
+        }
+
+        [Fact]
         public void Each_cell_type_is_written_as_its_record()
         {
             XLSDocument document = new XLSDocument();

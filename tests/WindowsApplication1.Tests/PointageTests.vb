@@ -1,11 +1,13 @@
 Imports System.Reflection
 Imports WindowsApplication1.My.MyProject
+Imports System.IO.Compression
 Imports NPOI.HSSF.UserModel
+Imports NPOI.XSSF.UserModel
 
 ''' <summary>
 ''' Scoring a race (pointage): sail numbers typed into the scoring box as its key handler takes
 ''' them and a double click in the ranking; corrections (insert, replace, delete, undo the last);
-''' imports (paste, .txt, .xls column A); the end of the race. A UI timer plays the user at each
+''' imports (paste, .txt, .xls and .xlsx column A); the end of the race. A UI timer plays the user at each
 ''' modal window: the file dialog gets the path, the input box the text, message boxes the queued
 ''' answer, else Yes where offered, else OK.
 ''' </summary>
@@ -142,9 +144,15 @@ Public Class PointageTests
         feuille.CreateRow(3).CreateCell(0).SetCellValue("7") ' after an empty cell: not read
         Using s = File.Create(fichier) : classeur.Write(s) : End Using
         f.FormatXlsToolStripMenuItem.PerformClick()
+        fichier = Path.Combine(dossier, "passages.xlsx") ' numbers only, so no shared strings part
+        Dim xlsx As New XSSFWorkbook()
+        xlsx.CreateSheet("passages").CreateRow(0).CreateCell(0).SetCellValue(7.0)
+        Using s = File.Create(fichier) : xlsx.Write(s) : End Using
+        Using zip As New ZipArchive(File.Open(fichier, FileMode.Open), ZipArchiveMode.Update) : zip.GetEntry("xl/sharedStrings.xml").Delete() : End Using
+        f.FormatXlsToolStripMenuItem.PerformClick()
 
-        Assert.Equal({"3", "1", "2", "3", "3", "1"}, Passages())
-        Assert.Equal({"7 3", "F12 2", inscrits(5, 2) & " 1"}, Classement())
+        Assert.Equal({"3", "1", "2", "3", "3", "1", "3"}, Passages())
+        Assert.Equal({"7 4", "F12 2", inscrits(5, 2) & " 1"}, Classement())
     End Sub
 
     <Fact>
