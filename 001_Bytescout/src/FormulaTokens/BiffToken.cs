@@ -93,10 +93,8 @@ namespace FormulaTokens
 					return new NegateOperator(y, @as);
 				case BIFFTOKENCODE.tPercent:
 					return new PercentOperator(y, @as);
-				// The parenthesis token maps to MissingArgumentToken, a different class from
-				// MissingArgToken used for tMissArg.
 				case BIFFTOKENCODE.tParen:
-					return new MissingArgumentToken(y, @as);
+					return new ParenthesisToken(y, @as);
 				case BIFFTOKENCODE.tMissArg:
 					return new MissingArgToken(y, @as);
 				case BIFFTOKENCODE.tStr:

@@ -1201,12 +1201,12 @@ namespace FormulaTokens
 		}
 	}
 
-	internal class MissingArgumentToken : SpecialTokenBase
+	internal class ParenthesisToken : SpecialTokenBase
 	{
-		internal MissingArgumentToken(byte[] y, ushort x) : base(y, x)
+		internal ParenthesisToken(byte[] y, ushort x) : base(y, x)
 		{
 		}
-		internal MissingArgumentToken() : base(21)
+		internal ParenthesisToken() : base(21)
 		{
 		}
 	}

@@ -1546,9 +1546,9 @@ namespace FormulaTokens
                             else
                             {
                                 // A ')' that closes a plain parenthesis outputs a
-                                // MissingArgumentToken, and the continue skips the rest of this
+                                // ParenthesisToken, and the continue skips the rest of this
                                 // pass.
-                                rpn.AddRange(new MissingArgumentToken().ToByteList());
+                                rpn.AddRange(new ParenthesisToken().ToByteList());
                                 continue;//continue, not to push ')' token
                             }
                         }
