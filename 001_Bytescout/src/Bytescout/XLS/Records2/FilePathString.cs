@@ -22,14 +22,14 @@ namespace Bytescout.XLS.Records2 {
         public string Value {
             get {
                 System.Text.StringBuilder result = new System.Text.StringBuilder();
-                uint begin = (this.IsMultiByte ? ((uint)((this.ig + this.HeadSize + 2))) : ((uint)((this.ig + this.HeadSize + 1))));
-                switch (this.IsMultiByte ? System.BitConverter.ToUInt16(this.ie, ((int)((this.ig + this.HeadSize)))) : this.ie[((int)((this.ig + this.HeadSize)))]) {
+                uint begin = (this.IsMultiByte ? ((uint)((this.offset + this.HeadSize + 2))) : ((uint)((this.offset + this.HeadSize + 1))));
+                switch (this.IsMultiByte ? System.BitConverter.ToUInt16(this.buffer, ((int)((this.offset + this.HeadSize)))) : this.buffer[((int)((this.offset + this.HeadSize)))]) {
                     case 1:
                         int r;
                         bool fDrive = false;
                         bool bUNCs = false;
                         for (int i = 0; i < (this.IsMultiByte ? (this.ByteCount - 2) / 2 : this.ByteCount - 1); i++) {
-                            r = this.IsMultiByte ? (System.BitConverter.ToUInt16(this.ie, ((int)((begin + (i * 2)))))) : (this.ie[begin + i]);
+                            r = this.IsMultiByte ? (System.BitConverter.ToUInt16(this.buffer, ((int)((begin + (i * 2)))))) : (this.buffer[begin + i]);
                             string strChr;
                             switch (r) {
                                 case 1:
@@ -67,12 +67,12 @@ namespace Bytescout.XLS.Records2 {
                         }
                         break;
                     case 2:
-                        result.Append((this.IsMultiByte ? Encoding.Unicode.GetString(this.ie, ((int)(begin)), ((int)(this.ByteCount)) - 2) 
-                                        : Encoding.Default.GetString(this.ie, ((int)(begin)), ((int)(this.ByteCount)) - 1)));
+                        result.Append((this.IsMultiByte ? Encoding.Unicode.GetString(this.buffer, ((int)(begin)), ((int)(this.ByteCount)) - 2) 
+                                        : Encoding.Default.GetString(this.buffer, ((int)(begin)), ((int)(this.ByteCount)) - 1)));
                         break;
                     default:
-                        result.Append((this.IsMultiByte ? Encoding.Unicode.GetString(this.ie, ((int)((this.ig + this.HeadSize))), ((int)(this.ByteCount))) 
-                                        : Encoding.Default.GetString(this.ie, ((int)((this.ig + this.HeadSize))), ((int)(this.ByteCount)))));
+                        result.Append((this.IsMultiByte ? Encoding.Unicode.GetString(this.buffer, ((int)((this.offset + this.HeadSize))), ((int)(this.ByteCount))) 
+                                        : Encoding.Default.GetString(this.buffer, ((int)((this.offset + this.HeadSize))), ((int)(this.ByteCount)))));
                         break;
                 }
                 return result.ToString();   

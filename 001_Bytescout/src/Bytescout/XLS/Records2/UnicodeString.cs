@@ -11,10 +11,10 @@ namespace Bytescout.XLS.Records2 {
     internal class UnicodeString {
 
         /// <summary>Buffer holding the string.</summary>
-        protected byte[] ie;
+        protected byte[] buffer;
 
         /// <summary>Offset of the string's first byte in the buffer.</summary>
-        protected uint ig;
+        protected uint offset;
 
         private uint characterCount;
         private byte options;
@@ -32,8 +32,8 @@ namespace Bytescout.XLS.Records2 {
         /// A string with a 16-bit (Size16b) or 8-bit character count.
         /// </summary>
         public UnicodeString(byte[] bytes, uint offset, bool Size16b) {
-            this.ie = bytes;
-            this.ig = offset;
+            this.buffer = bytes;
+            this.offset = offset;
             if (Size16b) {
                 this.characterCount = BitConverter.ToUInt16(bytes, (int)offset);
                 this.countSize = 2;
@@ -49,8 +49,8 @@ namespace Bytescout.XLS.Records2 {
         /// A string without a character count field: the count is given.
         /// </summary>
         public UnicodeString(byte[] bytes, uint offset, ushort CharCount) {
-            this.ie = bytes;
-            this.ig = offset;
+            this.buffer = bytes;
+            this.offset = offset;
             this.characterCount = CharCount;
             this.countSize = 0;
             this.options = bytes[offset];
@@ -77,7 +77,7 @@ namespace Bytescout.XLS.Records2 {
 
         /// <summary>Number of formatting runs.</summary>
         private ushort FormatCount {
-            get { return this.HasFormatting ? BitConverter.ToUInt16(this.ie, (int)(this.ig + this.countSize + 1)) : (ushort)0; }
+            get { return this.HasFormatting ? BitConverter.ToUInt16(this.buffer, (int)(this.offset + this.countSize + 1)) : (ushort)0; }
         }
 
         /// <summary>Size in bytes of the extended string.</summary>
@@ -86,7 +86,7 @@ namespace Bytescout.XLS.Records2 {
                 if (!this.HasExtString) {
                     return 0;
                 }
-                return BitConverter.ToUInt32(this.ie, (int)(this.ig + this.countSize + 1 + (this.HasFormatting ? 2 : 0)));
+                return BitConverter.ToUInt32(this.buffer, (int)(this.offset + this.countSize + 1 + (this.HasFormatting ? 2 : 0)));
             }
         }
 
@@ -113,11 +113,11 @@ namespace Bytescout.XLS.Records2 {
         public string Value {
             get {
                 if (this.value == null) {
-                    int start = (int)(this.ig + this.HeadSize);
+                    int start = (int)(this.offset + this.HeadSize);
                     // Compressed characters are the low bytes of UTF-16 code units.
                     this.value = this.IsMultiByte
-                        ? Encoding.Unicode.GetString(this.ie, start, (int)this.ByteCount)
-                        : Encoding.GetEncoding(28591).GetString(this.ie, start, (int)this.ByteCount);
+                        ? Encoding.Unicode.GetString(this.buffer, start, (int)this.ByteCount)
+                        : Encoding.GetEncoding(28591).GetString(this.buffer, start, (int)this.ByteCount);
                 }
                 return this.value;
             }
@@ -129,11 +129,11 @@ namespace Bytescout.XLS.Records2 {
         public Bytescout.XLS.Records.FormattingRun[] FormattingRuns {
             get {
                 Bytescout.XLS.Records.FormattingRun[] runs = new Bytescout.XLS.Records.FormattingRun[this.FormatCount];
-                int position = (int)(this.ig + this.HeadSize + this.ByteCount);
+                int position = (int)(this.offset + this.HeadSize + this.ByteCount);
                 for (int i = 0; i < runs.Length; i++) {
                     runs[i] = new Bytescout.XLS.Records.FormattingRun(
-                        BitConverter.ToUInt16(this.ie, position + i * 4),
-                        BitConverter.ToUInt16(this.ie, position + i * 4 + 2));
+                        BitConverter.ToUInt16(this.buffer, position + i * 4),
+                        BitConverter.ToUInt16(this.buffer, position + i * 4 + 2));
                 }
                 return runs;
             }
