@@ -3,8 +3,8 @@ using System.IO;
 using Bytescout.XLS.BaseClasses;
 using Bytescout.XLS.Constants;
 using Bytescout.MSCompoundFile;
-using aa;
-using ad;
+using App.Csv;
+using App.Ods;
 using App.Xlsx;
 
 namespace Bytescout.XLS

@@ -2,7 +2,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Text;
 
-namespace aa
+namespace App.Csv
 {
 	/// <summary>
 	/// Reads a comma separated file into a workbook of one sheet, each field as the text of its

@@ -4,7 +4,7 @@ using System.Xml;
 using Ionic.Utils.Zip;
 
 
-namespace ad
+namespace App.Ods
 {
 	internal class OdsReader : IDisposable
 	{
