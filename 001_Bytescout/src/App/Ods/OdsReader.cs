@@ -53,7 +53,7 @@ namespace App.Ods
 		}
 		public Bytescout.XLS.XLSWorkBook ReadWorkbook()
 		{
-			Bytescout.XLS.XLSWorkBook xLSWorkBook = new Bytescout.XLS.XLSWorkBook();
+			Bytescout.XLS.XLSWorkBook workbook = new Bytescout.XLS.XLSWorkBook();
 			XmlDocument xmlDocument = new XmlDocument();
 			xmlDocument.XmlResolver = null;
 			System.IO.FileStream fileStream = new System.IO.FileStream(extractDirectory + "\\content.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read);
@@ -84,21 +84,21 @@ namespace App.Ods
 			namespaceManager.AddNamespace("xsi", "http://www.w3.org/2001/XMLSchema-instance");
 			namespaceManager.AddNamespace("manifest", "urn:oasis:names:tc:opendocument:xmlns:manifest:1.0");
 			namespaceManager.AddNamespace("chart", "urn:oasis:names:tc:opendocument:xmlns:chart:1.0");
-			XmlNode xmlNode = xmlDocument["office:document-content"]["office:automatic-styles"];
+			XmlNode stylesNode = xmlDocument["office:document-content"]["office:automatic-styles"];
 			XmlNodeList xmlNodeList = xmlDocument.GetElementsByTagName("table:table");
 			
 			foreach(XmlNode item in xmlNodeList)
 			{
-				xLSWorkBook.Worksheets.Add(item.Attributes["table:name"].Value);
-				ReadTable(item, xLSWorkBook.Worksheets[xLSWorkBook.Worksheets.Count - 1]);
+				workbook.Worksheets.Add(item.Attributes["table:name"].Value);
+				ReadTable(item, workbook.Worksheets[workbook.Worksheets.Count - 1]);
 			}
 
 			fileStream.Close();
-			return xLSWorkBook;
+			return workbook;
 		}
-		private void ReadTable(XmlNode xmlNode1, Bytescout.XLS.Worksheet worksheet2)
+		private void ReadTable(XmlNode tableNode, Bytescout.XLS.Worksheet worksheet)
 		{
-			XmlNodeList xmlNodeList = xmlNode1.SelectNodes("child::table:table-row", namespaceManager);
+			XmlNodeList xmlNodeList = tableNode.SelectNodes("child::table:table-row", namespaceManager);
 			XmlAttribute xmlAttribute;
 			int n = 0;
 			for(int i=0; i<xmlNodeList.Count; i++)
@@ -106,7 +106,7 @@ namespace App.Ods
 				xmlAttribute = xmlNodeList[i].Attributes["table:number-rows-repeated"];
 				if(xmlAttribute == null)
 				{
-					ReadRow(xmlNodeList[i], n, worksheet2);
+					ReadRow(xmlNodeList[i], n, worksheet);
 					n++;
 				}
 				else
@@ -114,15 +114,15 @@ namespace App.Ods
 					int num = int.Parse(xmlAttribute.Value);
 					for (int j = 0; j < num; j++)
 					{
-						ReadRow(xmlNodeList[i], n, worksheet2);
+						ReadRow(xmlNodeList[i], n, worksheet);
 						n++;
 					}
 				}
 			}
 		}
-		private void ReadRow(XmlNode xmlNode1, int int2, Bytescout.XLS.Worksheet worksheet3)
+		private void ReadRow(XmlNode rowNode, int row, Bytescout.XLS.Worksheet worksheet)
 		{
-			XmlNodeList xmlNodeList = xmlNode1.SelectNodes("child::table:table-cell", namespaceManager);
+			XmlNodeList xmlNodeList = rowNode.SelectNodes("child::table:table-cell", namespaceManager);
 			XmlAttribute xmlAttribute;
 			int n = 0;
 			for (int i = 0; i < xmlNodeList.Count; i++)
@@ -130,7 +130,7 @@ namespace App.Ods
 				xmlAttribute = xmlNodeList[i].Attributes["table:number-columns-repeated"];
 				if (xmlAttribute == null)
 				{
-					ReadCell(xmlNodeList[i], int2, n, worksheet3);
+					ReadCell(xmlNodeList[i], row, n, worksheet);
 					n++;
 				}
 				else
@@ -138,46 +138,46 @@ namespace App.Ods
 					int num = int.Parse(xmlAttribute.Value);
 					for (int j = 0; j < num; j++)
 					{
-						ReadCell(xmlNodeList[i], int2, n, worksheet3);
+						ReadCell(xmlNodeList[i], row, n, worksheet);
 						n++;
 					}
 				}
 			}
 		}
-		private void ReadCell(XmlNode xmlNode1, int int2, int int3, Bytescout.XLS.Worksheet worksheet4)
+		private void ReadCell(XmlNode cellNode, int row, int column, Bytescout.XLS.Worksheet worksheet)
 		{
-			XmlAttribute xmlAttribute = xmlNode1.Attributes["office:value-type"];
-			XmlAttribute xmlAttribute2 = xmlNode1.Attributes["office:value"];
-			if (xmlAttribute != null)
+			XmlAttribute typeAttribute = cellNode.Attributes["office:value-type"];
+			XmlAttribute valueAttribute = cellNode.Attributes["office:value"];
+			if (typeAttribute != null)
 			{
-				string value;
-				XmlNode xmlNode;
-				switch (value=xmlAttribute.Value)
+				string type;
+				XmlNode paragraph;
+				switch (type=typeAttribute.Value)
 				{
 				case "string":
-					xmlNode = xmlNode1.SelectSingleNode("text:p", namespaceManager);
-					if (xmlNode != null)
+					paragraph = cellNode.SelectSingleNode("text:p", namespaceManager);
+					if (paragraph != null)
 					{
-						worksheet4.Cell(int2, int3).Value = xmlNode.InnerText;
+						worksheet.Cell(row, column).Value = paragraph.InnerText;
 						return;
 					}
 					break;
 				default:
-					if (xmlAttribute2 == null)
+					if (valueAttribute == null)
 					{
-						xmlAttribute2 = xmlNode1.Attributes["office:" + value + "-value"];
+						valueAttribute = cellNode.Attributes["office:" + type + "-value"];
 					}
-					if (xmlAttribute2 != null)
+					if (valueAttribute != null)
 					{
-						worksheet4.Cell(int2, int3).Value = xmlAttribute2.Value;
+						worksheet.Cell(row, column).Value = valueAttribute.Value;
 						return;
 					}
 					break;
 				}
 			}
-			else if (xmlAttribute2 != null)
+			else if (valueAttribute != null)
 			{
-				worksheet4.Cell(int2, int3).Value = xmlAttribute2.Value;
+				worksheet.Cell(row, column).Value = valueAttribute.Value;
 				return;
 			}
 		}
