@@ -31,150 +31,150 @@ namespace FormulaTokens
 		/// Builds a token from its code only, for tokens created in code rather than read from a
 		/// buffer.
 		/// </summary>
-		internal BiffToken(byte y)
+		internal BiffToken(byte code)
         {
 			Offset = 0;
-			Code = (BIFFTOKENCODE)y;
+			Code = (BIFFTOKENCODE)code;
 		}
 
-		protected BiffToken(byte[] y, ushort @as)
+		protected BiffToken(byte[] data, ushort offset)
         {
-			Data = y;
-			Offset = @as;
-			Code = (BIFFTOKENCODE)y[(int)Offset];
+			Data = data;
+			Offset = offset;
+			Code = (BIFFTOKENCODE)data[(int)Offset];
 		}
 
 		/// <summary>
 		/// Chooses the token class from the byte at the offset. The R, V and A code variants share
 		/// one class, and unknown codes fall back to a plain one-byte token.
 		/// </summary>
-		public static BiffToken Create(byte[] y, ushort @as)
+		public static BiffToken Create(byte[] data, ushort offset)
         {
-			byte by = y[(int)@as];
+			byte by = data[(int)offset];
 			switch ((BIFFTOKENCODE)by)
 			{
 				case BIFFTOKENCODE.tExp:
-					return new ExpToken(y, @as);
+					return new ExpToken(data, offset);
 				case BIFFTOKENCODE.tTbl:
-					return new TableToken(y, @as);
+					return new TableToken(data, offset);
 				case BIFFTOKENCODE.tAdd:
-					return new AddToken(y, @as);
+					return new AddToken(data, offset);
 				case BIFFTOKENCODE.tSub:
-					return new SubtractToken(y, @as);
+					return new SubtractToken(data, offset);
 				case BIFFTOKENCODE.tMul:
-					return new MultiplyOperator(y, @as);
+					return new MultiplyOperator(data, offset);
 				case BIFFTOKENCODE.tDiv:
-					return new DivideOperator(y, @as);
+					return new DivideOperator(data, offset);
 				case BIFFTOKENCODE.tPower:
-					return new PowerOperator(y, @as);
+					return new PowerOperator(data, offset);
 				case BIFFTOKENCODE.tConcat:
-					return new ConcatOperator(y, @as);
+					return new ConcatOperator(data, offset);
 				case BIFFTOKENCODE.tLT:
-					return new LessThanOperator(y, @as);
+					return new LessThanOperator(data, offset);
 				case BIFFTOKENCODE.tLE:
-					return new LessOrEqualOperator(y, @as);
+					return new LessOrEqualOperator(data, offset);
 				case BIFFTOKENCODE.tEQ:
-					return new EqualOperator(y, @as);
+					return new EqualOperator(data, offset);
 				case BIFFTOKENCODE.tGE:
-					return new GreaterOrEqualOperator(y, @as);
+					return new GreaterOrEqualOperator(data, offset);
 				case BIFFTOKENCODE.tGT:
-					return new GreaterThanOperator(y, @as);
+					return new GreaterThanOperator(data, offset);
 				case BIFFTOKENCODE.tNE:
-					return new NotEqualOperator(y, @as);
+					return new NotEqualOperator(data, offset);
 				case BIFFTOKENCODE.tIsect:
-					return new IntersectOperator(y, @as);
+					return new IntersectOperator(data, offset);
 				case BIFFTOKENCODE.tList:
-					return new UnionOperator(y, @as);
+					return new UnionOperator(data, offset);
 				case BIFFTOKENCODE.tRange:
-					return new RangeOperator(y, @as);
+					return new RangeOperator(data, offset);
 				case BIFFTOKENCODE.tUplus:
-					return new UnaryPlusOperator(y, @as);
+					return new UnaryPlusOperator(data, offset);
 				case BIFFTOKENCODE.tUminus:
-					return new NegateOperator(y, @as);
+					return new NegateOperator(data, offset);
 				case BIFFTOKENCODE.tPercent:
-					return new PercentOperator(y, @as);
+					return new PercentOperator(data, offset);
 				case BIFFTOKENCODE.tParen:
-					return new ParenthesisToken(y, @as);
+					return new ParenthesisToken(data, offset);
 				case BIFFTOKENCODE.tMissArg:
-					return new MissingArgToken(y, @as);
+					return new MissingArgToken(data, offset);
 				case BIFFTOKENCODE.tStr:
-					return new StringToken(y, @as);
+					return new StringToken(data, offset);
 				case BIFFTOKENCODE.tErr:
-					return new ErrorToken(y, @as);
+					return new ErrorToken(data, offset);
 				case BIFFTOKENCODE.tAttr:
-					return new AttributeToken(y, @as);
+					return new AttributeToken(data, offset);
 				case BIFFTOKENCODE.tBool:
-					return new BoolToken(y, @as);
+					return new BoolToken(data, offset);
 				case BIFFTOKENCODE.tInt:
-					return new IntToken(y, @as);
+					return new IntToken(data, offset);
 				case BIFFTOKENCODE.tNum:
-					return new NumberToken(y, @as);
+					return new NumberToken(data, offset);
 				case BIFFTOKENCODE.tArrayR:
 				case BIFFTOKENCODE.tArrayV:
 				case BIFFTOKENCODE.tArrayA:
-					return new ArrayToken(y, @as);
+					return new ArrayToken(data, offset);
 				case BIFFTOKENCODE.tFuncR:
 				case BIFFTOKENCODE.tFuncV:
 				case BIFFTOKENCODE.tFuncA:
-					return new FixedFunctionToken(y, @as);
+					return new FixedFunctionToken(data, offset);
 				case BIFFTOKENCODE.tFuncVarR:
 				case BIFFTOKENCODE.tFuncVarV:
 				case BIFFTOKENCODE.tFuncVarA:
-					return new VariableFunctionToken(y, @as);
+					return new VariableFunctionToken(data, offset);
 				case BIFFTOKENCODE.tNameR:
 				case BIFFTOKENCODE.tNameV:
 				case BIFFTOKENCODE.tNameA:
-					return new DefinedNameToken(y, @as);
+					return new DefinedNameToken(data, offset);
 				case BIFFTOKENCODE.tRefR:
 				case BIFFTOKENCODE.tRefV:
 				case BIFFTOKENCODE.tRefA:
-					return new CellReference(y, @as);
+					return new CellReference(data, offset);
 				case BIFFTOKENCODE.tAreaR:
 				case BIFFTOKENCODE.tAreaV:
 				case BIFFTOKENCODE.tAreaA:
-					return new AreaReference(y, @as);
+					return new AreaReference(data, offset);
 				case BIFFTOKENCODE.tMemAreaR:
 				case BIFFTOKENCODE.tMemAreaV:
 				case BIFFTOKENCODE.tMemAreaA:
-					return new ExtraDataToken(y, @as);
+					return new ExtraDataToken(data, offset);
 				case BIFFTOKENCODE.tRefErrR:
 				case BIFFTOKENCODE.tRefErrV:
 				case BIFFTOKENCODE.tRefErrA:
-					return new RefErrorToken(y, @as);
+					return new RefErrorToken(data, offset);
 				case BIFFTOKENCODE.tAreaErrR:
 				case BIFFTOKENCODE.tAreaErrV:
 				case BIFFTOKENCODE.tAreaErrA:
-					return new AreaErrorToken(y, @as);
+					return new AreaErrorToken(data, offset);
 				case BIFFTOKENCODE.tRefNR:
 				case BIFFTOKENCODE.tRefNV:
 				case BIFFTOKENCODE.tRefNA:
-					return new SharedCellReference(y, @as);
+					return new SharedCellReference(data, offset);
 				case BIFFTOKENCODE.tAreaNR:
 				case BIFFTOKENCODE.tAreaNV:
 				case BIFFTOKENCODE.tAreaNA:
-					return new SharedAreaReference(y, @as);
+					return new SharedAreaReference(data, offset);
 				case BIFFTOKENCODE.tNameXR:
 				case BIFFTOKENCODE.tNameXV:
 				case BIFFTOKENCODE.tNameXA:
-					return new ExternalNameToken(y, @as);
+					return new ExternalNameToken(data, offset);
 				case BIFFTOKENCODE.tRef3dR:
 				case BIFFTOKENCODE.tRef3dV:
 				case BIFFTOKENCODE.tRef3dA:
-					return new Cell3DReference(y, @as);
+					return new Cell3DReference(data, offset);
 				case BIFFTOKENCODE.tArea3dR:
 				case BIFFTOKENCODE.tArea3dV:
 				case BIFFTOKENCODE.tArea3dA:
-					return new Area3DReference(y, @as);
+					return new Area3DReference(data, offset);
 				case BIFFTOKENCODE.tRefErr3dR:
 				case BIFFTOKENCODE.tRefErr3dV:
 				case BIFFTOKENCODE.tRefErr3dA:
-					return new Ref3DErrorToken(y, @as);
+					return new Ref3DErrorToken(data, offset);
 				case BIFFTOKENCODE.tAreaErr3dR:
 				case BIFFTOKENCODE.tAreaErr3dV:
 				case BIFFTOKENCODE.tAreaErr3dA:
-					return new Area3DErrorToken(y, @as);
+					return new Area3DErrorToken(data, offset);
 				default:
-					return new BiffToken(y, @as);
+					return new BiffToken(data, offset);
 			}
 		}
 		public ushort Size
@@ -194,17 +194,17 @@ namespace FormulaTokens
 		/// <summary>
 		/// Positions are relative to the token start, so position 0 is the token code itself.
 		/// </summary>
-		public byte ReadByte(int y)
+		public byte ReadByte(int position)
         {
-			return System.Buffer.GetByte(this.Data, (int)this.Offset + y);
+			return System.Buffer.GetByte(this.Data, (int)this.Offset + position);
 		}
-		public uint ReadUInt16(ushort y)
+		public uint ReadUInt16(ushort position)
         {
-			return (uint)System.BitConverter.ToUInt16(this.Data, (int)(this.Offset + y));
+			return (uint)System.BitConverter.ToUInt16(this.Data, (int)(this.Offset + position));
 		}
-		public double ReadDouble(ushort y)
+		public double ReadDouble(ushort position)
         {
-			return System.BitConverter.ToDouble(this.Data, (int)(this.Offset + y));
+			return System.BitConverter.ToDouble(this.Data, (int)(this.Offset + position));
 		}
 		/// <summary>
 		/// Copies exactly Length bytes; for an array token this excludes the trailing value data
@@ -231,7 +231,7 @@ namespace FormulaTokens
 	/// </summary>
 	class ExpToken : BiffToken
     {
-		internal ExpToken(byte[] y, ushort @as) : base(y, @as)
+		internal ExpToken(byte[] data, ushort offset) : base(data, offset)
         {
 			this.TokenKind = TokenTypes.Special;
 			this.Length = 5;
@@ -253,34 +253,34 @@ namespace FormulaTokens
     }
 	class TableToken : ExpToken
     {
-		internal TableToken(byte[] y, ushort @as) : base(y, @as)
+		internal TableToken(byte[] data, ushort offset) : base(data, offset)
 		{
 		}
 	}
 	abstract class OperandToken : BiffToken {
 		internal abstract object GetValue();
-		internal OperandToken(byte[] y, ushort @as) : base(y, @as)
+		internal OperandToken(byte[] data, ushort offset) : base(data, offset)
         {
 			this.TokenKind = TokenTypes.Operand;
 		}
-		internal OperandToken(byte y) : base(y)
+		internal OperandToken(byte code) : base(code)
         {
 			this.TokenKind = TokenTypes.Operand;
 		}
 	}
 	abstract class ConstantToken : OperandToken
     {
-		internal ConstantToken(byte[] y, ushort @as) : base(y, @as)
+		internal ConstantToken(byte[] data, ushort offset) : base(data, offset)
         {
 			this.TokenKind = TokenTypes.ConstantOperand;
 		}
-		internal ConstantToken(byte y) : base(y)
+		internal ConstantToken(byte code) : base(code)
         {
 			this.TokenKind = TokenTypes.ConstantOperand;
 		}
 	}
 	class MissingArgToken : ConstantToken {
-		internal MissingArgToken(byte[] y, ushort @as) : base(y, @as)
+		internal MissingArgToken(byte[] data, ushort offset) : base(data, offset)
         {
 		}
 		internal override object GetValue()
@@ -294,22 +294,22 @@ namespace FormulaTokens
 	}
 	class StringToken : ConstantToken {
 		private UnicodeString stringValue;
-		internal StringToken(byte[] y, ushort @as) : base(y, @as)
+		internal StringToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			// The string starts after the code byte; the token length is the encoded string size
 			// plus that byte.
-			this.stringValue = new UnicodeString(y, @as + 1u, false);
+			this.stringValue = new UnicodeString(data, offset + 1u, false);
 			this.Length = (ushort)(this.stringValue.Size + 1u);
 		}
 		/// <summary>
 		/// Built tokens store encoded bytes but leave stringValue unset, so GetValue and ToString
 		/// need a token read from a buffer.
 		/// </summary>
-		internal StringToken(string y) : base(23)
+		internal StringToken(string text) : base(23)
         {
 			List<byte> list = new List<byte>();
 			list.Add(23);
-			list.AddRange(CellValueEncoder.EncodeShortUnicode(y));
+			list.AddRange(CellValueEncoder.EncodeShortUnicode(text));
 			this.Length = (ushort)list.Count;
 			this.Data = list.ToArray();
 		}
@@ -323,16 +323,16 @@ namespace FormulaTokens
 		}
 	}
 	class ErrorToken : ConstantToken {
-		internal ErrorToken(byte[] y, ushort @as) : base(y, @as)
+		internal ErrorToken(byte[] data, ushort offset) : base(data, offset)
         {
 			this.Length = 2;
 		}
-		internal ErrorToken(byte y) : base(28)
+		internal ErrorToken(byte errorCode) : base(28)
         {
 			this.Length = 2;
 			this.Data = new byte[(int)this.Length];
 			this.Data[0] = 28;
-			this.Data[1] = y;
+			this.Data[1] = errorCode;
 		}
 		internal override object GetValue()
         {
@@ -364,15 +364,15 @@ namespace FormulaTokens
 		}
     }
 	class BoolToken : ConstantToken {
-		internal BoolToken(byte[] y, ushort @as) : base(y, @as)
+		internal BoolToken(byte[] data, ushort offset) : base(data, offset)
         {
 			this.Length = 2;
 		}
-		internal BoolToken(bool y) : base(29) {
+		internal BoolToken(bool value) : base(29) {
 			this.Length = 2;
 			this.Data = new byte[(int)this.Length];
 			this.Data[0] = 29;
-			this.Data[1] = (byte)(y ? 1 : 0);
+			this.Data[1] = (byte)(value ? 1 : 0);
 		}
 		internal override object GetValue()
         {
@@ -389,22 +389,22 @@ namespace FormulaTokens
 		}
 	}
 	class IntToken : ConstantToken {
-		internal IntToken(byte[] y, ushort @as) : base(y, @as)
+		internal IntToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 3;
 		}
-		internal IntToken(short y) : base(30) {
+		internal IntToken(short value) : base(30) {
 			this.Length = 3;
 			this.Data = new byte[(int)this.Length];
 			this.Data[0] = 30;
-			System.BitConverter.GetBytes(y).CopyTo(this.Data, 1);
+			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
-		internal IntToken(string y) : base(30)
+		internal IntToken(string text) : base(30)
         {
 			this.Length = 3;
 			this.Data = new byte[(int)this.Length];
 			this.Data[0] = 30;
-			short value = short.Parse(y);
+			short value = short.Parse(text);
 			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
 		internal override object GetValue()
@@ -422,21 +422,21 @@ namespace FormulaTokens
 	/// Eight-byte double after the code byte, 9 bytes in all.
 	/// </summary>
 	class NumberToken : ConstantToken {
-		internal NumberToken(byte[] y, ushort @as) : base(y, @as)
+		internal NumberToken(byte[] data, ushort offset) : base(data, offset)
         {
 			this.Length = 9;
 		}
-		internal NumberToken(double y) : base(31) {
+		internal NumberToken(double value) : base(31) {
 			this.Length = 9;
 			this.Data = new byte[(int)this.Length];
 			this.Data[0] = 31;
-			System.BitConverter.GetBytes(y).CopyTo(this.Data, 1);
+			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
-		internal NumberToken(string y) : base(31) {
+		internal NumberToken(string text) : base(31) {
 			this.Length = 9;
 			this.Data = new byte[(int)this.Length];
 			this.Data[0] = 31;
-			double value = double.Parse(y, System.Globalization.CultureInfo.InvariantCulture);
+			double value = double.Parse(text, System.Globalization.CultureInfo.InvariantCulture);
 			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
 		internal override object GetValue()
@@ -457,7 +457,7 @@ namespace FormulaTokens
 		/// Only the 8-byte token is counted here; its values sit elsewhere in the buffer and are
 		/// read when AddDataPos is set.
 		/// </summary>
-		internal ArrayToken(byte[] y, ushort @as) : base(y, @as)
+		internal ArrayToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 8;
 		}
@@ -581,10 +581,10 @@ namespace FormulaTokens
 	}
 	abstract class PrecedenceToken : BiffToken {
 		internal int Precedence;
-		internal PrecedenceToken(byte[] y, ushort @as) : base(y, @as)
+		internal PrecedenceToken(byte[] data, ushort offset) : base(data, offset)
         {
 		}
-		internal PrecedenceToken(byte y) : base(y)
+		internal PrecedenceToken(byte code) : base(code)
         {
 		}
 	}
@@ -596,39 +596,39 @@ namespace FormulaTokens
 		internal StartMarkerToken() : base(240) {
 			this.Precedence = 0;
 		}
-		internal StartMarkerToken(byte y) : base(y)
+		internal StartMarkerToken(byte code) : base(code)
         {
-			this.Data = new byte[]{ y };
+			this.Data = new byte[]{ code };
 		}
 	}
 	class EndMarkerToken : PrecedenceToken {
 		internal EndMarkerToken() : base(241) {
 			this.Precedence = 1;
 		}
-		internal EndMarkerToken(byte y) : base(y)
+		internal EndMarkerToken(byte code) : base(code)
         {
 			this.Data = new byte[]
 			{
-				y
+				code
 			};
 		}
 	}
 	abstract class BinaryOperatorToken : PrecedenceToken {
 		internal abstract object Evaluate(object p0, object p1);
-		internal BinaryOperatorToken(byte[] y, ushort @as) : base(y, @as)
+		internal BinaryOperatorToken(byte[] data, ushort offset) : base(data, offset)
         {
 			this.TokenKind = TokenTypes.BinaryOperator;
 		}
-		internal BinaryOperatorToken(byte y) : base(y) {
+		internal BinaryOperatorToken(byte code) : base(code) {
 			this.Data = new byte[]
 			{
-				y
+				code
 			};
 			this.TokenKind = TokenTypes.BinaryOperator;
 		}
 	}
 	class AddToken : BinaryOperatorToken {
-		internal AddToken(byte[] y, ushort @as) : base(y, @as)
+		internal AddToken(byte[] data, ushort offset) : base(data, offset)
         {
 		}
 		internal AddToken() : base(3)
@@ -639,10 +639,10 @@ namespace FormulaTokens
 		/// Arguments arrive as the right operand first: operands are unwrapped to values and added
 		/// as doubles; a value that cannot convert throws.
 		/// </summary>
-		internal override object Evaluate(object y, object @as)
+		internal override object Evaluate(object arg1, object arg2)
         {
-			object obj = (!(y is OperandToken)) ? y : ((OperandToken)y).GetValue();
-			object value = (!(@as is OperandToken)) ? @as : ((OperandToken)@as).GetValue();
+			object obj = (!(arg1 is OperandToken)) ? arg1 : ((OperandToken)arg1).GetValue();
+			object value = (!(arg2 is OperandToken)) ? arg2 : ((OperandToken)arg2).GetValue();
 			return System.Convert.ToDouble(value) + System.Convert.ToDouble(obj);
 		}
 		public override string ToString()
@@ -651,17 +651,17 @@ namespace FormulaTokens
 		}
 	}
 	class SubtractToken : BinaryOperatorToken {
-		internal SubtractToken(byte[] y, ushort @as) : base(y, @as)
+		internal SubtractToken(byte[] data, ushort offset) : base(data, offset)
 		{
 		}
 		internal SubtractToken() : base(4)
 		{
 			this.Precedence = 4;
 		}
-		internal override object Evaluate(object y, object @as)
+		internal override object Evaluate(object arg1, object arg2)
         {
-			object obj = (!(y is OperandToken)) ? y : ((OperandToken)y).GetValue();
-			object value = (!(@as is OperandToken)) ? @as : ((OperandToken)@as).GetValue();
+			object obj = (!(arg1 is OperandToken)) ? arg1 : ((OperandToken)arg1).GetValue();
+			object value = (!(arg2 is OperandToken)) ? arg2 : ((OperandToken)arg2).GetValue();
 			return System.Convert.ToDouble(value) - System.Convert.ToDouble(obj);
 		}
 		public override string ToString()

@@ -4,7 +4,7 @@ namespace FormulaTokens
 {
 	internal class MultiplyOperator : BinaryOperatorToken
 	{
-		internal MultiplyOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal MultiplyOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal MultiplyOperator() : base(5)
@@ -28,7 +28,7 @@ namespace FormulaTokens
 
 	internal class DivideOperator : BinaryOperatorToken
 	{
-		internal DivideOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal DivideOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal DivideOperator() : base(6)
@@ -52,7 +52,7 @@ namespace FormulaTokens
 
 	internal class PowerOperator : BinaryOperatorToken
 	{
-		internal PowerOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal PowerOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal PowerOperator() : base(7)
@@ -75,7 +75,7 @@ namespace FormulaTokens
 
 	internal class ConcatOperator : BinaryOperatorToken
 	{
-		internal ConcatOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal ConcatOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal ConcatOperator() : base(8)
@@ -98,7 +98,7 @@ namespace FormulaTokens
 
 	internal class LessThanOperator : BinaryOperatorToken
 	{
-		internal LessThanOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal LessThanOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal LessThanOperator() : base(9)
@@ -119,7 +119,7 @@ namespace FormulaTokens
 
 	internal class LessOrEqualOperator : BinaryOperatorToken
 	{
-		internal LessOrEqualOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal LessOrEqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal LessOrEqualOperator() : base(10)
@@ -140,7 +140,7 @@ namespace FormulaTokens
 
 	internal class EqualOperator : BinaryOperatorToken
 	{
-		internal EqualOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal EqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal EqualOperator() : base(11)
@@ -164,7 +164,7 @@ namespace FormulaTokens
 
 	internal class GreaterOrEqualOperator : BinaryOperatorToken
 	{
-		internal GreaterOrEqualOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal GreaterOrEqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal GreaterOrEqualOperator() : base(12)
@@ -185,7 +185,7 @@ namespace FormulaTokens
 
 	internal class GreaterThanOperator : BinaryOperatorToken
 	{
-		internal GreaterThanOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal GreaterThanOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal GreaterThanOperator() : base(13)
@@ -206,7 +206,7 @@ namespace FormulaTokens
 
 	internal class NotEqualOperator : BinaryOperatorToken
 	{
-		internal NotEqualOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal NotEqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal NotEqualOperator() : base(14)
@@ -229,7 +229,7 @@ namespace FormulaTokens
 
 	internal class IntersectOperator : BinaryOperatorToken
 	{
-		internal IntersectOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal IntersectOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal override object Evaluate(object arg1, object arg2)
@@ -245,7 +245,7 @@ namespace FormulaTokens
 
 	internal class UnionOperator : BinaryOperatorToken
 	{
-		internal UnionOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal UnionOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal override object Evaluate(object arg1, object arg2)
@@ -262,7 +262,7 @@ namespace FormulaTokens
 
 	internal class RangeOperator : BinaryOperatorToken
 	{
-		internal RangeOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal RangeOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal override object Evaluate(object arg1, object arg2)
@@ -278,17 +278,17 @@ namespace FormulaTokens
 	internal abstract class UnaryOperatorToken : PrecedenceToken
 	{
 		internal abstract object Evaluate(object arg1);
-		internal UnaryOperatorToken(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal UnaryOperatorToken(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 			base.TokenKind = Bytescout.XLS.Formula.TokenTypes.UnaryOperator;
 		}
-		internal UnaryOperatorToken(global::System.Byte y) : base(y)
+		internal UnaryOperatorToken(global::System.Byte code) : base(code)
 		{
 			// Tokens built from a single code byte own a one-byte buffer of their own, holding
 			// only that code.
 			this.Data = new byte[]
 			{
-				y
+				code
 			};
 			base.TokenKind = Bytescout.XLS.Formula.TokenTypes.UnaryOperator;
 		}
@@ -296,7 +296,7 @@ namespace FormulaTokens
 
 	internal class UnaryPlusOperator : UnaryOperatorToken
 	{
-		internal UnaryPlusOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal UnaryPlusOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal UnaryPlusOperator() : base(18)
@@ -321,7 +321,7 @@ namespace FormulaTokens
 
 	internal class NegateOperator : UnaryOperatorToken
 	{
-		internal NegateOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal NegateOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal NegateOperator() : base(19)
@@ -346,7 +346,7 @@ namespace FormulaTokens
 
 	internal class PercentOperator : UnaryOperatorToken
 	{
-		internal PercentOperator(global::System.Byte[] y, global::System.UInt16 x) : base(y, x)
+		internal PercentOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
 		internal PercentOperator() : base(20)
@@ -370,7 +370,7 @@ namespace FormulaTokens
 
 	internal class DefinedNameToken : OperandToken
 	{
-		internal DefinedNameToken(byte[] y, ushort x) : base(y, x)
+		internal DefinedNameToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 5;
 		}
@@ -422,8 +422,8 @@ namespace FormulaTokens
 			{
 				// Flag bits are kept and the new column is added in. A value above 255 would spill
 				// into the flag bits.
-				uint y = (base.ReadUInt16((ushort)3) & 65280u) + value;
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 3);
+				uint word = (base.ReadUInt16((ushort)3) & 65280u) + value;
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 3);
 			}
 		}
 		public bool RelativeRow
@@ -440,8 +440,8 @@ namespace FormulaTokens
 			set
 			{
 				// The row flag is replaced and all other bits are kept.
-				uint y = (base.ReadUInt16((ushort)3) & 32767u) + (uint)(value ? 32768 : 0);
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 3);
+				uint word = (base.ReadUInt16((ushort)3) & 32767u) + (uint)(value ? 32768 : 0);
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 3);
 			}
 		}
 		public bool RelativeCol
@@ -458,8 +458,8 @@ namespace FormulaTokens
 			set
 			{
 				// The mask 49151 clears only bit 14.
-				uint y = (base.ReadUInt16((ushort)3) & 49151u) + (uint)(value ? 16384 : 0);
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 3);
+				uint word = (base.ReadUInt16((ushort)3) & 49151u) + (uint)(value ? 16384 : 0);
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 3);
 			}
 		}
 		public Bytescout.XLS.Worksheet Sheet
@@ -473,18 +473,18 @@ namespace FormulaTokens
 				this.worksheet = value;
 			}
 		}
-		internal CellReference(byte[] y, ushort x) : base(y, x)
+		internal CellReference(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 5;
 		}
-		internal CellReference(byte[] y) : base(68)
+		internal CellReference(byte[] rowCol) : base(68)
 		{
 			this.Length = 5;
 			this.Data = new byte[5];
 			this.Data[0] = 68;
 			// The caller's 4 bytes are row (2 bytes) followed by column and flags (2 bytes),
 			// copied after the code byte.
-			Array.Copy(y, 0, this.Data, 1, 4);
+			Array.Copy(rowCol, 0, this.Data, 1, 4);
 		}
 		internal override object GetValue()
 		{
@@ -543,8 +543,8 @@ namespace FormulaTokens
 			}
 			set
 			{
-				uint y = (base.ReadUInt16((ushort)5) & 65280u) + value;
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 5);
+				uint word = (base.ReadUInt16((ushort)5) & 65280u) + value;
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 5);
 			}
 		}
 		public uint LastCol
@@ -555,8 +555,8 @@ namespace FormulaTokens
 			}
 			set
 			{
-				uint y = (base.ReadUInt16((ushort)7) & 65280u) + value;
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 7);
+				uint word = (base.ReadUInt16((ushort)7) & 65280u) + value;
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 7);
 			}
 		}
 		public bool RelativeFirstRow
@@ -614,16 +614,16 @@ namespace FormulaTokens
 				this.worksheet = value;
 			}
 		}
-		internal AreaReference(byte[] y, ushort x) : base(y, x)
+		internal AreaReference(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 9;
 		}
-		internal AreaReference(byte[] y) : base(69)
+		internal AreaReference(byte[] area) : base(69)
 		{
 			this.Length = 9;
 			this.Data = new byte[9];
 			this.Data[0] = 69;
-			((Array)y).CopyTo(this.Data, 1);
+			((Array)area).CopyTo(this.Data, 1);
 		}
 		internal AreaReference(byte[] first, byte[] Last) : base(69)
 		{
@@ -713,7 +713,7 @@ namespace FormulaTokens
 				return this.itemSize;
 			}
 		}
-		internal ExtraDataToken(byte[] y, ushort x) : base(y, x)
+		internal ExtraDataToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 7;
 		}
@@ -729,7 +729,7 @@ namespace FormulaTokens
 
 	internal class RefErrorToken : OperandToken
 	{
-		internal RefErrorToken(byte[] y, ushort x) : base(y, x)
+		internal RefErrorToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 5;
 		}
@@ -745,7 +745,7 @@ namespace FormulaTokens
 
 	internal class AreaErrorToken : OperandToken
 	{
-		internal AreaErrorToken(byte[] y, ushort x) : base(y, x)
+		internal AreaErrorToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 9;
 		}
@@ -761,21 +761,21 @@ namespace FormulaTokens
 
 	internal class SharedCellReference : CellReference
 	{
-		internal SharedCellReference(byte[] y, ushort x) : base(y, x)
+		internal SharedCellReference(byte[] data, ushort offset) : base(data, offset)
 		{
 		}
 	}
 
 	internal class SharedAreaReference : AreaReference
 	{
-		internal SharedAreaReference(byte[] y, ushort x) : base(y, x)
+		internal SharedAreaReference(byte[] data, ushort offset) : base(data, offset)
 		{
 		}
 	}
 
 	internal class ExternalNameToken : OperandToken
 	{
-		internal ExternalNameToken(byte[] y, ushort x) : base(y, x)
+		internal ExternalNameToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 7;
 		}
@@ -807,7 +807,7 @@ namespace FormulaTokens
 
 	internal class Cell3DReference : OperandToken
 	{
-		internal Cell3DReference(byte[] y, ushort x) : base(y, x)
+		internal Cell3DReference(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 7;
 		}
@@ -848,8 +848,8 @@ namespace FormulaTokens
 			}
 			set
 			{
-				uint y = (base.ReadUInt16((ushort)5) & 65280u) + value;
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 5);
+				uint word = (base.ReadUInt16((ushort)5) & 65280u) + value;
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 5);
 			}
 		}
 		public bool RelativeRow
@@ -897,7 +897,7 @@ namespace FormulaTokens
 
 	internal class Area3DReference : OperandToken
 	{
-		internal Area3DReference(byte[] y, ushort x) : base(y, x)
+		internal Area3DReference(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 11;
 		}
@@ -948,8 +948,8 @@ namespace FormulaTokens
 			}
 			set
 			{
-				uint y = (base.ReadUInt16((ushort)7) & 65280u) + value;
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 7);
+				uint word = (base.ReadUInt16((ushort)7) & 65280u) + value;
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 7);
 			}
 		}
 		public uint LastCol
@@ -960,8 +960,8 @@ namespace FormulaTokens
 			}
 			set
 			{
-				uint y = (base.ReadUInt16((ushort)9) & 65280u) + value;
-				System.BitConverter.GetBytes((ushort)y).CopyTo(base.Data, this.Offset + 9);
+				uint word = (base.ReadUInt16((ushort)9) & 65280u) + value;
+				System.BitConverter.GetBytes((ushort)word).CopyTo(base.Data, this.Offset + 9);
 			}
 		}
 		public bool RelativeFirstRow
@@ -1058,7 +1058,7 @@ namespace FormulaTokens
 
 	internal class Ref3DErrorToken : OperandToken
 	{
-		internal Ref3DErrorToken(byte[] y, ushort x) : base(y, x)
+		internal Ref3DErrorToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 7;
 		}
@@ -1081,7 +1081,7 @@ namespace FormulaTokens
 
 	internal class Area3DErrorToken : OperandToken
 	{
-		internal Area3DErrorToken(byte[] y, ushort x) : base(y, x)
+		internal Area3DErrorToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 11;
 		}
@@ -1104,11 +1104,11 @@ namespace FormulaTokens
 
 	internal abstract class FunctionBaseToken : PrecedenceToken
 	{
-		internal FunctionBaseToken(byte[] y, ushort x) : base(y, x)
+		internal FunctionBaseToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			base.TokenKind = Bytescout.XLS.Formula.TokenTypes.FunctionOperator;
 		}
-		internal FunctionBaseToken(byte y) : base(y)
+		internal FunctionBaseToken(byte code) : base(code)
 		{
 			base.TokenKind = Bytescout.XLS.Formula.TokenTypes.FunctionOperator;
 		}
@@ -1124,7 +1124,7 @@ namespace FormulaTokens
 				return this.nameIndex;
 			}
 		}
-		internal FixedFunctionToken(byte[] y, ushort x) : base(y, x)
+		internal FixedFunctionToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 3;
 			// The function index is read once when the token is built. Later changes to Data are
@@ -1165,11 +1165,11 @@ namespace FormulaTokens
 				return this.nameIndex;
 			}
 		}
-		internal VariableFunctionToken(byte[] y, ushort x) : base(y, x)
+		internal VariableFunctionToken(byte[] data, ushort offset) : base(data, offset)
 		{
 			this.Length = 4;
 			// Bit 7 of the count byte is masked off, leaving an argument count of 0 to 127.
-			this.nArg = (byte)(y[x + 1] & 127);
+			this.nArg = (byte)(data[offset + 1] & 127);
 			// Bit 15 of the index word is masked off, leaving a 15-bit function index.
 			this.nameIndex = (ushort)(base.ReadUInt16((ushort)2) & 32767u);
 		}
@@ -1187,15 +1187,15 @@ namespace FormulaTokens
 
 	internal abstract class SpecialTokenBase : BiffToken
 	{
-		internal SpecialTokenBase(byte[] y, ushort x) : base(y, x)
+		internal SpecialTokenBase(byte[] data, ushort offset) : base(data, offset)
 		{
 			base.TokenKind = Bytescout.XLS.Formula.TokenTypes.Special;
 		}
-		internal SpecialTokenBase(byte y) : base(y)
+		internal SpecialTokenBase(byte code) : base(code)
 		{
 			this.Data = new byte[]
 			{
-				y
+				code
 			};
 			base.TokenKind = Bytescout.XLS.Formula.TokenTypes.Special;
 		}
@@ -1203,7 +1203,7 @@ namespace FormulaTokens
 
 	internal class ParenthesisToken : SpecialTokenBase
 	{
-		internal ParenthesisToken(byte[] y, ushort x) : base(y, x)
+		internal ParenthesisToken(byte[] data, ushort offset) : base(data, offset)
 		{
 		}
 		internal ParenthesisToken() : base(21)
@@ -1214,9 +1214,9 @@ namespace FormulaTokens
 	internal class AttributeToken : SpecialTokenBase
 	{
 		private byte compareType;
-		internal AttributeToken(byte[] y, ushort x) : base(y, x)
+		internal AttributeToken(byte[] data, ushort offset) : base(data, offset)
 		{
-			this.compareType = y[x + 1];
+			this.compareType = data[offset + 1];
 			// Length starts at 2, for the code byte and the flag byte, and each set flag below
 			// adds its payload size.
 			this.Length = 2;
