@@ -305,10 +305,10 @@ namespace FormulaTokens
 		/// Built tokens store encoded bytes but leave stringValue unset, so GetValue and ToString
 		/// need a token read from a buffer.
 		/// </summary>
-		internal StringToken(string text) : base(23)
+		internal StringToken(string text) : base((byte)BIFFTOKENCODE.tStr)
         {
 			List<byte> list = new List<byte>();
-			list.Add(23);
+			list.Add((byte)BIFFTOKENCODE.tStr);
 			list.AddRange(CellValueEncoder.EncodeShortUnicode(text));
 			this.Length = (ushort)list.Count;
 			this.Data = list.ToArray();
@@ -327,11 +327,11 @@ namespace FormulaTokens
         {
 			this.Length = 2;
 		}
-		internal ErrorToken(byte errorCode) : base(28)
+		internal ErrorToken(byte errorCode) : base((byte)BIFFTOKENCODE.tErr)
         {
 			this.Length = 2;
 			this.Data = new byte[(int)this.Length];
-			this.Data[0] = 28;
+			this.Data[0] = (byte)BIFFTOKENCODE.tErr;
 			this.Data[1] = errorCode;
 		}
 		internal override object GetValue()
@@ -368,10 +368,10 @@ namespace FormulaTokens
         {
 			this.Length = 2;
 		}
-		internal BoolToken(bool value) : base(29) {
+		internal BoolToken(bool value) : base((byte)BIFFTOKENCODE.tBool) {
 			this.Length = 2;
 			this.Data = new byte[(int)this.Length];
-			this.Data[0] = 29;
+			this.Data[0] = (byte)BIFFTOKENCODE.tBool;
 			this.Data[1] = (byte)(value ? 1 : 0);
 		}
 		internal override object GetValue()
@@ -393,17 +393,17 @@ namespace FormulaTokens
 		{
 			this.Length = 3;
 		}
-		internal IntToken(short value) : base(30) {
+		internal IntToken(short value) : base((byte)BIFFTOKENCODE.tInt) {
 			this.Length = 3;
 			this.Data = new byte[(int)this.Length];
-			this.Data[0] = 30;
+			this.Data[0] = (byte)BIFFTOKENCODE.tInt;
 			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
-		internal IntToken(string text) : base(30)
+		internal IntToken(string text) : base((byte)BIFFTOKENCODE.tInt)
         {
 			this.Length = 3;
 			this.Data = new byte[(int)this.Length];
-			this.Data[0] = 30;
+			this.Data[0] = (byte)BIFFTOKENCODE.tInt;
 			short value = short.Parse(text);
 			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
@@ -426,16 +426,16 @@ namespace FormulaTokens
         {
 			this.Length = 9;
 		}
-		internal NumberToken(double value) : base(31) {
+		internal NumberToken(double value) : base((byte)BIFFTOKENCODE.tNum) {
 			this.Length = 9;
 			this.Data = new byte[(int)this.Length];
-			this.Data[0] = 31;
+			this.Data[0] = (byte)BIFFTOKENCODE.tNum;
 			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
-		internal NumberToken(string text) : base(31) {
+		internal NumberToken(string text) : base((byte)BIFFTOKENCODE.tNum) {
 			this.Length = 9;
 			this.Data = new byte[(int)this.Length];
-			this.Data[0] = 31;
+			this.Data[0] = (byte)BIFFTOKENCODE.tNum;
 			double value = double.Parse(text, System.Globalization.CultureInfo.InvariantCulture);
 			System.BitConverter.GetBytes(value).CopyTo(this.Data, 1);
 		}
@@ -461,10 +461,10 @@ namespace FormulaTokens
 		{
 			this.Length = 8;
 		}
-		internal ArrayToken() : base(64)
+		internal ArrayToken() : base((byte)BIFFTOKENCODE.tArrayV)
         {
 			List<byte> list = new List<byte>();
-			list.Add(64);
+			list.Add((byte)BIFFTOKENCODE.tArrayV);
 			list.AddRange(new byte[7]);
 			this.Length = (ushort)list.Count;
 			this.Data = list.ToArray();
@@ -593,7 +593,7 @@ namespace FormulaTokens
 	/// below every operator, so they bound the operator stack.
 	/// </summary>
 	class StartMarkerToken : PrecedenceToken {
-		internal StartMarkerToken() : base(240) {
+		internal StartMarkerToken() : base((byte)BIFFTOKENCODE.tOpenParen) {
 			this.Precedence = 0;
 		}
 		internal StartMarkerToken(byte code) : base(code)
@@ -602,7 +602,7 @@ namespace FormulaTokens
 		}
 	}
 	class EndMarkerToken : PrecedenceToken {
-		internal EndMarkerToken() : base(241) {
+		internal EndMarkerToken() : base((byte)BIFFTOKENCODE.tCloseParen) {
 			this.Precedence = 1;
 		}
 		internal EndMarkerToken(byte code) : base(code)
@@ -631,7 +631,7 @@ namespace FormulaTokens
 		internal AddToken(byte[] data, ushort offset) : base(data, offset)
         {
 		}
-		internal AddToken() : base(3)
+		internal AddToken() : base((byte)BIFFTOKENCODE.tAdd)
         {
 			this.Precedence = 4;
 		}
@@ -654,7 +654,7 @@ namespace FormulaTokens
 		internal SubtractToken(byte[] data, ushort offset) : base(data, offset)
 		{
 		}
-		internal SubtractToken() : base(4)
+		internal SubtractToken() : base((byte)BIFFTOKENCODE.tSub)
 		{
 			this.Precedence = 4;
 		}

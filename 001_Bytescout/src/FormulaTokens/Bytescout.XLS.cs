@@ -1,5 +1,6 @@
 using System;
 using System.Text;
+using Bytescout.XLS.Formula;
 namespace FormulaTokens
 {
 	internal class MultiplyOperator : BinaryOperatorToken
@@ -7,7 +8,7 @@ namespace FormulaTokens
 		internal MultiplyOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal MultiplyOperator() : base(5)
+		internal MultiplyOperator() : base((byte)BIFFTOKENCODE.tMul)
 		{
 			this.Precedence = 5;
 		}
@@ -31,7 +32,7 @@ namespace FormulaTokens
 		internal DivideOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal DivideOperator() : base(6)
+		internal DivideOperator() : base((byte)BIFFTOKENCODE.tDiv)
 		{
 			this.Precedence = 5;
 		}
@@ -55,7 +56,7 @@ namespace FormulaTokens
 		internal PowerOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal PowerOperator() : base(7)
+		internal PowerOperator() : base((byte)BIFFTOKENCODE.tPower)
 		{
 			this.Precedence = 6;
 		}
@@ -78,7 +79,7 @@ namespace FormulaTokens
 		internal ConcatOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal ConcatOperator() : base(8)
+		internal ConcatOperator() : base((byte)BIFFTOKENCODE.tConcat)
 		{
 			this.Precedence = 3;
 		}
@@ -101,7 +102,7 @@ namespace FormulaTokens
 		internal LessThanOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal LessThanOperator() : base(9)
+		internal LessThanOperator() : base((byte)BIFFTOKENCODE.tLT)
 		{
 			this.Precedence = 2;
 		}
@@ -122,7 +123,7 @@ namespace FormulaTokens
 		internal LessOrEqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal LessOrEqualOperator() : base(10)
+		internal LessOrEqualOperator() : base((byte)BIFFTOKENCODE.tLE)
 		{
 			this.Precedence = 2;
 		}
@@ -143,7 +144,7 @@ namespace FormulaTokens
 		internal EqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal EqualOperator() : base(11)
+		internal EqualOperator() : base((byte)BIFFTOKENCODE.tEQ)
 		{
 			this.Precedence = 2;
 		}
@@ -167,7 +168,7 @@ namespace FormulaTokens
 		internal GreaterOrEqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal GreaterOrEqualOperator() : base(12)
+		internal GreaterOrEqualOperator() : base((byte)BIFFTOKENCODE.tGE)
 		{
 			this.Precedence = 2;
 		}
@@ -188,7 +189,7 @@ namespace FormulaTokens
 		internal GreaterThanOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal GreaterThanOperator() : base(13)
+		internal GreaterThanOperator() : base((byte)BIFFTOKENCODE.tGT)
 		{
 			this.Precedence = 2;
 		}
@@ -209,7 +210,7 @@ namespace FormulaTokens
 		internal NotEqualOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal NotEqualOperator() : base(14)
+		internal NotEqualOperator() : base((byte)BIFFTOKENCODE.tNE)
 		{
 			this.Precedence = 2;
 		}
@@ -299,7 +300,7 @@ namespace FormulaTokens
 		internal UnaryPlusOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal UnaryPlusOperator() : base(18)
+		internal UnaryPlusOperator() : base((byte)BIFFTOKENCODE.tUplus)
 		{
 			this.Precedence = 8;
 		}
@@ -324,7 +325,7 @@ namespace FormulaTokens
 		internal NegateOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal NegateOperator() : base(19)
+		internal NegateOperator() : base((byte)BIFFTOKENCODE.tUminus)
 		{
 			this.Precedence = 8;
 		}
@@ -349,7 +350,7 @@ namespace FormulaTokens
 		internal PercentOperator(global::System.Byte[] data, global::System.UInt16 offset) : base(data, offset)
 		{
 		}
-		internal PercentOperator() : base(20)
+		internal PercentOperator() : base((byte)BIFFTOKENCODE.tPercent)
 		{
 			this.Precedence = 7;
 		}
@@ -477,11 +478,11 @@ namespace FormulaTokens
 		{
 			this.Length = 5;
 		}
-		internal CellReference(byte[] rowCol) : base(68)
+		internal CellReference(byte[] rowCol) : base((byte)BIFFTOKENCODE.tRefV)
 		{
 			this.Length = 5;
 			this.Data = new byte[5];
-			this.Data[0] = 68;
+			this.Data[0] = (byte)BIFFTOKENCODE.tRefV;
 			// The caller's 4 bytes are row (2 bytes) followed by column and flags (2 bytes),
 			// copied after the code byte.
 			Array.Copy(rowCol, 0, this.Data, 1, 4);
@@ -618,18 +619,18 @@ namespace FormulaTokens
 		{
 			this.Length = 9;
 		}
-		internal AreaReference(byte[] area) : base(69)
+		internal AreaReference(byte[] area) : base((byte)BIFFTOKENCODE.tAreaV)
 		{
 			this.Length = 9;
 			this.Data = new byte[9];
-			this.Data[0] = 69;
+			this.Data[0] = (byte)BIFFTOKENCODE.tAreaV;
 			((Array)area).CopyTo(this.Data, 1);
 		}
-		internal AreaReference(byte[] first, byte[] Last) : base(69)
+		internal AreaReference(byte[] first, byte[] Last) : base((byte)BIFFTOKENCODE.tAreaV)
 		{
 			this.Length = 9;
 			this.Data = new byte[9];
-			this.Data[0] = 69;
+			this.Data[0] = (byte)BIFFTOKENCODE.tAreaV;
 			// The two 4-byte inputs interleave into the area layout: both rows first, then both
 			// column words. For example, first = rowA colA and Last = rowB colB give rowA rowB
 			// colA colB.
@@ -811,11 +812,11 @@ namespace FormulaTokens
 		{
 			this.Length = 7;
 		}
-		internal Cell3DReference(ushort arg_ref, byte[] arg_rowCol) : base(58)
+		internal Cell3DReference(ushort arg_ref, byte[] arg_rowCol) : base((byte)BIFFTOKENCODE.tRef3dR)
 		{
 			this.Length = 7;
 			this.Data = new byte[7];
-			this.Data[0] = 58;
+			this.Data[0] = (byte)BIFFTOKENCODE.tRef3dR;
 			// The layout is the code byte, a 2-byte sheet reference index, then the 4 row and
 			// column bytes. The position of the row and column bytes is why the accessors here
 			// read at 3 and 5.
@@ -901,11 +902,11 @@ namespace FormulaTokens
 		{
 			this.Length = 11;
 		}
-		internal Area3DReference(ushort arg_ref, byte[] arg_rowCol) : base(59)
+		internal Area3DReference(ushort arg_ref, byte[] arg_rowCol) : base((byte)BIFFTOKENCODE.tArea3dR)
 		{
 			this.Length = 11;
 			this.Data = new byte[11];
-			this.Data[0] = 59;
+			this.Data[0] = (byte)BIFFTOKENCODE.tArea3dR;
 			// The layout is the code byte, a 2-byte reference index, then 8 bytes of rows and
 			// columns in the same order as AreaReference.
 			System.BitConverter.GetBytes(arg_ref).CopyTo(this.Data, 1);
@@ -1131,11 +1132,11 @@ namespace FormulaTokens
 			// not reflected in FuncIndex.
 			this.nameIndex = (ushort)base.ReadUInt16((ushort)1);
 		}
-		internal FixedFunctionToken(ushort nameIndex) : base(65)
+		internal FixedFunctionToken(ushort nameIndex) : base((byte)BIFFTOKENCODE.tFuncV)
 		{
 			this.Length = 3;
 			this.Data = new byte[3];
-			this.Data[0] = 65;
+			this.Data[0] = (byte)BIFFTOKENCODE.tFuncV;
 			System.BitConverter.GetBytes(nameIndex).CopyTo(this.Data, 1);
 			this.nameIndex = nameIndex;
 		}
@@ -1173,11 +1174,11 @@ namespace FormulaTokens
 			// Bit 15 of the index word is masked off, leaving a 15-bit function index.
 			this.nameIndex = (ushort)(base.ReadUInt16((ushort)2) & 32767u);
 		}
-		internal VariableFunctionToken(ushort nameIndex) : base(66)
+		internal VariableFunctionToken(ushort nameIndex) : base((byte)BIFFTOKENCODE.tFuncVarV)
 		{
 			this.Length = 4;
 			this.Data = new byte[4];
-			this.Data[0] = 66;
+			this.Data[0] = (byte)BIFFTOKENCODE.tFuncVarV;
 			// The index is written at byte 2. Byte 1, the argument count, stays 0 until NArguments
 			// is set.
 			System.BitConverter.GetBytes(nameIndex).CopyTo(this.Data, 2);
@@ -1206,7 +1207,7 @@ namespace FormulaTokens
 		internal ParenthesisToken(byte[] data, ushort offset) : base(data, offset)
 		{
 		}
-		internal ParenthesisToken() : base(21)
+		internal ParenthesisToken() : base((byte)BIFFTOKENCODE.tParen)
 		{
 		}
 	}
