@@ -264,7 +264,7 @@ namespace BiffExport
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.NAME:
 						if (wb.nameRecords.Count > 0)
 						{
-							wb.externalNameRecords.Add((NameRecord2)br);
+							wb.definedNameRecords.Add((NameRecord)br);
 						}
 						break;
 					case Bytescout.XLS.Constants.BIFFRECORDTYPE.SUPBOOK:
@@ -470,27 +470,27 @@ namespace BiffExport
 								break;
 							}
 
-							if (cellEntry is NameRecord)
+							if (cellEntry is ArrayRecord)
 							{
-								if (wsh.cellNameMap == null)
+								if (wsh.arrayFormulaMap == null)
 								{
-									wsh.cellNameMap = new Dictionary<String, NameRecord>();
+									wsh.arrayFormulaMap = new Dictionary<String, ArrayRecord>();
 								}
 
-								NameRecord nameRecord = (NameRecord)cellEntry;
-								wsh.cellNameMap.Add(nameRecord.FirstRowIndex + "," + nameRecord.FirstColumnIndex, nameRecord);
+								ArrayRecord arrayRecord = (ArrayRecord)cellEntry;
+								wsh.arrayFormulaMap.Add(arrayRecord.FirstRowIndex + "," + arrayRecord.FirstColumnIndex, arrayRecord);
 								continue;
 							}
 
-							if (cellEntry is ExternalNameRecord)
+							if (cellEntry is TableOpRecord)
 							{
-								if (wsh.namedRangeMap == null)
+								if (wsh.tableOpMap == null)
 								{
-									wsh.namedRangeMap = new Dictionary<String, ExternalNameRecord>();
+									wsh.tableOpMap = new Dictionary<String, TableOpRecord>();
 								}
 
-								ExternalNameRecord externalName = (ExternalNameRecord)cellEntry;
-								wsh.namedRangeMap.Add(externalName.FirstRowIndex + "," + externalName.FirstColumnIndex, externalName);
+								TableOpRecord tableOp = (TableOpRecord)cellEntry;
+								wsh.tableOpMap.Add(tableOp.FirstRowIndex + "," + tableOp.FirstColumnIndex, tableOp);
 								continue;
 							}
 

@@ -558,9 +558,9 @@ namespace BiffExport
             FormulaTokens.TableToken referenceTablestructure = (FormulaTokens.TableToken)FormulaTokens.BiffToken.Create(sheet.Rows[rindex][index].formulaBytes, ptg);
             uint referenceTableRow = referenceTablestructure.Row;
             uint referenceTableColumn = referenceTablestructure.Col;
-            if (sheet.namedRangeMap.ContainsKey(referenceTableRow + "," + referenceTableColumn) && (rindex == referenceTableRow) && (index == referenceTableColumn))
+            if (sheet.tableOpMap.ContainsKey(referenceTableRow + "," + referenceTableColumn) && (rindex == referenceTableRow) && (index == referenceTableColumn))
             {
-                byte[] buff = sheet.namedRangeMap[referenceTableRow + "," + referenceTableColumn].GetRecordBytes();
+                byte[] buff = sheet.tableOpMap[referenceTableRow + "," + referenceTableColumn].GetRecordBytes();
                 AppendBytes(buff);
             }
         }
@@ -572,9 +572,9 @@ namespace BiffExport
                 FormulaTokens.ExpToken expressTablestructure = (FormulaTokens.ExpToken)FormulaTokens.BiffToken.Create(sheet.Rows[rindex][index].formulaBytes, ptg);
                 uint expressTableRow = expressTablestructure.Row;
                 uint expressTableColumn = expressTablestructure.Col;
-                if (sheet.cellNameMap.ContainsKey(expressTableRow + "," + expressTableColumn) && (rindex == expressTableRow) && (index == expressTableColumn))
+                if (sheet.arrayFormulaMap.ContainsKey(expressTableRow + "," + expressTableColumn) && (rindex == expressTableRow) && (index == expressTableColumn))
                 {
-                    byte[] buff = sheet.cellNameMap[expressTableRow + "," + expressTableColumn].GetRecordBytes();
+                    byte[] buff = sheet.arrayFormulaMap[expressTableRow + "," + expressTableColumn].GetRecordBytes();
                     AppendBytes(buff);
                 }
             }

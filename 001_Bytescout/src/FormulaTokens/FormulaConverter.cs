@@ -88,7 +88,7 @@ namespace FormulaTokens
                             case BIFFTOKENCODE.tNameV:
                                 // The defined-name index in the token is used directly as an index
                                 // into the owner workbook's Names collection.
-                                string name = cell.sheet.workBook.externalNameRecords[(int)((DefinedNameToken)(object)t).NameIndex].Name;
+                                string name = cell.sheet.workBook.definedNameRecords[(int)((DefinedNameToken)(object)t).NameIndex].Name;
                                 stk.Push(name);
                                 break;
                             case BIFFTOKENCODE.tArrayR:

@@ -205,7 +205,7 @@ namespace Bytescout.XLS
 			get 
 			{
                 // The token stream is read from byte offset 2. A token id of 1 there is treated as
-                // a reference to a shared formula held in cellNameMap, keyed "row,col", and that
+                // a reference to a shared formula held in arrayFormulaMap, keyed "row,col", and that
                 // formula is shown in braces.
                 ushort start = 2;
                 // Reads formulaBytes without a null check, so this getter is only usable on cells
@@ -214,8 +214,8 @@ namespace Bytescout.XLS
                 {
                     ExpToken cra = (ExpToken)BiffToken.Create(formulaBytes, start);
                     uint row = cra.Row; uint col = cra.Col;
-                    if (sheet.cellNameMap.ContainsKey(row + "," + col)) 
-                        return "{" + FormulaConverter.DecompileTokens(sheet.cellNameMap[row + "," + col].Formula, this) + "}";
+                    if (sheet.arrayFormulaMap.ContainsKey(row + "," + col)) 
+                        return "{" + FormulaConverter.DecompileTokens(sheet.arrayFormulaMap[row + "," + col].Formula, this) + "}";
                     else 
                         return "Not found";
                 }

@@ -292,8 +292,8 @@ namespace Bytescout.XLS
         private Columns fColumns;
 
         internal XLSWorkBook workBook;
-        internal Dictionary<string, Bytescout.XLS.Records2.NameRecord> cellNameMap;
-        internal Dictionary<string, Bytescout.XLS.Records2.ExternalNameRecord> namedRangeMap;
+        internal Dictionary<string, Bytescout.XLS.Records2.ArrayRecord> arrayFormulaMap;
+        internal Dictionary<string, Bytescout.XLS.Records2.TableOpRecord> tableOpMap;
         internal List<Bytescout.XLS.BaseClasses.CellRangeAddress> mergedRanges;
 
 

@@ -21,7 +21,7 @@ namespace Bytescout.XLS
         #region Public Methods
 
         internal ExternalRefTable externalSheetRecord;
-        internal List<NameRecord2> externalNameRecords;
+        internal List<NameRecord> definedNameRecords;
         internal Single dpiY;
         internal UInt32 standardWidth;
         internal Double zeroDigitWidth;
@@ -56,7 +56,7 @@ namespace Bytescout.XLS
             formats.Intern(new ExtendedFormat(default(XF_TYPE_PROT)));
             recordSet = new NumberFormatTable();
             nameRecords = new List<SupBook>();
-            externalNameRecords = new List<NameRecord2>();
+            definedNameRecords = new List<NameRecord>();
 
             //--------------------calculate zero digit width----------------------------
 

@@ -80,9 +80,9 @@ namespace Bytescout.XLS.Records2
 			case BIFFRECORDTYPE.SHRFMLA:
 				return new SharedFormulaRecord(s, t);
 			case BIFFRECORDTYPE.TABLEOP:
-				return new ExternalNameRecord(s, t);
+				return new TableOpRecord(s, t);
 			case BIFFRECORDTYPE.ARRAY:
-				return new NameRecord(s, t);
+				return new ArrayRecord(s, t);
 			case BIFFRECORDTYPE.STRING:
 				return new StringValueRecord(s, t);
 			case BIFFRECORDTYPE.FORMAT:
@@ -98,7 +98,7 @@ namespace Bytescout.XLS.Records2
 			case BIFFRECORDTYPE.EXTERNSHEET:
 				return new ExternalRefTable(s, t);
 			case BIFFRECORDTYPE.NAME:
-				return new NameRecord2(s, t);
+				return new NameRecord(s, t);
 			case BIFFRECORDTYPE.WINDOW1:
 				return new WindowRecord(s, t);
 			case BIFFRECORDTYPE.BOUNDSHEET:

@@ -2,14 +2,14 @@ namespace Bytescout.XLS.Records2 {
 
 
     /// <summary>
-	/// Implements a record that covers a range of cells. 
+	/// Implements a formula record that applies to a range of cells. 
 	/// </summary>
-	internal class ExternalNameRecord : BiffRecord {
-        internal ExternalNameRecord(byte[] data) : 
+	internal class ArrayRecord : BiffRecord {
+        internal ArrayRecord(byte[] data) : 
                 this(data, 0) {
         }
 
-        internal ExternalNameRecord(byte[] data, uint offset) : 
+        internal ArrayRecord(byte[] data, uint offset) : 
                 base(data, offset) {
         }
 
@@ -34,6 +34,18 @@ namespace Bytescout.XLS.Records2 {
         public byte LastColumnIndex {
             get {
                 return this.ReadByte(5);
+            }
+        }
+
+        public ushort FormulaLength {
+            get {
+                return this.ReadUInt16(12);
+            }
+        }
+
+        public byte[] Formula {
+            get {
+                return this.ReadBytes(12, (this.RecordSize - 12));
             }
         }
     }
