@@ -99,7 +99,7 @@ namespace Bytescout.XLS
                         range.LastColumn = ws.mergedRanges[d].LastColumn + ColumnCount;
                         ws.mergedRanges[d] = range;
                     }
-                    else if (Index <= ws.mergedRanges[d].FirstColumn)
+                    else
                     {
                         CellRangeAddress range = ws.mergedRanges[d];
                         range.FirstColumn = ws.mergedRanges[d].FirstColumn + ColumnCount;
