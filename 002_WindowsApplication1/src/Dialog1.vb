@@ -45,12 +45,12 @@ Public Class Dialog1
             Next
 
             ' All ten slots are joined, empty ones included. With races 0 to 2 recorded, j is 3
-            ' and the grid shows 2.
+            ' and the grid shows 3.
             row = New Object() {i, groupeClasses(i, 0) & "  " & groupeClasses(i, 1) & "  " & groupeClasses(i, 2) _
                                 & "  " & groupeClasses(i, 3) & "  " & groupeClasses(i, 4) _
                                 & "  " & groupeClasses(i, 5) & "  " & groupeClasses(i, 6) _
                                 & "  " & groupeClasses(i, 7) & "  " & groupeClasses(i, 8) _
-                                & "  " & groupeClasses(i, 9), j - 1} ' on retire 1 car on a retenue le nb de manche
+                                & "  " & groupeClasses(i, 9), j} ' j vaut le nb de manches
             DataGridView1.Rows.Add(row)
 
         Next
