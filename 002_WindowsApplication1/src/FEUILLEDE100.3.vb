@@ -38,7 +38,7 @@ Partial Public Class feuillede100
         Me.ExporterVerExcelToolStripMenuItem.Text = declarations.trans("versFicExcelMisePage")
         Me.VersFichierOpenOfficeCalcToolStripMenuItem.Text = declarations.trans("versFicOOCMisePage")
         Me.TSBenregistrer.Text = declarations.trans("Enregistrer")
-        Me.TSMretour.Text = declarations.trans("Imprimer")
+        Me.TSMretour.Text = declarations.trans("RetourMenuPrin")
         Me.TSMretour.ToolTipText = declarations.trans("RetourMenuPrin")
         Me.GroupBox2.Text = declarations.trans("Pages")
         Me.GroupBox3.Text = declarations.trans("Manches")
@@ -101,6 +101,7 @@ Partial Public Class feuillede100
                     Button5.Visible = True
                 Else
                     Button1.Visible = False
+                    Button5.Visible = False
                 End If
         End Select
     End Sub
