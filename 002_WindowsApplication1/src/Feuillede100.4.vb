@@ -180,7 +180,16 @@ Partial Public Class feuillede100
             ' Like takes the cell text as a pattern. Under Option Compare Text it ignores case,
             ' and any *, ?, # or [ in the number acts as a wildcard. The first match wins, and
             ' index is 251 if none matches.
-            If inscrits(5, index) Like anciennumero Then
+            If (inscrits(5, index) Like anciennumero) AndAlso ((inscrits(3, index) = groupeClasses(nGroupe, 0)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 1)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 2)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 3)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 4)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 5)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 6)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 7)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 8)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 9))) Then
                 Exit For
             End If
         Next
@@ -313,7 +322,16 @@ Partial Public Class feuillede100
         For index = 1 To 250
             ' Same lookup as in the single-race replacement. Case is ignored, wildcard characters
             ' in the cell text act as patterns, and the first matching registrant is used.
-            If inscrits(5, index) Like anciennumero Then
+            If (inscrits(5, index) Like anciennumero) AndAlso ((inscrits(3, index) = groupeClasses(nGroupe, 0)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 1)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 2)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 3)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 4)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 5)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 6)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 7)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 8)) Or _
+                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 9))) Then
                 Exit For
             End If
         Next
