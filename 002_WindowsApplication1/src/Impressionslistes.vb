@@ -89,21 +89,28 @@ Public Class Impressionslistes
 
     calculetotalpages(V3 + 1)
 
-    e.Graphics.DrawString(laCompet.club, New Font("arial", 14, FontStyle.Bold), Brushes.Black, curx, 36)
-    e.Graphics.DrawString(laCompet.ville & "     " & an & "/" & mois & "/" & jour, New Font("arial", 12, FontStyle.Bold), Brushes.Black, curx, 66)
-    e.Graphics.DrawString(laCompet.nom, New Font("arial", 12, FontStyle.Bold), Brushes.Black, curx, 88)
-    e.Graphics.DrawString(laCompet.titre & "      " & ClasseSelectionnées() & "  -  " & CategorieSelectionnées(), New Font("arial", 12, FontStyle.Bold), Brushes.Black, curx, 110)
+    Dim police14G As New Font("arial", 14, FontStyle.Bold)
+    Dim police12G As New Font("arial", 12, FontStyle.Bold)
+    Dim police10G As New Font("arial", 10, FontStyle.Bold)
+    Dim police10 As New Font("arial", 10, FontStyle.Regular)
+    Dim policeCourier As New Font("courier new", 10, FontStyle.Bold)
+    Dim police7G As New Font("arial", 7, FontStyle.Bold)
+
+    e.Graphics.DrawString(laCompet.club, police14G, Brushes.Black, curx, 36)
+    e.Graphics.DrawString(laCompet.ville & "     " & an & "/" & mois & "/" & jour, police12G, Brushes.Black, curx, 66)
+    e.Graphics.DrawString(laCompet.nom, police12G, Brushes.Black, curx, 88)
+    e.Graphics.DrawString(laCompet.titre & "      " & ClasseSelectionnées() & "  -  " & CategorieSelectionnées(), police12G, Brushes.Black, curx, 110)
     lignedetitre()
 
-    e.Graphics.DrawString(nom, New Font("arial", 10, FontStyle.Bold), Brushes.Black, tableaudesies(0), cury)
-    e.Graphics.DrawString(voile, New Font("arial", 10, FontStyle.Bold), Brushes.Black, tableaudesies(1), cury)
-    e.Graphics.DrawString(depart, New Font("arial", 10, FontStyle.Bold), Brushes.Black, tableaudesies(2), cury)
-    e.Graphics.DrawString(classe, New Font("arial", 10, FontStyle.Bold), Brushes.Black, tableaudesies(3), cury)
-    e.Graphics.DrawString(categorie, New Font("arial", 10, FontStyle.Bold), Brushes.Black, tableaudesies(4), cury)
-    e.Graphics.DrawString(club, New Font("arial", 10, FontStyle.Bold), Brushes.Black, tableaudesies(5), cury)
+    e.Graphics.DrawString(nom, police10G, Brushes.Black, tableaudesies(0), cury)
+    e.Graphics.DrawString(voile, police10G, Brushes.Black, tableaudesies(1), cury)
+    e.Graphics.DrawString(depart, police10G, Brushes.Black, tableaudesies(2), cury)
+    e.Graphics.DrawString(classe, police10G, Brushes.Black, tableaudesies(3), cury)
+    e.Graphics.DrawString(categorie, police10G, Brushes.Black, tableaudesies(4), cury)
+    e.Graphics.DrawString(club, police10G, Brushes.Black, tableaudesies(5), cury)
 
     cury = cury + 5
-    e.Graphics.DrawString("_______________________________________________________________________________________________________________________", New Font("courier new", 10, FontStyle.Bold), Brushes.Black, curx, cury)
+    e.Graphics.DrawString("_______________________________________________________________________________________________________________________", policeCourier, Brushes.Black, curx, cury)
     ' The first row is at y = 165. The 28th row lands at 165 + 27 * 20 = 705, above the footer at
     ' 752.
     cury = cury + 20
@@ -114,20 +121,26 @@ Public Class Impressionslistes
         corpsdeliste(compteur + comptepages * lignesparpage)
         compteur = compteur + 1
 
-        e.Graphics.DrawString(nom, New Font("arial", 10, FontStyle.Regular), Brushes.Black, tableaudesies(0), cury)
-        e.Graphics.DrawString(voile, New Font("arial", 10, FontStyle.Bold), Brushes.Black, tableaudesies(1), cury)
-        e.Graphics.DrawString(depart, New Font("arial", 10, FontStyle.Regular), Brushes.Black, tableaudesies(2), cury)
-        e.Graphics.DrawString(classe, New Font("arial", 10, FontStyle.Regular), Brushes.Black, tableaudesies(3), cury)
-        e.Graphics.DrawString(categorie, New Font("arial", 10, FontStyle.Regular), Brushes.Black, tableaudesies(4), cury)
-        e.Graphics.DrawString(club, New Font("arial", 10, FontStyle.Regular), Brushes.Black, tableaudesies(5), cury)
+        e.Graphics.DrawString(nom, police10, Brushes.Black, tableaudesies(0), cury)
+        e.Graphics.DrawString(voile, police10G, Brushes.Black, tableaudesies(1), cury)
+        e.Graphics.DrawString(depart, police10, Brushes.Black, tableaudesies(2), cury)
+        e.Graphics.DrawString(classe, police10, Brushes.Black, tableaudesies(3), cury)
+        e.Graphics.DrawString(categorie, police10, Brushes.Black, tableaudesies(4), cury)
+        e.Graphics.DrawString(club, police10, Brushes.Black, tableaudesies(5), cury)
 
         cury = cury + 20
         Application.DoEvents()
       End While
 
-    e.Graphics.DrawString("WINDPOINTAGE multilingue Paul MARTIN - " & 2018 & " - " & Date.Now.ToString("dd/MM/yy") & "  " & Date.Now.ToString("H:mm") & "        Page " & comptepages + 1 & "/" & totalpages, New Font("arial", 7, FontStyle.Bold), Brushes.Black, 700, 752)
-    e.Graphics.DrawString(trans("logicielBL") & " " & 2006 & "-" & 2010, New Font("arial", 7, FontStyle.Bold), Brushes.Black, 700, 766)
-    e.Graphics.DrawString(trans("AdaptMultMM") & " " & 2015 & "-" & 2018, New Font("arial", 7, FontStyle.Bold), Brushes.Black, 700, 780)
+    e.Graphics.DrawString("WINDPOINTAGE multilingue Paul MARTIN - " & 2018 & " - " & Date.Now.ToString("dd/MM/yy") & "  " & Date.Now.ToString("H:mm") & "        Page " & comptepages + 1 & "/" & totalpages, police7G, Brushes.Black, 700, 752)
+    e.Graphics.DrawString(trans("logicielBL") & " " & 2006 & "-" & 2010, police7G, Brushes.Black, 700, 766)
+    e.Graphics.DrawString(trans("AdaptMultMM") & " " & 2015 & "-" & 2018, police7G, Brushes.Black, 700, 780)
+    police14G.Dispose()
+    police12G.Dispose()
+    police10G.Dispose()
+    police10.Dispose()
+    policeCourier.Dispose()
+    police7G.Dispose()
     comptepages = comptepages + 1
     ' For example, with 57 rows, 2 pages cover 56 rows and 56 < 57, so a third page follows.
     If comptepages * lignesparpage < V3 + 1 Then
@@ -146,6 +159,7 @@ Public Class Impressionslistes
     Dim compteur As Integer
     CategorieSelectionnées = Nothing
 
+    If Inscriptions.ListBox1.SelectedIndex < 0 Then Return String.Empty
     select1 = CStr(Inscriptions.ListBox1.Items.Item(Inscriptions.ListBox1.SelectedIndex))
     If select1 = trans("ToutesCateg") Then
       Return trans("ToutesCateg")
@@ -164,7 +178,8 @@ Public Class Impressionslistes
     Dim compteur As Integer
     ClasseSelectionnées = Nothing
 
-    select1 = CStr(Inscriptions.ListBox1.Items.Item(Inscriptions.ListBox1.SelectedIndex))
+    If Inscriptions.ListBox2.SelectedIndex < 0 Then Return String.Empty
+    select1 = CStr(Inscriptions.ListBox2.Items.Item(Inscriptions.ListBox2.SelectedIndex))
     If select1 = trans("ToutesCla") Then
       Return trans("ToutesCla")
 
