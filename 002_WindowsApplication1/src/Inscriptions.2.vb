@@ -7,9 +7,9 @@ Partial Public Class Inscriptions
 
     Public Sub selectionClasse(ByVal y As Integer)
 
-        ' Only the item at SelectedIndex is tested against the "all" entry. SelectedIndex must not
-        ' be -1, or Items.Item throws.
-        Dim listBoxSelected As String = ListBox2.Items.Item(ListBox2.SelectedIndex)
+        ' Only the item at SelectedIndex is tested against the "all" entry. With no selection,
+        ' no row is passed on.
+        Dim listBoxSelected As String = If(ListBox2.SelectedIndex < 0, "", ListBox2.Items.Item(ListBox2.SelectedIndex))
         If listBoxSelected = trans("ToutesCla") Then
             selectionCategorie(y)
             Exit Sub
@@ -25,7 +25,7 @@ Partial Public Class Inscriptions
     End Sub
 
     Public Sub selectionCategorie(ByVal y As Integer)
-        Dim listBoxSelected As String = ListBox1.Items.Item(ListBox1.SelectedIndex)
+        Dim listBoxSelected As String = If(ListBox1.SelectedIndex < 0, "", ListBox1.Items.Item(ListBox1.SelectedIndex))
         If listBoxSelected = trans("ToutesCateg") Then
             affichageLigne(y)
             Exit Sub
@@ -235,6 +235,7 @@ Partial Public Class Inscriptions
             If tricatego(x1) <> tricatego(x1 - 1) Then
                 lc = (lc + 1)
                 listtoutescategories(lc, 0) = tricatego(x1)
+                listtoutescategories(lc, 1) = 0
             End If
             listtoutescategories(lc, 1) = (CInt(listtoutescategories(lc, 1)) + 1)
         Next
