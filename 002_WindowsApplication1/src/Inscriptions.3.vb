@@ -19,6 +19,7 @@ Partial Public Class Inscriptions
         Dim msgreponse As Integer
         ' A current grid row is required. Its column 0 is the internal number and column 5 is the
         ' sail number.
+        If DataGridView1.CurrentRow Is Nothing Then Exit Sub
         Dim maLigne As Integer = DataGridView1.CurrentRow.Index
         Dim NVnuméroVoile As String
 
