@@ -161,7 +161,7 @@ Partial Public Class Inscriptions
                 .Rows(i).AlignmentVertical = Constants.AlignmentVertical.aviCENTERED
                 .Rows(i).AlignmentHorizontal = Constants.AlignmentHorizontal.ahCENTERED
                 .Rows(i).Height = 30
-                .Rows(i).Font = New System.Drawing.Font("Arial", 10, FontStyle.Regular)
+                .Rows(i).Font = New System.Drawing.Font("Arial", 10, If(i = 5, FontStyle.Bold, FontStyle.Regular))
             End With
         Next i
         For j = 0 To 6
@@ -316,10 +316,11 @@ Partial Public Class Inscriptions
 
         ' Room for 250 rows in slots 1 to 250; slot 0 stays empty.
         ReDim import(8, 250)
+        Dim FluxTXT As StreamReader = Nothing
         Try
             ' Encoding.Default is the system ANSI code page, so accented names read correctly only
             ' from files saved in it.
-            Dim FluxTXT As New StreamReader(fichierchoisi, System.Text.Encoding.Default)
+            FluxTXT = New StreamReader(fichierchoisi, System.Text.Encoding.Default)
             Dim ligneLue As String
             Dim champs() As String
             Dim nblignes As Integer
@@ -343,6 +344,7 @@ Partial Public Class Inscriptions
             FluxTXT.Close()
             enregistrererreurs.LogMessages(trans("ImportFicTxt") & " " & fichierchoisi & " " & trans("dansLaListeInscr"))
         Catch ex As Exception
+            If FluxTXT IsNot Nothing Then FluxTXT.Close()
             MsgBox(trans("FormatFicIncorrect") & " " & ex.Message, MsgBoxStyle.Critical)
             enregistrererreurs.listedeserreurs(ex.Message, (trans("Inscriptions") + "." + trans("Importer") + " txt"))
         End Try
@@ -407,10 +409,10 @@ Partial Public Class Inscriptions
         'creation du dataobject
         Dim objDonnees As New DataObject
         objDonnees = System.Windows.Forms.Clipboard.GetDataObject
-        For j = 1 To 7
+        For j = 1 To 6
             ss = ss & DataGridView1.Columns.Item(j).Name & Chr(bq)
         Next j
-        ss = ss & DataGridView1.Columns.Item(DataGridView1.ColumnCount - 1).Name & ControlChars.Lf
+        ss = ss & DataGridView1.Columns.Item(7).Name & ControlChars.Lf
         For i = 0 To DataGridView1.RowCount - 1
             Application.DoEvents()
             Nom = DataGridView1.Item(1, i).Value
