@@ -68,7 +68,7 @@ Module annulerF100
                 Select Case SousOpereF100
                     Case "importliste"
 
-                        InfoLigneMenuF100 = trans("AnnuImportListMan") & " " & (MancheF100 + 1) & " " & trans("classe") & " " & listeClasses(ClasseF100) & " " & trans("duPassageN") & " " & PassageFinF100 & " " & trans("auPassageN") & " " & (PassageDebuteF100 + 1)
+                        InfoLigneMenuF100 = trans("AnnuImportListMan") & " " & (MancheF100 + 1) & " " & trans("classe") & " " & listeClasses(ClasseF100) & " " & trans("duPassageN") & " " & (PassageFinF100 + 1) & " " & trans("auPassageN") & " " & (PassageDebuteF100 + 1)
                 End Select
 
             Case "supprime"
@@ -146,7 +146,6 @@ Module annulerF100
                     Case "importliste"
 
                         LogMessages(Now & " " & trans("AnnuImportListMan") & " " & trans("manche") & " " & (MancheF100 + 1) & " " & trans("classe") & " " & listeClasses(ClasseF100) & " " & trans("duPassageN") & " " & (PassageFinF100 + 1) & " " & trans("auPassageN") & " " & (PassageDebuteF100 + 1))
-                        LogMessages(Now & " " & trans("AnnuImportListMan") & " " & trans("manche") & " " & (MancheF100 + 1) & " " & trans("classe") & " " & listeClasses(ClasseF100) & " " & trans("duPassageN") & " " & (PassageFinF100 + 1) & " " & trans("auPassageN") & " " & (PassageDebuteF100 + 1))
 
                         ' Each popped import entry clears one slot, lowering the count, until it
                         ' equals the count recorded before the import. The stack must hold enough
@@ -154,10 +153,10 @@ Module annulerF100
                         Do Until PassageFinF100 = nbPointagesSurManche(MancheF100, ClasseF100)
                             RetablirSuppressionInsertionF100()
                         Loop
-                        ' With an end count of 0, the entry below is undone too. The nested call
+                        ' With an end count of 0 and an entry left below, that entry is undone too. The nested call
                         ' does the separator, save, ranking and redisplay, and Exit Sub keeps them
                         ' from running twice.
-                        If PassageFinF100 = 0 Then
+                        If PassageFinF100 = 0 AndAlso PileOperationsF100.Count > 0 Then
                             SeparateurLog()
                             LogEnRetrait("*** " & trans("RetabListRempl") & " ***")
                             RetablirAnnulF100()
