@@ -191,9 +191,9 @@ Module classementgeneral
         Dim tableur1(nombreManches) As Integer
         Dim tableur2(nombreManches) As Integer
 
-        ' Column nombreManches + 1 is read too. With fewer than 20 races it holds 0, so after
-        ' sorting it sits at index 0, and the comparison starts after it.
-        For c = 0 To nombreManches
+        ' Only the race columns are read. The last slot of each array stays 0, so after
+        ' sorting a 0 sits at index 0, and the comparison starts after it.
+        For c = 0 To nombreManches - 1
 
             tableur1(c) = compilManches(premier, c + 1)
             Application.DoEvents()
