@@ -7,7 +7,7 @@ Module declarations
     ''' </summary>
     Public Declare Ansi Function RegCreateKey Lib "advapi32.dll" Alias "RegCreateKeyA" _
         (ByVal hkey As Long, ByVal lpszSubKey As _
-        String, ByVal lphKey As Long) As Long
+        String, ByRef lphKey As Long) As Long
 
     '  Declaration pour écrire dans la base de registre
     Public Declare Ansi Function RegSetValue Lib "advapi32.dll" Alias "RegSetValueA" _
