@@ -4,6 +4,8 @@ Option Compare Text
 Partial Public Class feuillede100
     Inherits System.Windows.Forms.Form
 
+    Private importParPressePapier As Boolean
+
 #Region "Création du fichier Excel"
 
     ''' <summary>
@@ -233,9 +235,9 @@ Partial Public Class feuillede100
             dataObjetPP = New DataObject
             dataObjetPP = Clipboard.GetDataObject()
             LaListeLigne = Split(dataObjetPP.GetText, separateurLigne)
-            ' Text with no line feed splits into a single element and is reported as empty. Even a
-            ' single number must therefore end with a line break to be imported.
-            If UBound(LaListeLigne) = 0 Then
+            ' Text with no line feed splits into a single element; it is reported as empty only
+            ' when that element holds nothing.
+            If UBound(LaListeLigne) = 0 AndAlso LaListeLigne(0) = vbNullString Then
                 'S'il n'y a aucune ligne de données dans la liste
                 MsgBox(trans("LePressPapVide") & "," & vbCr & vbCr & " " & trans("pasElemImport"), MsgBoxStyle.Critical)
                 LogEnRetrait(trans("LePressPapVide") & ", " & trans("pasElemImport"))
@@ -266,7 +268,9 @@ Partial Public Class feuillede100
                 LaListeInscrF100(debutligne) = LaListeInscrF100(debutligne).Trim(vbCr)
                 LaListeInscrF100(debutligne) = LaListeInscrF100(debutligne).Trim(Chr(160))
             Next
+            importParPressePapier = True
             ImportDeListes(TypeImport, LaListeInscrF100) 'lance le processus d'ajout ou de remplacement
+            importParPressePapier = False
             Exit Sub
         Catch ex As Exception
             MsgBox(trans("PbImport") & " " & ex.Message, MsgBoxStyle.Critical)
@@ -327,9 +331,9 @@ Partial Public Class feuillede100
             'Initialisation du fichier en lecture
             num = 0
             ' Encoding.Default is the system ANSI code page, not UTF-8.
-            Dim MyReader As New IO.StreamReader(nomCompletFic, System.Text.Encoding.Default)
+            Using MyReader As New IO.StreamReader(nomCompletFic, System.Text.Encoding.Default)
             'Boucle de lecture des lignes du fichier
-            Do While MyReader.Peek() <> -1
+            Do While MyReader.Peek() <> -1 AndAlso num < 4000
                 lignelue = MyReader.ReadLine()
                 ' separateur is a character code, and the callers pass 9, a tab. A line with no
                 ' separator is kept whole as the first field.
@@ -337,10 +341,10 @@ Partial Public Class feuillede100
                 LaListeInscrF100(num) = ChampsDeLaLigne(0)
                 num += 1
             Loop
-            MyReader.Close()
-            ' num is the number of lines read, so index num is one past the last line and still
-            ' Nothing. Nothing entries are skipped because Trim on them would throw.
-            For i = 0 To num
+            End Using
+            ' num is the number of lines read, so the last line read is at index num - 1.
+            ' Nothing entries are skipped because Trim on them would throw.
+            For i = 0 To num - 1
                 If LaListeInscrF100(i) Is Nothing Then
                 Else
                     LaListeInscrF100(i) = LaListeInscrF100(i).Trim(" "c)
@@ -453,17 +457,17 @@ Partial Public Class feuillede100
             SeparateurLog()
             identitecompet.sauvegarde()
             SeparateurLog()
-            ' This also runs for text-file imports, so whatever the clipboard held is lost. On
+            ' The clipboard is cleared only for clipboard imports. On
             ' success, the lines after End Try run as well. After an error, Exit Sub skips them
             ' and the clipboard is kept.
-            Clipboard.Clear()
+            If importParPressePapier Then Clipboard.Clear()
             MsgBox(trans("ImportFeuil100Term"), MsgBoxStyle.Information)
         Catch ex As Exception
             MsgBox(trans("PbImport") & " " & ex.Message, MsgBoxStyle.Critical)
             listedeserreurs(ex.Message, " " & trans("PbImportFeuil100"))
             Exit Sub
         End Try
-        Clipboard.Clear()
+        If importParPressePapier Then Clipboard.Clear()
         Erase ImportF100
     End Sub
 
