@@ -15,11 +15,13 @@ Module gestiontouches
 
 
     Public Sub SetKeyState(ByVal Key As Long, ByVal State As Boolean)
-        ' MapVirtualKey with map type 0 gives the scan code. Each call sends one press and one
-        ' release of the key. State only adds a Shift press and release when Caps Lock is set to
-        ' off.
-        keybd_event(Key, MapVirtualKey(Key, 0), KEYEVENTF_EXTENDEDKEY, 0)
-        keybd_event(Key, MapVirtualKey(Key, 0), KEYEVENTF_EXTENDEDKEY Or KEYEVENTF_KEYUP, 0)
+        ' MapVirtualKey with map type 0 gives the scan code. The key is pressed and released
+        ' only when its toggle state differs from State. A Shift press and release is added
+        ' when Caps Lock is set to off.
+        If ((GetKeyState(CInt(Key)) And 1) <> 0) <> State Then
+            keybd_event(Key, MapVirtualKey(Key, 0), KEYEVENTF_EXTENDEDKEY, 0)
+            keybd_event(Key, MapVirtualKey(Key, 0), KEYEVENTF_EXTENDEDKEY Or KEYEVENTF_KEYUP, 0)
+        End If
         If (Key = VK_CAPITAL) And Not (State) Then
             keybd_event(&H10, 0, 0, 0)
             keybd_event(&H10, 0, KEYEVENTF_KEYUP, 0)
