@@ -120,7 +120,7 @@ Module importerclassementwp
             laCompet.titre = CStr(targetSheet.Cells.Item(3, 0).Value)
             laCompet.club = CStr(targetSheet.Cells.Item(0, 0).Value)
 
-            For colinit = 6 To RecordCount + 1
+            For colinit = 6 To RecordCount
                 Inscriptions.Refresh()
                 cell1 = "B" & CStr(colinit)
                 col3 = "C" & CStr(colinit)
@@ -198,8 +198,9 @@ Module importerclassementwp
 
                 For corr2b = 1 To RecordCount - 5
                     ' A placing that is not numeric makes CInt throw, which stops the whole import
-                    ' through the Catch below.
-                    If CInt(TableauConvert2(corr2b, manche)) = 0 Then
+                    ' through the Catch below. The winner scores 0 under the Mini 4 rules and 1 under
+                    ' the Blokart rule.
+                    If CInt(TableauConvert2(corr2b, manche)) <= 1 Then
                         pointageManche(0, manche - 1, 0) = CStr(corr2b)
                         Exit For
                     End If
