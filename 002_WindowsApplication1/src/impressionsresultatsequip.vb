@@ -94,18 +94,19 @@ Public Class impressionsresultatsequip
         entx = entx + 20
         'tableau
         '---------------------------------------------------------------------------
+        Using policegras As New Font("arial", 12, FontStyle.Bold), policenormale As New Font("arial", 10, FontStyle.Regular)
         While i < lignesparpage And comptepages * lignesparpage + i < lignesalire + 1
 
             ' The absolute grid row is the page offset plus the row on this page.
             corpsdeliste(i + comptepages * lignesparpage)
             If i Mod 5 = 0 Then
-                e.Graphics.DrawString(place, New Font("arial", 12, FontStyle.Bold), Brushes.Black, CSng(enty), entx)
-                e.Graphics.DrawString(nom, New Font("arial", 12, FontStyle.Bold), Brushes.Black, CSng(enty + 55), entx)
-                e.Graphics.DrawString(total, New Font("arial", 12, FontStyle.Bold), Brushes.Black, CSng(enty + 396), entx)
+                e.Graphics.DrawString(place, policegras, Brushes.Black, CSng(enty), entx)
+                e.Graphics.DrawString(nom, policegras, Brushes.Black, CSng(enty + 55), entx)
+                e.Graphics.DrawString(total, policegras, Brushes.Black, CSng(enty + 396), entx)
             Else
-                e.Graphics.DrawString(" ", New Font("arial", 10, FontStyle.Regular), Brushes.Black, CSng(enty), entx)
-                e.Graphics.DrawString(nom, New Font("arial", 10, FontStyle.Regular), Brushes.Black, CSng(enty + 55), entx)
-                e.Graphics.DrawString(total, New Font("arial", 10, FontStyle.Regular), Brushes.Black, CSng(enty + 407), entx)
+                e.Graphics.DrawString(" ", policenormale, Brushes.Black, CSng(enty), entx)
+                e.Graphics.DrawString(nom, policenormale, Brushes.Black, CSng(enty + 55), entx)
+                e.Graphics.DrawString(total, policenormale, Brushes.Black, CSng(enty + 407), entx)
             End If
 
             i = i + 1
@@ -113,6 +114,7 @@ Public Class impressionsresultatsequip
             Application.DoEvents()
 
         End While
+        End Using
 
         e.Graphics.DrawString("WINDPOINTAGE multilingue Paul MARTIN - " & 2018 & " - " & (DateTime.Now).ToString("dd/MM/yy") & "  " & (DateTime.Now).ToString("H:mm") & "     " & trans("Page") & (comptepages + 1) & "/" & totalpages, New Font("arial", 7, FontStyle.Bold), Brushes.Black, CSng(360), CSng(1080))
         e.Graphics.DrawString(trans("logicielBL") & " 2006-2010", New Font("arial", 7, FontStyle.Bold), Brushes.Black, CSng(360), CSng(1094))
