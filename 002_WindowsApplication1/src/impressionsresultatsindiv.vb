@@ -196,6 +196,7 @@ Public Class impressionsresultatsindiv
 
         ' The row index is comptepages * lignesparpage + j. The loop stops when the page is full
         ' or the last grid row has been printed.
+        Dim policeLigne As New Font("arial", dix)
         Do Until j >= lignesparpage Or (comptepages * lignesparpage + j) >= derlig + 1
             'place suivante
             corpsdeliste(j + (comptepages * lignesparpage))
@@ -204,34 +205,34 @@ Public Class impressionsresultatsindiv
 
             'impression du contenu du tableau
             e.Graphics.DrawString(place, _
-                New Font("arial", dix), Brushes.Black, i, y)
+                policeLigne, Brushes.Black, i, y)
             e.Graphics.DrawString(voile, _
-              New Font("arial", dix), Brushes.Black, i + CInt(4 * coef), y)
+              policeLigne, Brushes.Black, i + CInt(4 * coef), y)
             e.Graphics.DrawString(nom, _
-              New Font("arial", dix), Brushes.Black, i + CInt(11 * coef), y)
+              policeLigne, Brushes.Black, i + CInt(11 * coef), y)
             'c'est ici que la chose se corse
             If marqProclam = False Then
                 For w = 0 To nombreManches - 1
                     e.Graphics.DrawString(manche(w), _
-                    New Font("arial", dix), Brushes.Black, i + CInt((37 + 4 * w + 5) * coef), y)
+                    policeLigne, Brushes.Black, i + CInt((37 + 4 * w + 5) * coef), y)
                 Next
                 e.Graphics.DrawString(total, _
-                New Font("arial", dix), Brushes.Black, i + CInt((37 + 4 * w + 5) * coef), y)
+                policeLigne, Brushes.Black, i + CInt((37 + 4 * w + 5) * coef), y)
                 e.Graphics.DrawString(penal, _
-                New Font("arial", dix), Brushes.Black, i + CInt((37 + 4 * w + 5 + 6) * coef), y)
+                policeLigne, Brushes.Black, i + CInt((37 + 4 * w + 5 + 6) * coef), y)
                 e.Graphics.DrawString(classe, _
-           New Font("arial", dix), Brushes.Black, i + CInt((37 + 4 * w + 5 + 3 + 7) * coef), y)
+           policeLigne, Brushes.Black, i + CInt((37 + 4 * w + 5 + 3 + 7) * coef), y)
                 e.Graphics.DrawString(categorie, _
-            New Font("arial", dix), Brushes.Black, i + CInt((37 + 4 * w + 5 + 3 + 9 + 8) * coef), y)
+            policeLigne, Brushes.Black, i + CInt((37 + 4 * w + 5 + 3 + 9 + 8) * coef), y)
                 e.Graphics.DrawString(club, _
-            New Font("arial", dix), Brushes.Black, i + CInt((37 + 4 * w + 5 + 3 + 9 + 9 + 9) * coef), y)
+            policeLigne, Brushes.Black, i + CInt((37 + 4 * w + 5 + 3 + 9 + 9 + 9) * coef), y)
             Else
                 e.Graphics.DrawString(club, _
-                New Font("arial", dix), Brushes.Black, i + CInt((45) * coef), y)
+                policeLigne, Brushes.Black, i + CInt((45) * coef), y)
                 e.Graphics.DrawString(classe, _
-           New Font("arial", dix), Brushes.Black, i + CInt((76) * coef), y)
+           policeLigne, Brushes.Black, i + CInt((76) * coef), y)
                 e.Graphics.DrawString(categorie, _
-            New Font("arial", dix), Brushes.Black, i + CInt((86) * coef), y)
+            policeLigne, Brushes.Black, i + CInt((86) * coef), y)
             End If
             If marqProclam = False Then
                 y = y + vingt
@@ -247,6 +248,7 @@ Public Class impressionsresultatsindiv
             ' This lets the form keep handling its messages while a long page is drawn.
             Application.DoEvents()
         Loop
+        policeLigne.Dispose()
 
         e.Graphics.DrawString("WINDPOINTAGE multilingue Paul MARTIN - " & 2018 & " - " & Date.Now.ToString("dd/MM/yy") & "  " & Date.Now.ToString("H:mm") & "        " & trans("Page") & " " & (comptepages + 1) & "/" & totalpages, _
         New Font("arial", 7, FontStyle.Bold), Brushes.Black, 700, 752)
