@@ -99,20 +99,22 @@ Public Class impressionunemanche
 
         ' A page takes at most 28 rows, starting at row comptepages*28. With 60 rows, the third
         ' page (comptepages = 2) starts at row 56 and prints rows 56 to 59.
+        Dim policeligne As New Font("arial", 10, Drawing.FontStyle.Regular)
         Do While y < lignesparpage And ((comptepages * lignesparpage) + y < nligne + 1)
             corpsdeliste(y + (comptepages * lignesparpage))
             y = y + 1
-            e.Graphics.DrawString(place, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage, ypage)
-            e.Graphics.DrawString(voile, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage + 36, ypage)
-            e.Graphics.DrawString(nom, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage + 99, ypage)
-            e.Graphics.DrawString(points, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage + 360, ypage)
-            e.Graphics.DrawString(tours, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage + 423, ypage)
-            e.Graphics.DrawString(classe, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage + 522, ypage)
-            e.Graphics.DrawString(categorie, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage + 639, ypage)
-            e.Graphics.DrawString(club, New Font("arial", 10, Drawing.FontStyle.Regular), Brushes.Black, Xpage + 783, ypage)
+            e.Graphics.DrawString(place, policeligne, Brushes.Black, Xpage, ypage)
+            e.Graphics.DrawString(voile, policeligne, Brushes.Black, Xpage + 36, ypage)
+            e.Graphics.DrawString(nom, policeligne, Brushes.Black, Xpage + 99, ypage)
+            e.Graphics.DrawString(points, policeligne, Brushes.Black, Xpage + 360, ypage)
+            e.Graphics.DrawString(tours, policeligne, Brushes.Black, Xpage + 423, ypage)
+            e.Graphics.DrawString(classe, policeligne, Brushes.Black, Xpage + 495, ypage)
+            e.Graphics.DrawString(categorie, policeligne, Brushes.Black, Xpage + 639, ypage)
+            e.Graphics.DrawString(club, policeligne, Brushes.Black, Xpage + 783, ypage)
             ypage = ypage + 20
             Application.DoEvents()
         Loop
+        policeligne.Dispose()
         e.Graphics.DrawString("WINDPOINTAGE multilingue Jean DUPONT - " & 2018 & " - " & Date.Now.ToString("dd/MM/yy") & "  " & Date.Now.ToString("H:mm") & "        " + trans("Page") + " " & comptepages + 1 & "/" & totalpages, New Font("arial", 7, Drawing.FontStyle.Bold), Brushes.Black, 700, 752)
         e.Graphics.DrawString(trans("logicielBL") & " 2006-2010", New Font("arial", 7, Drawing.FontStyle.Bold), Brushes.Black, 700, 766)
         e.Graphics.DrawString(trans("AdaptMultMM") & " 2015-" & 2018, New Font("arial", 7, Drawing.FontStyle.Bold), Brushes.Black, 700, 780)
