@@ -52,7 +52,7 @@ Module listesinscrits
                 For K = 0 To inscrits.GetUpperBound(1) 'Parcourir les lignes du dg
                     ' The stored value is the Like pattern, so wildcard characters in a stored
                     ' sail number match more than one text.
-                    If CStr(Inscriptions.DataGridView1.Item(5, NligneGrille).Value) Like inscrits(5, K) Then
+                    If K <> Nactuel AndAlso CStr(Inscriptions.DataGridView1.Item(5, NligneGrille).Value) Like inscrits(5, K) Then
                         LogMessages(Now & " " & trans("ImpossModif") & " " & CStr(Inscriptions.DataGridView1.Item(5, NligneGrille).Value) & trans(":") & " " & trans("numCharDejaPresentList"))
                         MsgBox(CStr(Inscriptions.DataGridView1.Item(5, NligneGrille).Value) & trans(":") & " " & trans("numCharDejaPresentList"), vbExclamation)
                         typactions = 7
@@ -370,8 +370,14 @@ Module listesinscrits
             End If
         Next coureur
         If coureur < pns Then
+            Dim membre As Integer
             For coureur = 0 To pns - 1
-                If groupeClasses(coureur, 0) = Inscriptions.ComboBox4.Text Then
+                For membre = 0 To groupeClasses.GetUpperBound(1)
+                    If groupeClasses(coureur, membre) = Inscriptions.ComboBox4.Text Then
+                        Exit For
+                    End If
+                Next membre
+                If membre <= groupeClasses.GetUpperBound(1) Then
                     Exit For
                 End If
             Next coureur
