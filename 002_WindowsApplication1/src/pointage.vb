@@ -670,6 +670,8 @@ Public Class pointage
 
                 datagridclassement()
 
+                echangeliste()
+
                 DataGridView3(1, rangpos).Selected = True
 
                 LogMessages(Now + " " + refcharforcer + " " + trans("estRemplPar") + " " + char_remplacant + " " + trans("enCoursPtgeManN") + " " + CStr(nManche + 1) + " " + trans("classe") + " " + listeClasses(nGroupe) + " " + trans("atPassageN") + " " + CStr(refrempl))
@@ -1185,7 +1187,7 @@ Suite:
     End Sub
 
     Private Sub DataGridView3_CellMouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView3.CellMouseClick
-        If e.Button = MouseButtons.Right = True Then
+        If e.Button = MouseButtons.Right AndAlso e.RowIndex > -1 AndAlso e.ColumnIndex > -1 Then
             If DataGridView3(e.ColumnIndex, e.RowIndex).Value Is Nothing = False Then
                 DataGridView3(e.ColumnIndex, e.RowIndex).Selected = True
 
@@ -1254,6 +1256,8 @@ Suite:
     ''' </summary>
     Private Sub DataGridView1_CellMouseDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles DataGridView1.CellMouseDoubleClick
         Dim rowIdx As Integer
+
+        If e.RowIndex = -1 Then Exit Sub
 
 
         rowIdx = DataGridView1.CurrentRow.Index
