@@ -542,7 +542,7 @@ Public Class principal
                 s = messSui(c)
                 If s = "%" Then Exit For
                 If i > 0 Then tLangue(i - 1) = s
-                If s = langue Then
+                If i > 0 And s = langue Then
                     lng = i
                 End If
             Next
