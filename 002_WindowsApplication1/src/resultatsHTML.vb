@@ -61,7 +61,7 @@ Module resultatsHTML
     Private Sub HTMLClassementGeneral(ByVal NomHTML As String)
         Dim Rang, Col, Col2, Ncol As Integer
         Dim m As Integer
-        Dim FicName As StreamWriter
+        Dim FicName As StreamWriter = Nothing
 
         Try
             ' False overwrites an existing file. Encoding.Default uses the system's ANSI code
@@ -132,6 +132,7 @@ Module resultatsHTML
         Catch ex As Exception
             MsgBox(trans("PbExport") & " " & ex.Message, MsgBoxStyle.Critical)
             listedeserreurs(ex.Message, trans("ResultIndiv") & " / Web")
+            If FicName IsNot Nothing Then FicName.Close()
         End Try
     End Sub
 #End Region
@@ -139,7 +140,7 @@ Module resultatsHTML
 
     Private Sub HTMLClassementEquip(ByVal NomHTML As String)
         Dim Rang, Col, Ncol, Col2 As Integer
-        Dim FicName As StreamWriter
+        Dim FicName As StreamWriter = Nothing
 
         Try
             FicName = New StreamWriter(NomHTML, False, System.Text.Encoding.Default)
@@ -182,13 +183,14 @@ Module resultatsHTML
         Catch ex As Exception
             MsgBox(trans("PbExport") & " " & ex.Message, MsgBoxStyle.Critical)
             listedeserreurs(ex.Message, trans("ResultEq") & " / Web")
+            If FicName IsNot Nothing Then FicName.Close()
         End Try
 
     End Sub
 
     Private Sub HTMLClassementManche(ByVal NomHTML As String)
         Dim Rang, Col, Col2 As Integer
-        Dim FicName As StreamWriter
+        Dim FicName As StreamWriter = Nothing
 
         Try
             FicName = New StreamWriter(NomHTML, False, System.Text.Encoding.Default)
@@ -232,6 +234,7 @@ Module resultatsHTML
         Catch ex As Exception
             MsgBox(trans("PbExport") & " " & ex.Message, MsgBoxStyle.Critical)
             listedeserreurs(ex.Message, trans("ResultMan") & " / Web")
+            If FicName IsNot Nothing Then FicName.Close()
         End Try
     End Sub
 
