@@ -55,8 +55,8 @@ Module resultatsTXT
 
     Private Sub TXTclassementIndividuel(ByVal separateur As Integer, ByVal fichierchoisi As String)
 
+        Dim sw1 As IO.StreamWriter = Nothing
         Try
-            Dim sw1 As IO.StreamWriter
             ' False overwrites an existing file. Encoding.Default writes in the system ANSI code
             ' page, not UTF-8, so accented labels follow the local code page.
             sw1 = New IO.StreamWriter(fichierchoisi, False, System.Text.Encoding.Default)
@@ -188,6 +188,7 @@ Module resultatsTXT
 
             MsgBox(trans("PbExport") + " " + ex.Message, MsgBoxStyle.Critical)
             listedeserreurs(ex.Message, " " + trans("ResultIndiv") + " txt")
+            If sw1 IsNot Nothing Then sw1.Close()
 
         End Try
 
@@ -196,8 +197,8 @@ Module resultatsTXT
 
     Private Sub TXTclassementEquipe(ByVal separateur As Integer, ByVal fichierchoisi As String)
 
+        Dim sw1 As IO.StreamWriter = Nothing
         Try
-            Dim sw1 As IO.StreamWriter
             sw1 = New IO.StreamWriter(fichierchoisi, False, System.Text.Encoding.Default)
             Dim champLigneTXT As String
             Dim champPlaceLabel As String
@@ -232,6 +233,7 @@ Module resultatsTXT
 
             MsgBox(trans("PbExport") + " " + ex.Message, MsgBoxStyle.Critical)
             listedeserreurs(ex.Message, " " + trans("ResultEq") + " txt")
+            If sw1 IsNot Nothing Then sw1.Close()
 
         End Try
 
@@ -239,8 +241,8 @@ Module resultatsTXT
 
     Private Sub TXTclassementManche(ByVal separateur As Integer, ByVal fichierchoisi As String)
 
+        Dim sw1 As IO.StreamWriter = Nothing
         Try
-            Dim sw1 As IO.StreamWriter
             sw1 = New IO.StreamWriter(fichierchoisi, False, System.Text.Encoding.Default)
             Dim champLigneTXT As String
 
@@ -304,6 +306,7 @@ Module resultatsTXT
 
             MsgBox(trans("PbExport") + " " + ex.Message, MsgBoxStyle.Critical)
             listedeserreurs(ex.Message, " " + trans("ResultMan") + " / txt")
+            If sw1 IsNot Nothing Then sw1.Close()
 
         End Try
 
