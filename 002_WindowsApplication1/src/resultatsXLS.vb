@@ -7,8 +7,8 @@ Imports GemBox.Spreadsheet
 Module resultatsXLS
     ''' <summary>
     ''' Builds the file name, asks where to save, fills one sheet for the standings selected on the
-    ''' form, saves it, then logs and opens it. Each sheet builder catches and logs its own errors,
-    ''' so a partly filled sheet is still saved and reported as finished.
+    ''' form, saves it, then logs and opens it. Each sheet builder logs its errors and passes them on,
+    ''' so a partly filled sheet is not saved and the export is reported as failed.
     ''' </summary>
     Sub XLSResultats()
         ' procedure appelée par resultats.vb
@@ -169,6 +169,7 @@ Module resultatsXLS
             SignatureXLS(ws, nombreAClasser + 5, 0)
         Catch exc As Exception
             enregistrevenement(trans("PbCreaFicResInd") + " " + exc.Message)
+            Throw
         End Try
 
     End Sub
@@ -234,6 +235,7 @@ Module resultatsXLS
             SignatureXLS(ws, resultats.DataGridViewResultats.RowCount + 4, 0)
         Catch exc As Exception
             enregistrevenement(trans("PbCreaFicResEq") + " " + exc.Message)
+            Throw
         End Try
 
     End Sub
@@ -294,6 +296,7 @@ Module resultatsXLS
             SignatureXLS(ws, nombreAClasser + 5, 0)
         Catch exc As Exception
             enregistrevenement(trans("PbCreaFicResMan") + " " + exc.Message)
+            Throw
         End Try
     End Sub
 
@@ -426,8 +429,8 @@ Module resultatsXLS
                         XLSClassementManche(workSheets.Add(trans("ResultWP")))
                 End Select
                 workSheets.ActiveWorksheet = workSheets(trans("ResultWP"))
-                ' SaveXls writes the XLS format whatever extension the chosen name has.
-                workBooks.SaveXls(nomSortieOds)
+                ' SaveOds writes the ODS format whatever extension the chosen name has.
+                workBooks.SaveOds(nomSortieOds)
                 MsgBox(trans("ExportTerm") + vbLf + trans("Fichier:") + " " + nomSortieOds, MsgBoxStyle.Information + MsgBoxStyle.OkOnly)
                 LogMessages(Now() + " " + trans("ExportResultFic") + " " + nomSortieOds)
                 ' et on affiche le fichier dans excel ou dans openoffice

@@ -1,11 +1,15 @@
 ' Stand-in for GemBox.Spreadsheet (the commercial spreadsheet component, old API with SaveXls/LoadXls),
 ' which no package registry here serves. It holds only the members the program calls and hands the
-' work to NPOI HSSF (.xls). Units as the callers use them: font size and row height in twips
-' (1/20 point), column width in 1/256 of a character, font weight 700 bold / 400 normal.
+' work to NPOI HSSF (.xls); SaveOds writes the values alone as an OpenDocument spreadsheet itself.
+' Units as the callers use them: font size and row height in twips (1/20 point), column width in
+' 1/256 of a character, font weight 700 bold / 400 normal.
 ' Styles set on a cell, its row or its column are kept per property; the one set last wins.
 Imports System.Collections.Generic
 Imports System.Drawing
+Imports System.Globalization
 Imports System.IO
+Imports System.IO.Compression
+Imports System.Xml
 Imports NPOI.HSSF.UserModel
 Imports NPOI.SS.UserModel
 
@@ -52,6 +56,61 @@ Namespace GemBox.Spreadsheet
             End If
             Using fs As New FileStream(fileName, FileMode.Create, FileAccess.Write)
                 wb.Write(fs)
+            End Using
+        End Sub
+
+        ''' <summary>An OpenDocument spreadsheet holding each sheet's values, without styles.</summary>
+        Public Sub SaveOds(ByVal fileName As String)
+            Const office As String = "urn:oasis:names:tc:opendocument:xmlns:office:1.0"
+            Const table As String = "urn:oasis:names:tc:opendocument:xmlns:table:1.0"
+            Const text As String = "urn:oasis:names:tc:opendocument:xmlns:text:1.0"
+            Using zip As New ZipArchive(New FileStream(fileName, FileMode.Create), ZipArchiveMode.Create)
+                ' The mimetype entry comes first and uncompressed, as the format asks.
+                Using w As New StreamWriter(zip.CreateEntry("mimetype", CompressionLevel.NoCompression).Open())
+                    w.Write("application/vnd.oasis.opendocument.spreadsheet")
+                End Using
+                Using w As New StreamWriter(zip.CreateEntry("META-INF/manifest.xml").Open())
+                    w.Write("<?xml version=""1.0"" encoding=""UTF-8""?><manifest:manifest xmlns:manifest=""urn:oasis:names:tc:opendocument:xmlns:manifest:1.0"" manifest:version=""1.2"">" &
+                            "<manifest:file-entry manifest:full-path=""/"" manifest:media-type=""application/vnd.oasis.opendocument.spreadsheet""/>" &
+                            "<manifest:file-entry manifest:full-path=""content.xml"" manifest:media-type=""text/xml""/></manifest:manifest>")
+                End Using
+                Using x As XmlWriter = XmlWriter.Create(zip.CreateEntry("content.xml").Open())
+                    x.WriteStartElement("office", "document-content", office)
+                    x.WriteAttributeString("xmlns", "table", Nothing, table)
+                    x.WriteAttributeString("xmlns", "text", Nothing, text)
+                    x.WriteAttributeString("office", "version", office, "1.2")
+                    x.WriteStartElement("office", "body", office)
+                    x.WriteStartElement("office", "spreadsheet", office)
+                    For Each ws As ExcelWorksheet In Worksheets.List
+                        x.WriteStartElement("table", "table", table)
+                        x.WriteAttributeString("table", "name", table, ws.Name)
+                        Dim used As CellRange = ws.GetUsedCellRange()
+                        For r As Integer = 0 To used.LastRowIndex
+                            x.WriteStartElement("table", "table-row", table)
+                            For c As Integer = 0 To used.LastColumnIndex
+                                Dim cell As ExcelCell = Nothing
+                                ws.CellMap.TryGetValue(CLng(r) << 16 Or c, cell)
+                                Dim v As Object = If(cell Is Nothing, Nothing, cell.Value)
+                                x.WriteStartElement("table", "table-cell", table)
+                                If v IsNot Nothing Then
+                                    If Not TypeOf v Is String AndAlso TypeOf v Is IConvertible AndAlso IsNumeric(v) AndAlso Not TypeOf v Is Char Then
+                                        x.WriteAttributeString("office", "value-type", office, "float")
+                                        x.WriteAttributeString("office", "value", office, Convert.ToDouble(v).ToString(CultureInfo.InvariantCulture))
+                                    Else
+                                        x.WriteAttributeString("office", "value-type", office, "string")
+                                    End If
+                                    x.WriteElementString("text", "p", text, v.ToString())
+                                End If
+                                x.WriteEndElement()
+                            Next
+                            x.WriteEndElement()
+                        Next
+                        x.WriteEndElement()
+                    Next
+                    x.WriteEndElement()
+                    x.WriteEndElement()
+                    x.WriteEndElement()
+                End Using
             End Using
         End Sub
 
