@@ -8,6 +8,7 @@ Public Class suppression
         Dim k As Integer
         For k = 0 To 19
             GroupBoxManchesSuppr.Controls.Remove(BoutonManche(k))
+            BoutonManche(k).Dispose()
         Next
     End Sub
 
