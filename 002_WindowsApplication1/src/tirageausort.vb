@@ -29,6 +29,10 @@ Module tirageausort
     ''' True once at least one group has been drawn in this run; fini shows its message only then.
     ''' </summary>
     Dim marqFait As Boolean
+    ''' <summary>
+    ''' One generator for the whole run, so successive picks follow a single sequence.
+    ''' </summary>
+    Private ReadOnly generateurTirage As New System.Random()
     Private Sub encours()
         ' DoEvents lets the cursor and progress bars repaint before the draw holds the UI thread.
         principal.Cursor = Cursors.WaitCursor
@@ -307,7 +311,7 @@ Module tirageausort
                         nombreATirer = 0
                         ' Every class column of the group adds to one total, so the whole group
                         ' gets a single draw.
-                        For t = 0 To NombreClassesDuGroupe(nGroupe) - 1
+                        For t = 0 To NombreClassesSurLigneGCD(0) - 1
                             CompterPourTirage(0, t, 0)
                         Next
                         If LigneOuGrille() Then
@@ -449,7 +453,7 @@ Module tirageausort
                     If inscrits(3, numligne) Like GroupeClassDepart(LigneGCD, numcol) Then 'la ligne se termine à la colonne rencontrant une case vide.
                         If SelectCategorie(numligne, lignegroupecategories) Then
                             'tirage
-                            HasardNumero = New System.Random()
+                            HasardNumero = generateurTirage
                             numcase = HasardNumero.Next(compteur)
                             Application.DoEvents()
                             ' Appends the drawn place and its mirror counted from the end. With 12
@@ -550,7 +554,7 @@ Module tirageausort
                 If inscrits(3, numligne) Like GroupeClassDepart(LigneGCD, numcol) Then 'la ligne se termine à la colonne rencontrant une case vide.
                     If SelectCategorie(numligne, lignegroupecategories) Then
                         'tirage
-                        HasardNumero = New System.Random()
+                        HasardNumero = generateurTirage
                         numcase = HasardNumero.Next(compteur)
                         Application.DoEvents()
                         inscrits(8, numligne) = numeros(numcase) & " / " & grilleMorel.ToString
