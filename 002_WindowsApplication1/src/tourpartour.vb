@@ -359,8 +359,8 @@ Public Class tourpartour
 
         If e.Button = MouseButtons.Right Then
 
-            ' Right clicks on the header row are ignored.
-            If e.RowIndex = -1 Then
+            ' Right clicks on the header row or the row headers are ignored.
+            If e.RowIndex = -1 OrElse e.ColumnIndex = -1 Then
                 Exit Sub
             End If
 
