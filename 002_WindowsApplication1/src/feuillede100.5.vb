@@ -381,8 +381,9 @@ Partial Public Class feuillede100
             ' The sheet is looked up by the same translated name it was created with, so both
             ' trans calls must return the same text.
             wsf100.ActiveWorksheet = wsf100(trans("Feuil100WP"))
-            ' SaveXls writes the legacy binary .xls format whatever extension the dialog returns.
-            ef100.SaveXls(nomXLS)
+            ' A name from the OpenOffice Calc dialog ends in .ods and gets that format; any other
+            ' name gets the legacy binary .xls format.
+            If nomXLS.EndsWith(".ods", StringComparison.OrdinalIgnoreCase) Then ef100.SaveOds(nomXLS) Else ef100.SaveXls(nomXLS)
             MsgBox(trans("ExportTerm") & vbLf & trans("Fichier") & " " & nomXLS, MsgBoxStyle.Information)
             Call enregistrererreurs.LogMessages(Now & " " & trans("ExportFeuil100Fic") & " " & nomXLS)
             Call resultatsXLS.TryToDisplayGeneratedFile(nomXLS)

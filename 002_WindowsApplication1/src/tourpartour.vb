@@ -470,7 +470,7 @@ Public Class tourpartour
             XLSTourParTour(ws.Add(trans("TourParTour") & " WP"))
             ws.ActiveWorksheet = ws(trans("TourParTour") & " WP")
 
-            wb.SaveXls(nomXLS)
+            If nomXLS.EndsWith(".ods", StringComparison.OrdinalIgnoreCase) Then wb.SaveOds(nomXLS) Else wb.SaveXls(nomXLS)
             MsgBox(trans("ExportTerm") & vbLf & trans("Fichier:") & " " & nomXLS, vbInformation)
             wb = Nothing
             resultatsXLS.TryToDisplayGeneratedFile(nomXLS)
