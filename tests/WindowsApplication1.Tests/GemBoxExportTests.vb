@@ -89,8 +89,11 @@ Public Class GemBoxExportTests
         Return If(cell.CellType = CellType.Numeric, CStr(cell.NumericCellValue), cell.StringCellValue)
     End Function
 
-    <Fact>
-    Public Sub ResultsExportReadBackByImportGivesSameEntrantsRacesAndPenalties()
+    <Theory>
+    <InlineData(0)>
+    <InlineData(2)>
+    Public Sub ResultsExportReadBackByImportGivesSameEntrantsRacesAndPenalties(regle As Integer)
+        optRegleChar = regle ' under 2, Blokart, a race's winner scores 1 instead of 0
         Dim before = Entrants(), racesBefore = Races()
         fm.resultats.Show()
         Dim file = Run(AddressOf resultatsXLS.XLSResultats, fm.resultats.SaveFileDialog2)
@@ -108,6 +111,19 @@ Public Class GemBoxExportTests
         Assert.Equal(before, Entrants())
         Assert.Equal(racesBefore, Races())
         Assert.Equal("Coupe", laCompet.nom)
+    End Sub
+
+    <Fact>
+    Public Sub ResultsOdsExportIsReadBackAsOdsByTheEntrantsImportLibrary()
+        fm.resultats.Show()
+        Dim file = Run(AddressOf resultatsXLS.ODSResultats, fm.resultats.SaveFileDialog3)
+        fm.resultats.Close()
+        Using z As New IO.Compression.ZipArchive(IO.File.OpenRead(file))
+            Assert.Equal("application/vnd.oasis.opendocument.spreadsheet", New StreamReader(z.GetEntry("mimetype").Open()).ReadToEnd())
+        End Using
+        Dim ws = New Bytescout.XLS.XLSDocument(file).WorkBook.Worksheets(0)
+        Assert.Equal("CV Test", CStr(ws.Cell("A1").Value))
+        Assert.Equal(trans("Club"), CStr(ws.Cell("K5").Value))
     End Sub
 
     <Fact>
