@@ -187,6 +187,14 @@ Public Class Feuille100Tests
     <Fact>
     Public Sub UnRemplacementOuUneDisqualificationDansLaMancheOuLaCourseSeDefaitEnUneFois()
         Pointer(2, "104")
+        ' A FINN, outside the group, sails 102 too and comes first in the entrants table: the LASER 102 moves to row 7.
+        For c = 0 To 6 : inscrits(c, 7) = inscrits(c, 2) : Next
+        inscrits(0, 7) = "7" : inscrits(3, 2) = "FINN"
+        For m = 0 To 1
+            For p = 0 To 99
+                If pointageManche(p, m, 0) = "2" Then pointageManche(p, m, 0) = "7"
+            Next
+        Next
         Dim etats As New List(Of String)
         Dim faire = Sub(cellule As Integer, item As ToolStripMenuItem)
                         Feuille(1, cellule) : item.PerformClick()
