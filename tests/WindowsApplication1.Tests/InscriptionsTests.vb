@@ -174,20 +174,21 @@ Public Class InscriptionsTests
     <Fact>
     Public Sub InscrireRefuseChampVideDoublonNumeroPrisClasseHorsGroupePointeEtAuDelaDe250()
         Ouvrir(1)
-        groupeClasses(0, 0) = "OPTIMIST" : Manche("1")
+        groupeClasses(0, 0) = "OPTIMIST" : groupeClasses(0, 1) = "LASER" : Manche("1")
         Inscrire("X", "", "OPTIMIST", "Senior", "F9", "CV")       ' a field left empty
         Inscrire("nom1", "PRENOM", "optimist", "junior", "F9", "CV")   ' same entrant, other case
         Inscrire("X", "Y", "OPTIMIST", "Senior", "11", "CV")     ' sail number taken
-        Inscrire("X", "Y", "LASER", "Senior", "F9", "CV")        ' class outside the groups once scored
+        Inscrire("X", "Y", "FINN", "Senior", "F9", "CV")         ' class outside the groups once scored
         Assert.Equal("1 NOM1 Prenom OPTIMIST Junior 11 CV1", Liste())
         Inscrire("X", "Y", "OPTIMIST", "Senior", "F9", "CV")
-        Assert.Equal(2, nbInscrits)
+        Inscrire("Z", "Y", "LASER", "Senior", "F8", "CV")        ' the group's second class
+        Assert.Equal(3, nbInscrits)
 
         Ouvrir(250)
         Inscrire("X", "Y", "OPTIMIST", "Senior", "F999", "CV")
         Assert.Equal(250, nbInscrits)
         Assert.Equal(5, boites.Count)
-        Assert.Equal(1, PileOperationsInscriptions.Count) ' only the accepted one can be undone
+        Assert.Equal(2, PileOperationsInscriptions.Count) ' only the accepted ones can be undone
     End Sub
 
     <Fact>
