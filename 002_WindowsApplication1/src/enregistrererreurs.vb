@@ -50,13 +50,13 @@ Module enregistrererreurs
             Dim LogMessages As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\logmessages.wpt"
             Dim joursecoules As Integer
             Using frStreamLog As System.IO.StreamReader = New System.IO.StreamReader(LogMessages, System.Text.Encoding.Default)
-            Dim ligneLog As String = frStreamLog.ReadLine.ToString
-            Dim tableau1() As String = ligneLog.Split(" ")
-            Dim dateTrav As Date = CDate(tableau1(0))
-            Dim dateAct As Date = Today
-            Dim duree As TimeSpan = dateAct.Subtract(dateTrav)
-            joursecoules = duree.Days
-            frStreamLog.Close()
+                Dim ligneLog As String = frStreamLog.ReadLine.ToString
+                Dim tableau1() As String = ligneLog.Split(" ")
+                Dim dateTrav As Date = CDate(tableau1(0))
+                Dim dateAct As Date = Today
+                Dim duree As TimeSpan = dateAct.Subtract(dateTrav)
+                joursecoules = duree.Days
+                frStreamLog.Close()
             End Using
             If joursecoules > 31 Then
                 NettoyerFichierLog()
@@ -75,25 +75,25 @@ Module enregistrererreurs
             Dim LogMessages As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\logmessages.wpt"
             If My.Computer.FileSystem.FileExists(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\logmessagestempo.wpt") Then My.Computer.FileSystem.DeleteFile(My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\logmessagestempo.wpt")
             Using frStreamLog As System.IO.StreamReader = New System.IO.StreamReader(LogMessages, System.Text.Encoding.Default)
-            Dim ligneLog As String
-            Dim dateTrav As Date = dateact
-            Do While frStreamLog.Peek() <> -1
-                ligneLog = frStreamLog.ReadLine.ToString
-                ' The date is the text before the first space. A line whose first token is not a
-                ' date takes the date of the line before it.
-                Dim tableau1() As String = ligneLog.Split(" ")
-                If IsDate(tableau1(0)) Then dateTrav = CDate(tableau1(0))
-                Dim duree As TimeSpan = dateact.Subtract(dateTrav)
-                Dim joursecoules As Integer = duree.Days
-                If joursecoules < 31 Then
-                    Dim Newlogmessages As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\logmessagestempo.wpt"
-                    Dim MatrigLog As New System.IO.StreamWriter(Newlogmessages, True, System.Text.Encoding.Default)
-                    MatrigLog.WriteLine(ligneLog)
-                    MatrigLog.Close()
-                End If
-            Loop
-            ' The reader must be closed before the log can be deleted.
-            frStreamLog.Close()
+                Dim ligneLog As String
+                Dim dateTrav As Date = dateact
+                Do While frStreamLog.Peek() <> -1
+                    ligneLog = frStreamLog.ReadLine.ToString
+                    ' The date is the text before the first space. A line whose first token is not a
+                    ' date takes the date of the line before it.
+                    Dim tableau1() As String = ligneLog.Split(" ")
+                    If IsDate(tableau1(0)) Then dateTrav = CDate(tableau1(0))
+                    Dim duree As TimeSpan = dateact.Subtract(dateTrav)
+                    Dim joursecoules As Integer = duree.Days
+                    If joursecoules < 31 Then
+                        Dim Newlogmessages As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments + "\WP-data\logmessagestempo.wpt"
+                        Dim MatrigLog As New System.IO.StreamWriter(Newlogmessages, True, System.Text.Encoding.Default)
+                        MatrigLog.WriteLine(ligneLog)
+                        MatrigLog.Close()
+                    End If
+                Loop
+                ' The reader must be closed before the log can be deleted.
+                frStreamLog.Close()
             End Using
             ' The swap happens only if the temp file exists, and a pass that keeps no line creates
             ' none.

@@ -332,15 +332,15 @@ Partial Public Class feuillede100
             num = 0
             ' Encoding.Default is the system ANSI code page, not UTF-8.
             Using MyReader As New IO.StreamReader(nomCompletFic, System.Text.Encoding.Default)
-            'Boucle de lecture des lignes du fichier
-            Do While MyReader.Peek() <> -1 AndAlso num < 4000
-                lignelue = MyReader.ReadLine()
-                ' separateur is a character code, and the callers pass 9, a tab. A line with no
-                ' separator is kept whole as the first field.
-                ChampsDeLaLigne = lignelue.Split(Chr(separateur))
-                LaListeInscrF100(num) = ChampsDeLaLigne(0)
-                num += 1
-            Loop
+                'Boucle de lecture des lignes du fichier
+                Do While MyReader.Peek() <> -1 AndAlso num < 4000
+                    lignelue = MyReader.ReadLine()
+                    ' separateur is a character code, and the callers pass 9, a tab. A line with no
+                    ' separator is kept whole as the first field.
+                    ChampsDeLaLigne = lignelue.Split(Chr(separateur))
+                    LaListeInscrF100(num) = ChampsDeLaLigne(0)
+                    num += 1
+                Loop
             End Using
             ' num is the number of lines read, so the last line read is at index num - 1.
             ' Nothing entries are skipped because Trim on them would throw.
