@@ -153,9 +153,9 @@ Module annulerF100
                         Do Until PassageFinF100 = nbPointagesSurManche(MancheF100, ClasseF100)
                             RetablirSuppressionInsertionF100()
                         Loop
-                        ' With an end count of 0 and an entry left below, that entry is undone too. The nested call
-                        ' does the separator, save, ranking and redisplay, and Exit Sub keeps them
-                        ' from running twice.
+                        ' With an end count of 0 and an entry left below, that entry is undone too.
+                        ' The nested call does the separator, save, ranking and redisplay, and Exit
+                        ' Sub keeps them from running twice.
                         If PassageFinF100 = 0 AndAlso PileOperationsF100.Count > 0 Then
                             SeparateurLog()
                             LogEnRetrait("*** " & trans("RetabListRempl") & " ***")
