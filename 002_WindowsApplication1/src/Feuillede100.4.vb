@@ -176,23 +176,9 @@ Partial Public Class feuillede100
         Xposition = DataGridView1.CurrentCellAddress.X
         Yposition = DataGridView1.CurrentCellAddress.Y
         anciennumero = DataGridView1.CurrentCell.Value
-        For index = 1 To 250
-            ' Like takes the cell text as a pattern. Under Option Compare Text it ignores case,
-            ' and any *, ?, # or [ in the number acts as a wildcard. The first match wins, and
-            ' index is 251 if none matches.
-            If (inscrits(5, index) Like anciennumero) AndAlso ((inscrits(3, index) = groupeClasses(nGroupe, 0)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 1)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 2)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 3)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 4)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 5)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 6)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 7)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 8)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 9))) Then
-                Exit For
-            End If
-        Next
+        ' The cell shows the registrant's stored number, so the exact lookup within the group finds
+        ' that registrant, or -1.
+        index = VoileVersReference(anciennumero, nGroupe)
         '*********** Renvoie l'affichage que tu veux valider cette opération (par rapport à l'ancien)... ***********
         message(0) = anciennumero
         message(1) = " "
@@ -319,22 +305,9 @@ Partial Public Class feuillede100
         Xposition = DataGridView1.CurrentCellAddress.X
         Yposition = DataGridView1.CurrentCellAddress.Y
         anciennumero = DataGridView1.CurrentCell.Value
-        For index = 1 To 250
-            ' Same lookup as in the single-race replacement. Case is ignored, wildcard characters
-            ' in the cell text act as patterns, and the first matching registrant is used.
-            If (inscrits(5, index) Like anciennumero) AndAlso ((inscrits(3, index) = groupeClasses(nGroupe, 0)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 1)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 2)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 3)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 4)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 5)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 6)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 7)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 8)) Or _
-                                                                 (inscrits(3, index) = groupeClasses(nGroupe, 9))) Then
-                Exit For
-            End If
-        Next
+        ' The cell shows the registrant's stored number, so the exact lookup within the group finds
+        ' that registrant, or -1.
+        index = VoileVersReference(anciennumero, nGroupe)
         '*********** Renvoie l'affichage que tu veux valider cette opération (par rapport à l'ancien)... ***********
         message(0) = anciennumero
         message(1) = " "
