@@ -99,6 +99,7 @@ Module serialisation
         Dim sf1 As New SoapFormatter
         sf1.AssemblyFormat = System.Runtime.Serialization.Formatters.FormatterAssemblyStyle.Simple
         sf1.SurrogateSelector = substituts(sf1)
+        sf1.Binder = New typesCompet
         Dim Str As Stream = System.IO.File.OpenRead(nomfichier)
         ensemble = sf1.Deserialize(Str)
         Str.Close()
@@ -110,6 +111,15 @@ Module serialisation
         substituts = New Runtime.Serialization.SurrogateSelector
         substituts.AddSurrogate(GetType(competition), sf1.Context, New substitutCompet)
     End Function
+
+    ' Un fichier reçu d'ailleurs ne lie que le type competition (les tableaux de chaînes, types SOAP, ne passent pas ici)
+    Private Class typesCompet
+        Inherits Runtime.Serialization.SerializationBinder
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            If typeName = GetType(competition).FullName Then Return GetType(competition)
+            Throw New Runtime.Serialization.SerializationException(typeName)
+        End Function
+    End Class
 
     Private Class substitutCompet
         Implements Runtime.Serialization.ISerializationSurrogate

@@ -107,4 +107,14 @@ Public Class IdentiteCompetTests
 
         Assert.Equal(avant, {Texte(inscrits), Texte(groupeClasses), Texte(pointageManche)})
     End Sub
+
+    <Fact>
+    Public Sub UnFichierQuiPorteUnAutreTypeQuUneCompetitionEstRefuse()
+        Dim fichier = Path.Combine(dossier, "autre.wpf")
+        Using flux = File.Create(fichier)
+            Call New Runtime.Serialization.Formatters.Soap.SoapFormatter().Serialize(flux, New Object() {inscrits, Nothing, groupeClasses, New Uri("http://localhost/")})
+        End Using
+        Forms.identitecompet.chargerfichier(fichier)
+        Assert.Equal("Coupe", laCompet.nom)
+    End Sub
 End Class
