@@ -143,7 +143,7 @@ Module enregistrer
         'vider le fichier temporaire 
         For j = 0 To 9
             ' Row 0 is left untouched, because entrants start at index 1.
-            For i = 1 To inscrits.GetUpperBound(0)
+            For i = 1 To inscrits.GetUpperBound(1)
                 inscrits(j, i) = Nothing
             Next
         Next
@@ -152,6 +152,7 @@ Module enregistrer
         For i = 1 To CInt(compet(6))
             leTxt(i) = Ficheinscrits.ReadLine
         Next
+        Ficheinscrits.Close()
         '*****************************************
         Dim tableau_2 As String(,) = New String(10, compet(6)) {}
         'lire les noms,rangs, cde de inscrits, des It(i)me
@@ -222,6 +223,7 @@ Module enregistrer
                 Next
             Next
         Next
+        Fichemanches.Close()
         MessageBox.Show(trans("ChargtTerm"), "WindPointage - " & trans("Import"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         '##########################################
         principal.grise()

@@ -99,6 +99,9 @@ Public Class IdentiteCompetTests
         Array.Clear(inscrits, 0, inscrits.Length)
         Array.Clear(groupeClasses, 0, groupeClasses.Length)
         Array.Clear(pointageManche, 0, pointageManche.Length)
+        For i = 0 To 9
+            inscrits(i, 12) = "z" & i ' an entrant the file doesn't hold goes
+        Next
         Forms.identitecompet.OpenFileDialog2.FileName = DetailNomFichier & ".wp1"
         Forms.identitecompet.ButtonImporterInscrits.PerformClick()
         Forms.identitecompet.OpenFileDialog2.FileName = DetailNomFichier & ".wp2"
@@ -106,6 +109,9 @@ Public Class IdentiteCompetTests
         Forms.identitecompet.Close()
 
         Assert.Equal(avant, {Texte(inscrits), Texte(groupeClasses), Texte(pointageManche)})
+        For Each fichier In {DetailNomFichier & ".wp1", DetailNomFichier & ".wp2"}
+            File.Open(fichier, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose() ' closed by the import
+        Next
     End Sub
 
     <Fact>
