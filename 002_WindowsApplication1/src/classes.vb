@@ -389,6 +389,7 @@ Public Class classes
 
         ' Example: with 2 groups and 3 separate classes, rows 2, 3 and 4 each receive one class.
         For w = 0 To listclasse0.Items.Count - 1
+            If s > groupeClasses.GetUpperBound(0) Then Exit For
             groupeClasses(s, 0) = listclasse0.Items.Item(w)
             s = s + 1
         Next

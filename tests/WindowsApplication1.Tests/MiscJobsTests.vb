@@ -107,6 +107,22 @@ Public Class MiscJobsTests
     End Sub
 
     <Fact>
+    Public Sub DouzeClassesOuvrentLeGroupementDepuisLeTirageDesInscritsEtLeRemettentAZero()
+        For i = 1 To 12
+            Inscrire(i, 1, "C" & i)
+        Next
+        agir = Sub(f)
+                   DirectCast(f, classes).Button11.PerformClick()
+                   DirectCast(f, classes).Button12.PerformClick()
+               End Sub
+        Forms.Inscriptions.TirerAuSortToolStripMenuItem.PerformClick()
+        Forms.Inscriptions.Close()
+
+        Assert.Equal({"classes"}, vues)
+        Assert.Equal({"C9", "C8", "C7", "C6", "C5", "C4", "C3", "C2", "C12", "C11"}, Enumerable.Range(0, 10).Select(AddressOf Rangee))
+    End Sub
+
+    <Fact>
     Public Sub SeptClassesSepareesGardentLeursRangeesQuandOnRouvreLeGroupement()
         For i = 1 To 7
             Inscrire(i, 1, "C" & i)
