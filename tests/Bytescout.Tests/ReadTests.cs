@@ -97,6 +97,20 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Xls_formula_reference_to_another_sheet_names_that_sheet()
+        {
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet calcul = npoi.CreateSheet("Calcul");
+            npoi.CreateSheet("Points").CreateRow(0).CreateCell(1).SetCellValue(4);
+            calcul.CreateRow(0).CreateCell(0).SetCellFormula("Points!B1*2");
+            npoi.Write(written);
+
+            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
+            Assert.Equal("=Points!B1*2", document.WorkBook.Worksheets[0].Cell("A1").Formula);
+        }
+
+        [Fact]
         public void Xls_summary_information_read_from_the_mini_stream()
         {
             // The property set is far below the 4096-byte cutoff, so it sits in the mini stream.

@@ -37,7 +37,7 @@ namespace Bytescout.XLS.Records2
         {
             if (index < NumberREF)
             {
-                return ReadUInt16(index * 6 + 2);
+                return ReadUInt16(index * 6 + 4);
             }
             return -1;
         }
@@ -45,7 +45,7 @@ namespace Bytescout.XLS.Records2
         {
             if (index < NumberREF)
             {
-                return ReadUInt16(index * 6 + 4);
+                return ReadUInt16(index * 6 + 6);
             }
             return -1;
         }
@@ -53,7 +53,7 @@ namespace Bytescout.XLS.Records2
         {
             if (index < NumberREF)
             {
-                return ReadUInt16(index * 6 + 6);
+                return ReadUInt16(index * 6 + 2);
             }
             return -1;
         }
