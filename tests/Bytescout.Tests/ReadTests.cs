@@ -111,6 +111,24 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Xls_shared_strings_after_a_split_string_that_fills_its_continue_record()
+        {
+            // 8213 characters fill the SST record and the other 8223 the first CONTINUE, so the
+            // next string starts a second CONTINUE.
+            string longText = new string('a', 8213 + 8223);
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet npoiSheet = npoi.CreateSheet("Longue");
+            npoiSheet.CreateRow(0).CreateCell(0).SetCellValue(longText);
+            npoiSheet.CreateRow(1).CreateCell(0).SetCellValue("après");
+            npoi.Write(written);
+
+            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
+            Assert.Equal(longText, document.WorkBook.Worksheets[0].Cell(0, 0).Value);
+            Assert.Equal("après", document.WorkBook.Worksheets[0].Cell(1, 0).Value);
+        }
+
+        [Fact]
         public void Xls_summary_information_read_from_the_mini_stream()
         {
             // The property set is far below the 4096-byte cutoff, so it sits in the mini stream.

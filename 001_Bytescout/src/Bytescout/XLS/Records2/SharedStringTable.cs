@@ -123,6 +123,13 @@ namespace Bytescout.XLS.Records2 {
                     }
                     end = ((uint)((((nextAddress + 4) + System.BitConverter.ToUInt16(this.buffer, ((int)((nextAddress + 2)))))))); // End of the 'Continue' record;
                     continueIndex++;
+                    if (((position == end) 
+                                && (continueIndex < this.continueOffsets.Count))) {
+                        nextAddress = this.continueOffsets[continueIndex];
+                        position = ((uint)((nextAddress + 4)));
+                        end = ((uint)((position + System.BitConverter.ToUInt16(this.buffer, ((int)((nextAddress + 2)))))));
+                        continueIndex++;
+                    }
                     str = new UnicodeString(newBytes, 0);
                 }
                 else {
