@@ -2,8 +2,10 @@ using System;
 using System.Globalization;
 using System.IO;
 using System.Runtime.CompilerServices;
+using System.Text;
 using Bytescout.XLS;
 using NPOI.HSSF.UserModel;
+using NPOI.POIFS.FileSystem;
 using Xunit;
 
 namespace Bytescout.Tests
@@ -126,6 +128,38 @@ namespace Bytescout.Tests
             XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
             Assert.Equal(longText, document.WorkBook.Worksheets[0].Cell(0, 0).Value);
             Assert.Equal("après", document.WorkBook.Worksheets[0].Cell(1, 0).Value);
+        }
+
+        [Theory]
+        [InlineData(false)]
+        public void Xls_shared_string_continued_in_the_other_character_width(bool wideHead)
+        {
+            // NPOI keeps one width for a whole string. The 88 bytes of characters it puts in the
+            // CONTINUE record are rewritten in the other width, as a writer may choose there.
+            string text = wideHead ? "Ω" + new string('a', 4106 + 44 - 1) : new string('a', 8213 + 88);
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            npoi.CreateSheet("Longue").CreateRow(0).CreateCell(0).SetCellValue(text);
+            npoi.Write(written);
+
+            POIFSFileSystem fs = new POIFSFileSystem(new MemoryStream(written.ToArray()));
+            byte[] stream = new byte[((DocumentEntry)fs.Root.GetEntry("Workbook")).Size];
+            fs.CreateDocumentInputStream("Workbook").Read(stream, 0, stream.Length);
+            int sst = 0;
+            while (BitConverter.ToUInt16(stream, sst) != 0xFC)
+                sst += 4 + BitConverter.ToUInt16(stream, sst + 2);
+            int continued = sst + 4 + BitConverter.ToUInt16(stream, sst + 2);
+            int headLength = wideHead ? 4106 : 8213;
+            string tail = wideHead ? new string('é', 88) : "Ω" + new string('é', 43);
+            BitConverter.GetBytes((ushort)(headLength + tail.Length)).CopyTo(stream, sst + 12);
+            stream[continued + 4] = (byte)(wideHead ? 0 : 1);
+            (wideHead ? Encoding.GetEncoding(28591) : Encoding.Unicode).GetBytes(tail).CopyTo(stream, continued + 5);
+            fs.CreateOrUpdateDocument(new MemoryStream(stream), "Workbook");
+            MemoryStream patched = new MemoryStream();
+            fs.WriteFileSystem(patched);
+
+            XLSDocument document = new XLSDocument(new MemoryStream(patched.ToArray()));
+            Assert.Equal(text.Substring(0, headLength) + tail, document.WorkBook.Worksheets[0].Cell(0, 0).Value);
         }
 
         [Fact]

@@ -104,13 +104,15 @@ namespace Bytescout.XLS.Records2 {
                         charCount -= ((end 
                                     - position 
                                     - headSize));
-                        string thisWStr = System.Text.Encoding.Unicode.GetString(this.buffer, ((int)((nextAddress + 5))), ((int)((charCount 
+                        // The whole string is kept 16-bit: the 8-bit characters before the break are widened.
+                        string thisWStr = System.Text.Encoding.GetEncoding(28591).GetString(this.buffer, ((int)((position + headSize))), ((int)((end - position - headSize)))) 
+                                        + System.Text.Encoding.Unicode.GetString(this.buffer, ((int)((nextAddress + 5))), ((int)((charCount 
                                                 + charCount))));
-                        byte[] thisWBStr = System.Text.Encoding.Default.GetBytes(thisWStr);
-                        System.Buffer.BlockCopy(thisWBStr, 0, newBytes, ((int)((end - position))), thisWBStr.Length);
+                        byte[] thisWBStr = System.Text.Encoding.Unicode.GetBytes(thisWStr);
+                        newBytes[2] = ((byte)((newBytes[2] | 1)));
+                        System.Buffer.BlockCopy(thisWBStr, 0, newBytes, ((int)(headSize)), thisWBStr.Length);
                         System.Buffer.BlockCopy(this.buffer, ((int)(((nextAddress + 5) 
-                                        + (charCount + charCount)))), newBytes, ((int)(((end - position) 
-                                        + charCount))), ((int)(tailSize)));
+                                        + (charCount + charCount)))), newBytes, ((int)((headSize + thisWBStr.Length))), ((int)(tailSize)));
                         position = ((uint)((((nextAddress + 5) 
                                         + (charCount + charCount 
                                             + tailSize)))));
