@@ -132,6 +132,7 @@ namespace Bytescout.Tests
 
         [Theory]
         [InlineData(false)]
+        [InlineData(true)]
         public void Xls_shared_string_continued_in_the_other_character_width(bool wideHead)
         {
             // NPOI keeps one width for a whole string. The 88 bytes of characters it puts in the

@@ -90,7 +90,7 @@ namespace Bytescout.XLS.Records2 {
                                     - headSize 
                                     - position) 
                                     / 2);
-                        string thisStr = System.Text.Encoding.Default.GetString(this.buffer, ((int)((nextAddress + 5))), ((int)(charCount)));
+                        string thisStr = System.Text.Encoding.GetEncoding(28591).GetString(this.buffer, ((int)((nextAddress + 5))), ((int)(charCount)));
                         byte[] thisBStr = System.Text.Encoding.Unicode.GetBytes(thisStr);
                         System.Buffer.BlockCopy(thisBStr, 0, newBytes, ((int)((end - position))), thisBStr.Length);
                         System.Buffer.BlockCopy(this.buffer, ((int)((nextAddress + 5 + charCount))), newBytes, ((int)(((end - position) 
