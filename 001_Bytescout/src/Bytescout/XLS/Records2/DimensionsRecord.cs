@@ -45,7 +45,7 @@ namespace Bytescout.XLS.Records2 {
         /// </summary>
         public ushort LastColumn {
             get {
-                return this.ReadUInt16(16);
+                return this.ReadUInt16(10);
             }
         }
     }
