@@ -56,9 +56,9 @@ namespace Bytescout.XLS.Records2
             // The values start three bytes past the offset, after the column and row counts.
             int position = checked((int)offset + 3);
             StringBuilder builder = new StringBuilder();
-            for (int column = 0; (long)column < (long)((ulong)this.ColumnsNumber); column++)
+            for (int row = 0; row < (int)this.RowsNumber; row++)
             {
-                for (int row = 0; row < (int)this.RowsNumber; row++)
+                for (int column = 0; (long)column < (long)((ulong)this.ColumnsNumber); column++)
                 {
                     ushort length;
                     UnicodeString text;
@@ -147,12 +147,12 @@ namespace Bytescout.XLS.Records2
                         position += 9;
                         break;
                     }
-                    if (row < (int)(this.RowsNumber - 1))
+                    if (column < (long)((ulong)(this.ColumnsNumber - 1)))
                     {
                         builder.Append(",");
                     }
                 }
-                if (column < (long)((ulong)(this.ColumnsNumber - 1)))
+                if (row < (int)(this.RowsNumber - 1))
                 {
                     builder.Append(";");
                 }
