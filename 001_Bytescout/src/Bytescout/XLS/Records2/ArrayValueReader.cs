@@ -78,7 +78,7 @@ namespace Bytescout.XLS.Records2
                         builder.Append("Empty Value");
                         break;
                     case 1:
-                        builder.Append(BitConverter.ToDouble(bytes, position + 1));
+                        builder.Append(BitConverter.ToDouble(bytes, position + 1).ToString(System.Globalization.CultureInfo.InvariantCulture));
                         position += 9;
                         break;
                     case 2:
