@@ -47,7 +47,7 @@ using System.Text;
         public ushort FormatCount {
             get {
                 return this.ReadByte(((6 + (this.Length * (this.encoding.IsSingleByte ? 1 : 2))) 
-                                + 1));
+                                + 2));
             }
         }
 
