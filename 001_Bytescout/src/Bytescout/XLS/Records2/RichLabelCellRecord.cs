@@ -59,7 +59,7 @@ using System.Text;
                 System.Collections.Generic.List<Bytescout.XLS.Records.FormattingRun> fr = new System.Collections.Generic.List<Bytescout.XLS.Records.FormattingRun>();
                 uint offsetFormatting = ((uint)((6 + (this.Length 
                                     * (this.encoding.IsSingleByte ? 1 : 2))) 
-                                    + 2));
+                                    + 3));
                 for (int i = 0; (i < this.FormatCount); i++) {
                     ushort ich = this.ReadByte(((int)((offsetFormatting + (i * 2)))));
                     ushort ifnt = this.ReadByte(((int)(((offsetFormatting + (i * 2)) + 1))));
