@@ -216,5 +216,16 @@ namespace Bytescout.Tests
             Assert.Equal(new[] { "253@0,0", "515@0,1", "517@0,2", "6@0,3", "513@1,0", "190@2,0" }, cells);
             Assert.Equal(BitConverter.DoubleToInt64Bits(2.5), BitConverter.ToInt64(records.First(r => r.Key == 0x203).Value, 6));
         }
+
+        [Fact]
+        public void Column_is_inserted_before_cells_of_a_row_shorter_than_a_formatted_column()
+        {
+            Worksheet sheet = new XLSDocument().WorkBook.Worksheets.Add("Liste");
+            sheet.Columns[3].AlignmentHorizontal = AlignmentHorizontal.ahCENTERED;
+            sheet.Cell(0, 0).Value = "a";
+            sheet.Cell(0, 1).Value = "b";
+            sheet.Columns.Insert(1);
+            Assert.Equal("b", sheet.Cell(0, 2).Value);
+        }
     }
 }

@@ -157,7 +157,7 @@ namespace Bytescout.XLS
         /// <param name="CellCount">Number of cells to insert.</param>
         public void InsertCell(int Index, int CellCount)
         {
-            for (int x = Index; x < ws.Columns.Count; x++)
+            for (int x = Index; x < ws.Columns.Count && x < cells.Count; x++)
             {
                 if (ws.Columns[x].fontRecord != ws.workBook.fonts[0]) cells[x].font = ws.Columns[x].fontRecord;
                 if (ws.Columns[x].formatRecord != ws.workBook.formats[0]) cells[x].format = ws.Columns[x].formatRecord;
