@@ -227,5 +227,15 @@ namespace Bytescout.Tests
             sheet.Columns.Insert(1);
             Assert.Equal("b", sheet.Cell(0, 2).Value);
         }
+
+        [Fact]
+        public void Column_set_to_width_0_is_saved_as_0_not_at_the_widest()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Liste");
+            sheet.Cell("A1").Value = 1;
+            sheet.Columns[0].Width = 0;
+            Assert.Equal(0, new HSSFWorkbook(new MemoryStream(Save(document))).GetSheetAt(0).GetColumnWidth(0));
+        }
     }
 }

@@ -53,10 +53,10 @@ namespace Bytescout.XLS
             // Reading rounds columnWidth / 256 * defaultColWidth. For example, with
             // defaultColWidth 8 and columnWidth 2048, the result is 8.
             get { return (uint)Math.Round(columnWidth / 256d * ws.workBook.zeroDigitWidth); }
-            // Writing subtracts 5 after scaling, so a width written and read back can come out
-            // slightly smaller. If defaultColWidth is an integer type, value / defaultColWidth
-            // truncates before the multiplication.
-            set { columnWidth = (uint)Math.Round(value / ws.workBook.zeroDigitWidth * 256d) - 5; }
+            // Writing subtracts 5 after scaling, stopping at 0, so a width written and read back
+            // can come out slightly smaller. If defaultColWidth is an integer type, value /
+            // defaultColWidth truncates before the multiplication.
+            set { columnWidth = (uint)Math.Max(0, Math.Round(value / ws.workBook.zeroDigitWidth * 256d) - 5); }
         }
 
         /// <summary>
