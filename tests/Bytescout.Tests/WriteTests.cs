@@ -237,5 +237,14 @@ namespace Bytescout.Tests
             sheet.Columns[0].Width = 0;
             Assert.Equal(0, new HSSFWorkbook(new MemoryStream(Save(document))).GetSheetAt(0).GetColumnWidth(0));
         }
+
+        [Fact]
+        public void Column_format_reaches_the_cells_created_in_it_later()
+        {
+            Worksheet sheet = new XLSDocument().WorkBook.Worksheets.Add("Liste");
+            sheet.Columns[1].AlignmentHorizontal = AlignmentHorizontal.ahCENTERED;
+            sheet.Cell(0, 1).Value = "x";
+            Assert.Equal(AlignmentHorizontal.ahCENTERED, sheet.Cell(0, 1).AlignmentHorizontal);
+        }
     }
 }

@@ -9,7 +9,8 @@ namespace Bytescout.XLS
 {
     /// <summary>
     /// A row of one worksheet. Cells are created lazily by the indexer and carry the row's own font
-    /// and format records, which the row-wide setters below replace for every existing cell.
+    /// and format records (or their column's), which the row-wide setters below replace for every
+    /// existing cell.
     /// </summary>
     public class Row
     {
@@ -94,7 +95,8 @@ namespace Bytescout.XLS
         }
 
         /// <summary>
-        /// Appends one cell at the end of the row and gives it this row's font and format.
+        /// Appends one cell at the end of the row and gives it this row's font and format, or its
+        /// column's where the row keeps the defaults.
         /// </summary>
         private void SetCell()
         {
@@ -107,10 +109,10 @@ namespace Bytescout.XLS
                 if (ws.Columns[last].fontRecord != ws.workBook.fonts[0]) cells[last].font = ws.Columns[last].fontRecord;
                 if (ws.Columns[last].formatRecord != ws.workBook.formats[0]) cells[last].format = ws.Columns[last].formatRecord;
             }
-            // These two assignments run last and unconditionally, so the row's font and format
-            // always overwrite whatever the column step assigned above.
-            cells[last].font = fontRecord;
-            cells[last].format = formatRecord;
+            // These two assignments run last, so a row font or format other than the default
+            // overrides whatever the column step assigned above.
+            if (fontRecord != ws.workBook.fonts[0]) cells[last].font = fontRecord;
+            if (formatRecord != ws.workBook.formats[0]) cells[last].format = formatRecord;
         }
 
         /// <summary>
