@@ -246,5 +246,16 @@ namespace Bytescout.Tests
             sheet.Cell(0, 1).Value = "x";
             Assert.Equal(AlignmentHorizontal.ahCENTERED, sheet.Cell(0, 1).AlignmentHorizontal);
         }
+
+        [Fact]
+        public void Format_type_follows_the_number_format_the_cell_holds()
+        {
+            Worksheet sheet = new XLSDocument().WorkBook.Worksheets.Add("Liste");
+            sheet.Cell(0, 0).NumberFormat = "0.00%";
+            sheet.Cell(0, 1).Format = sheet.Cell(0, 0).Format;
+            sheet.Cell(0, 0).Clear();
+            Assert.Equal(FormatType.General, sheet.Cell(0, 0).GetFormatType);
+            Assert.Equal(FormatType.Percent, sheet.Cell(0, 1).GetFormatType);
+        }
     }
 }

@@ -627,8 +627,7 @@ namespace Bytescout.XLS
 			set
 			{
 				// Stores the index in the cell's own field as well as in the new format.
-				// GetFormatType reads this field, not format.NumberFormatIndex, so it only
-				// reflects formats set through this property.
+				// GetFormatType reads format.NumberFormatIndex, so it follows every format change.
 				numberFormatIndex = sheet.workBook.recordSet.FindOrAddFormat(value);
 				format = sheet.workBook.formats.Intern( new ExtendedFormat( 
 					format, format.FontRecordIndex, numberFormatIndex ));
@@ -644,7 +643,7 @@ namespace Bytescout.XLS
 			{
 				// Indices with a fixed meaning map straight to a category; other indices are
 				// classified by scanning the custom format string.
-				switch ( numberFormatIndex )
+				switch ( format.NumberFormatIndex )
 				{
 					case 0x00 : return FormatType.General;
 					case 0x01 : case 0x02 : case 0x03 : case 0x04 : 
@@ -665,9 +664,9 @@ namespace Bytescout.XLS
 					case 0x31 :
 						return FormatType.Text;
 					default:
-						if ( sheet.workBook.recordSet.CustomFormats.ContainsKey( numberFormatIndex ) )
+						if ( sheet.workBook.recordSet.CustomFormats.ContainsKey( format.NumberFormatIndex ) )
 						{
-							string str = sheet.workBook.recordSet.CustomFormats[numberFormatIndex];
+							string str = sheet.workBook.recordSet.CustomFormats[format.NumberFormatIndex];
 							StringBuilder sbp = new StringBuilder();
 							StringBuilder sb  = new StringBuilder();
 							bool openQuote = false; 
