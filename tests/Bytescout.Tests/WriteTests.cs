@@ -257,5 +257,32 @@ namespace Bytescout.Tests
             Assert.Equal(FormatType.General, sheet.Cell(0, 0).GetFormatType);
             Assert.Equal(FormatType.Percent, sheet.Cell(0, 1).GetFormatType);
         }
+
+        [Fact]
+        public void Summary_added_to_a_file_without_one_is_found_by_name_in_the_directory_tree()
+        {
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            npoi.CreateSheet("Feuille");
+            npoi.Write(written);
+            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
+            document.WorkBook.Properties.Title = "Régate";
+            byte[] file = Save(document);
+
+            // Siblings order by name length, then by upper-case name; search from the root's child.
+            string name = "\u0005SummaryInformation";
+            int directory = (BitConverter.ToInt32(file, 48) + 1) * 512;
+            uint sid = BitConverter.ToUInt32(file, directory + 76);
+            for (int order = 1; sid != 0xFFFFFFFF && order != 0; )
+            {
+                int at = directory + (int)sid * 128;
+                string here = Encoding.Unicode.GetString(file, at, BitConverter.ToUInt16(file, at + 64) - 2);
+                order = name.Length != here.Length ? name.Length - here.Length : string.CompareOrdinal(name.ToUpperInvariant(), here.ToUpperInvariant());
+                if (order != 0)
+                    sid = BitConverter.ToUInt32(file, at + (order < 0 ? 68 : 72));
+            }
+            Assert.NotEqual(0xFFFFFFFF, sid);
+            Assert.Equal("Régate", new HSSFWorkbook(new MemoryStream(file)).SummaryInformation.Title);
+        }
     }
 }

@@ -135,12 +135,23 @@ namespace Bytescout.XLS.BaseClasses
                 int index = this.Entries.AddEntry(new CompoundFile.PropertySetStream(workbook.Properties), "\x0005SummaryInformation", STGTY.STGTY_STREAM);
                 this.Entries.entries[index].EntryColor = DECOLOR.DECOLOR_BLACK;
 
+                // Siblings are ordered by name length, then by upper-case name, so the new entry is
+                // hung where a search for its name ends.
+                string name = this.Entries.entries[index].EntryName.ToUpperInvariant();
                 int leaf = (int)this.Entries.RootEntry.ChildSid;
-                while(this.Entries.entries[leaf].LeftSiblingSid != 0xFFFFFFFF)
+                while(true)
                 {
-                    leaf = (int)this.Entries.entries[leaf].LeftSiblingSid;
+                    CompoundFile.DirectoryEntry node = this.Entries.entries[leaf];
+                    bool right = node.EntryName.Length != name.Length ? node.EntryName.Length < name.Length : string.CompareOrdinal(node.EntryName.ToUpperInvariant(), name) < 0;
+                    uint next = right ? node.RightSiblingSid : node.LeftSiblingSid;
+                    if(next == 0xFFFFFFFF)
+                    {
+                        if(right) node.RightSiblingSid = (uint)index;
+                        else node.LeftSiblingSid = (uint)index;
+                        break;
+                    }
+                    leaf = (int)next;
                 }
-                this.Entries.entries[leaf].LeftSiblingSid = (uint)index;
             }
             this.WriteToFile2(output);
         }
