@@ -284,5 +284,16 @@ namespace Bytescout.Tests
             Assert.NotEqual(0xFFFFFFFF, sid);
             Assert.Equal("Régate", new HSSFWorkbook(new MemoryStream(file)).SummaryInformation.Title);
         }
+
+        [Fact]
+        public void New_workbook_saved_twice_keeps_the_properties_of_the_second_save()
+        {
+            XLSDocument document = new XLSDocument();
+            document.WorkBook.Worksheets.Add("Liste").Cell("A1").Value = 1;
+            document.WorkBook.Properties.Title = "Brouillon";
+            Save(document);
+            document.WorkBook.Properties.Title = "Résultats";
+            Assert.Equal("Résultats", new HSSFWorkbook(new MemoryStream(Save(document))).SummaryInformation.Title);
+        }
     }
 }

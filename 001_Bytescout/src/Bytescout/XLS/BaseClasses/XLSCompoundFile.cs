@@ -103,8 +103,9 @@ namespace Bytescout.XLS.BaseClasses
             {
                 this._stream_excel.WriteWorkbook(workbook);
 
-                if (this.Entries == null)
-                    this.Entries = new CompoundFile.DirectoryTree();
+                // Each save of a new file starts from an empty directory, so the entry ids set
+                // below hold and an earlier save's entries are not kept beside the new ones.
+                this.Entries = new CompoundFile.DirectoryTree();
 
                 int bookIndex = this.Entries.AddEntry(this._stream_excel, "Workbook", STGTY.STGTY_STREAM);
                 this.Entries.entries[bookIndex].EntryColor = DECOLOR.DECOLOR_BLACK;
