@@ -179,5 +179,24 @@ namespace Bytescout.Tests
             Assert.Equal("Régate de printemps", document.WorkBook.Properties.Title);
             Assert.Equal("Comité", document.WorkBook.Properties.Author);
         }
+
+        [Fact]
+        public void Xls_cell_in_the_default_format_does_not_take_its_row_or_column_format()
+        {
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet npoiSheet = npoi.CreateSheet("Feuille");
+            NPOI.SS.UserModel.ICellStyle centered = npoi.CreateCellStyle();
+            centered.Alignment = NPOI.SS.UserModel.HorizontalAlignment.Center;
+            npoiSheet.SetDefaultColumnStyle(1, centered);
+            npoiSheet.CreateRow(0).CreateCell(1).CellStyle = npoi.GetCellStyleAt(15);
+            npoiSheet.CreateRow(1).RowStyle = centered;
+            npoiSheet.GetRow(1).CreateCell(0).CellStyle = npoi.GetCellStyleAt(15);
+            npoi.Write(written);
+
+            Worksheet sheet = new XLSDocument(new MemoryStream(written.ToArray())).WorkBook.Worksheets[0];
+            Assert.Equal(Bytescout.XLS.Constants.AlignmentHorizontal.General, sheet.Cell(0, 1).AlignmentHorizontal);
+            Assert.Equal(Bytescout.XLS.Constants.AlignmentHorizontal.General, sheet.Cell(1, 0).AlignmentHorizontal);
+        }
     }
 }

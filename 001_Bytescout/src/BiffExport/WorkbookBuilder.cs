@@ -732,6 +732,13 @@ namespace BiffExport
 					fnt = wb.fonts.GetOrAdd(fonts[xf.FontRecordIndex]);
 				}
 			}
+			else
+			{
+				// XF 15 is the default format. It is set too, as a new cell may hold its row's or column's.
+				xf = wb.formats[0];
+				fnt = wb.fonts[0];
+				fmt = xf.NumberFormatIndex;
+			}
 		}
 
 		/// <summary>
