@@ -286,7 +286,9 @@ namespace BiffExport {
 
 			for (int i = 0; i < Runs.Length; i++)
 			{
-				List<string> Tags = this.BuildTags(fontTable[Runs[i].IndFont]);
+				// Font index 4 is never used in the file, so indexes above it are one past the
+				// font's place in the table.
+				List<string> Tags = this.BuildTags(fontTable[Runs[i].IndFont > 4 ? Runs[i].IndFont - 1 : Runs[i].IndFont]);
 				result += Tags[0];
 				if (i == Runs.Length - 1)
 				{
