@@ -179,6 +179,28 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Texts_with_the_same_hash_code_or_only_other_runs_keep_their_own_shared_string()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Liste");
+            // These two names have the same String.GetHashCode under Mono.
+            sheet.Cell(0, 0).Value = "Concurrent 44524";
+            sheet.Cell(1, 0).Value = "Concurrent 106814";
+            sheet.Cell(2, 0).ValueFormatted = "<b>Du</b>pont";
+            sheet.Cell(3, 0).ValueFormatted = "Du<b>pont</b>";
+
+            HSSFWorkbook read = new HSSFWorkbook(new MemoryStream(Save(document)));
+            var rows = read.GetSheetAt(0);
+            Assert.Equal("Concurrent 44524", rows.GetRow(0).GetCell(0).StringCellValue);
+            Assert.Equal("Concurrent 106814", rows.GetRow(1).GetCell(0).StringCellValue);
+            HSSFRichTextString first = (HSSFRichTextString)rows.GetRow(2).GetCell(0).RichStringCellValue;
+            HSSFRichTextString second = (HSSFRichTextString)rows.GetRow(3).GetCell(0).RichStringCellValue;
+            Assert.True(read.GetFontAt(first.GetFontAtIndex(0)).IsBold);
+            Assert.False(read.GetFontAt(second.GetFontAtIndex(0)).IsBold);
+            Assert.True(read.GetFontAt(second.GetFontAtIndex(2)).IsBold);
+        }
+
+        [Fact]
         public void Formula_text_is_compiled_with_its_columns_spaces_and_function_names()
         {
             XLSDocument document = new XLSDocument();

@@ -49,7 +49,7 @@ namespace BiffExport
 
 		private SharedStringTable sharedStrings;
 
-		private SortedList<Int32, SharedStringEntry> stringTable;
+		private SortedList<string, SharedStringEntry> stringTable;
 
 		internal FontTable fonts;
 
@@ -1089,7 +1089,7 @@ namespace BiffExport
 
 			new StringKeyHasher();
 
-			this.stringTable = new SortedList<Int32, SharedStringEntry>();
+			this.stringTable = new SortedList<string, SharedStringEntry>(StringComparer.Ordinal);
 
 			richTextConverter = new HtmlRichTextConverter(fonts);
 
@@ -1121,9 +1121,9 @@ namespace BiffExport
 									SiNew = new SharedStringEntry(wb.Worksheets[ordi].Cell(rowi, colIndex).stringValue, bit);
 								}
 
-								if (!stringTable.ContainsKey(SiNew.GetHashCode()))
+								if (!stringTable.ContainsKey(SiNew.Key))
 								{
-									stringTable.Add(SiNew.GetHashCode(), SiNew);
+									stringTable.Add(SiNew.Key, SiNew);
 								}
 							}
 						}

@@ -11,10 +11,10 @@ namespace BiffExport
     internal uint StreamOffset;
     protected Bytescout.XLS.Worksheet sheet;
     protected List<int> RowBlockOffsets = new List<int>();
-    protected System.Collections.Generic.SortedList<int, Bytescout.XLS.Records2.SharedStringEntry> SharedStrings;
+    protected System.Collections.Generic.SortedList<string, Bytescout.XLS.Records2.SharedStringEntry> SharedStrings;
     protected HtmlRichTextConverter RichTextStore;
     private System.Drawing.Graphics measureGraphics = new System.Windows.Forms.Control().CreateGraphics();
-    public WorksheetBiffWriter(Bytescout.XLS.Worksheet worksheet, uint offset, byte[] oldstream, System.Collections.Generic.SortedList<int, Bytescout.XLS.Records2.SharedStringEntry> sst, HtmlRichTextConverter rtext)
+    public WorksheetBiffWriter(Bytescout.XLS.Worksheet worksheet, uint offset, byte[] oldstream, System.Collections.Generic.SortedList<string, Bytescout.XLS.Records2.SharedStringEntry> sst, HtmlRichTextConverter rtext)
     {
         measureGraphics = new System.Windows.Forms.Control().CreateGraphics();
       sheet = worksheet;
@@ -441,9 +441,9 @@ namespace BiffExport
           }
          
         new Bytescout.XLS.Records2.StringKeyHasher();
-        // Shared strings are looked up by the entry's hash code; when not found, the cell falls
+        // Shared strings are looked up by the entry's text and runs; when not found, the cell falls
         // back to an inline LABEL record.
-        sst = SharedStrings.IndexOfKey(k.GetHashCode());
+        sst = SharedStrings.IndexOfKey(k.Key);
 
       }
       if (sst >= 0)

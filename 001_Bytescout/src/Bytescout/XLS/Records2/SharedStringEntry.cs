@@ -28,6 +28,14 @@ namespace Bytescout.XLS.Records2
 				return Text.GetHashCode();
 			}
 		}
+		/// <summary>
+		/// Tells apart any two entries that differ in text or formatting runs, which the hash code
+		/// cannot; base64 holds no '\0', so the runs and the text cannot run into each other.
+		/// </summary>
+		internal string Key
+		{
+			get { return (FormattingRuns == null ? "" : Convert.ToBase64String(FormattingRuns)) + "\0" + Text; }
+		}
 
 	}
 
