@@ -179,6 +179,20 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Read_sheet_marked_for_recalculation_is_saved_readable()
+        {
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet npoiSheet = npoi.CreateSheet("Liste");
+            npoiSheet.CreateRow(0).CreateCell(0).SetCellValue("Dupont");
+            npoiSheet.ForceFormulaRecalculation = true;   // writes an UNCALCED record after BOF
+            npoi.Write(written);
+
+            byte[] file = Save(new XLSDocument(new MemoryStream(written.ToArray())));
+            Assert.Equal("Dupont", new HSSFWorkbook(new MemoryStream(file)).GetSheetAt(0).GetRow(0).GetCell(0).StringCellValue);
+        }
+
+        [Fact]
         public void Texts_with_the_same_hash_code_or_only_other_runs_keep_their_own_shared_string()
         {
             XLSDocument document = new XLSDocument();

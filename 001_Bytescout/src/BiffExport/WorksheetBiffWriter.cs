@@ -123,12 +123,13 @@ namespace BiffExport
             
             WriteIndexRecord(); //запись INDEX
 
-            // A leading 0x5E record is written back as a bare 4-byte header in front of INDEX,
-            // then BOF is prepended before it.
+            // A leading 0x5E record is written back with its 2 reserved zero bytes in front of
+            // INDEX, then BOF is prepended before it.
             if (worksheet.drawingObjects[0].Index == 0x5E)
             {
-                byte[] buff = new byte[4];
+                byte[] buff = new byte[6];
                 buff[0] = (byte)0x5E;
+                buff[2] = 2;
                 PrependBytes(buff);
             }
 
