@@ -179,7 +179,7 @@ namespace Bytescout.Tests
         }
 
         [Fact]
-        public void Read_sheet_marked_for_recalculation_is_saved_readable()
+        public void Read_sheet_marked_for_recalculation_is_saved_readable_with_its_row_blocks_indexed()
         {
             MemoryStream written = new MemoryStream();
             HSSFWorkbook npoi = new HSSFWorkbook();
@@ -190,6 +190,11 @@ namespace Bytescout.Tests
 
             byte[] file = Save(new XLSDocument(new MemoryStream(written.ToArray())));
             Assert.Equal("Dupont", new HSSFWorkbook(new MemoryStream(file)).GetSheetAt(0).GetRow(0).GetCell(0).StringCellValue);
+            // Every DBCELL position in the INDEX record points at a DBCELL record.
+            byte[] stream = WorkbookStream(file);
+            byte[] index = Records(stream).First(r => r.Key == 0x20B).Value;
+            for (int p = 16; p < index.Length; p += 4)
+                Assert.Equal(0xD7, BitConverter.ToUInt16(stream, (int)BitConverter.ToUInt32(index, p)));
         }
 
         [Fact]

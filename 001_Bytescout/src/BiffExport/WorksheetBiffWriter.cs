@@ -374,9 +374,10 @@ namespace BiffExport
       {
 
         // Row block offsets were recorded before INDEX is prepended and before BOF is written, so
-        // each is shifted by the INDEX record size (buffer.Length) and by 20 bytes for the BOF
-        // record, then made absolute with StreamOffset.
-        BitConverter.GetBytes((uint)(StreamOffset + RowBlockOffsets[i] + buffer.Length + 20)).CopyTo(buffer, i * 4 + 20);
+        // each is shifted by the INDEX record size (buffer.Length), by 20 bytes for the BOF
+        // record and by 6 bytes for a leading 0x5E record the constructor puts between them,
+        // then made absolute with StreamOffset.
+        BitConverter.GetBytes((uint)(StreamOffset + RowBlockOffsets[i] + buffer.Length + 20 + (sheet.drawingObjects.Count > 0 && sheet.drawingObjects[0].Index == 0x5E ? 6 : 0))).CopyTo(buffer, i * 4 + 20);
       }
       // INDEX goes in front of everything written so far, so it must be built after all row blocks
       // exist and before WriteBof, which prepends again and ends up first.
