@@ -179,6 +179,24 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Read_empty_sheet_given_cells_is_saved_with_one_dimensions_record()
+        {
+            MemoryStream written = new MemoryStream();
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            npoi.CreateSheet("Vide");
+            npoi.Write(written);
+
+            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
+            document.WorkBook.Worksheets[0].Cell(0, 0).Value = "Dupont";
+            byte[] file = Save(document);
+
+            List<KeyValuePair<int, byte[]>> records = Records(WorkbookStream(file));
+            int bof = records.FindIndex(1, r => r.Key == 0x809);
+            Assert.Single(records.GetRange(bof, records.FindIndex(bof, r => r.Key == 0x0A) - bof).Where(r => r.Key == 0x200));
+            Assert.Equal("Dupont", new HSSFWorkbook(new MemoryStream(file)).GetSheetAt(0).GetRow(0).GetCell(0).StringCellValue);
+        }
+
+        [Fact]
         public void Read_sheet_marked_for_recalculation_is_saved_readable_with_its_row_blocks_indexed()
         {
             MemoryStream written = new MemoryStream();

@@ -60,6 +60,9 @@ namespace BiffExport
             WriteRowBlocks();//запись ячеек
 
             //после последнего DBCELL
+            // Copying resumes after the last DBCELL, or right after the old DIMENSION when the
+            // sheet had no cells.
+            iblock++;
             for (int i = iblock; i < worksheet.drawingObjects.Count; i++)
             {
                 if (worksheet.drawingObjects[i].Index == 0xD7)
