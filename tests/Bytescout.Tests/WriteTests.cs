@@ -279,22 +279,23 @@ namespace Bytescout.Tests
         [Fact]
         public void Rich_text_of_a_read_xls_keeps_its_bold_run_when_saved_again()
         {
-            // The bold font is the workbook's fifth, stored as font index 5 since index 4 is skipped.
+            // The bold font is the workbook's fifth, stored as font index 5 since index 4 is skipped;
+            // the text's own '<' and '&' must not be taken for markup.
             MemoryStream written = new MemoryStream();
             HSSFWorkbook npoi = new HSSFWorkbook();
             NPOI.SS.UserModel.IFont bold = npoi.CreateFont();
             bold.IsBold = true;
-            HSSFRichTextString text = new HSSFRichTextString("Dupont & Fils");
-            text.ApplyFont(9, 13, bold);
+            HSSFRichTextString text = new HSSFRichTextString("<Dupont> & Fils");
+            text.ApplyFont(11, 15, bold);
             npoi.CreateSheet("Liste").CreateRow(0).CreateCell(0).SetCellValue(text);
             npoi.Write(written);
 
             XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
             HSSFWorkbook read = new HSSFWorkbook(new MemoryStream(Save(document)));
             HSSFRichTextString cell = (HSSFRichTextString)read.GetSheetAt(0).GetRow(0).GetCell(0).RichStringCellValue;
-            Assert.Equal("Dupont & Fils", cell.String);
-            Assert.False(read.GetFontAt(cell.GetFontAtIndex(8)).IsBold);
-            Assert.True(read.GetFontAt(cell.GetFontAtIndex(9)).IsBold);
+            Assert.Equal("<Dupont> & Fils", cell.String);
+            Assert.False(read.GetFontAt(cell.GetFontAtIndex(10)).IsBold);
+            Assert.True(read.GetFontAt(cell.GetFontAtIndex(11)).IsBold);
         }
 
         [Fact]

@@ -10,7 +10,8 @@ namespace BiffExport {
 
     /// <summary>
     /// Converts between tag-marked text and formatting runs, resolving fonts through the shared
-    /// font table so indexes match the workbook's font records.
+    /// font table so indexes match the workbook's font records. A '&lt;' or '&amp;' of the text
+    /// itself is marked as &amp;lt; or &amp;amp;.
     /// </summary>
     class HtmlRichTextConverter
     {
@@ -69,7 +70,7 @@ namespace BiffExport {
 						{
 							// Plain characters build the stripped text; its length gives the
 							// character position of each later run.
-							s += text.Substring(sIndex, 1);
+							s += ReadChar(text, ref sIndex);
 						}
 						break;
                     case State.ReadTag:
@@ -258,7 +259,7 @@ namespace BiffExport {
 							Result.AddRange(by);
 
 							state = State.ReadText;
-							s += text.Substring(sIndex, 1);
+							s += ReadChar(text, ref sIndex);
 						}
 						break;
 				}
@@ -280,7 +281,7 @@ namespace BiffExport {
 			{
 				List<string> tags = this.BuildTags(BasicFont);
 				result = tags[0];
-				result += RawString.Substring(0, Runs[0].IndChar);
+				result += RawString.Substring(0, Runs[0].IndChar).Replace("&", "&amp;").Replace("<", "&lt;");
 				result += tags[1];
 			}
 
@@ -292,11 +293,11 @@ namespace BiffExport {
 				result += Tags[0];
 				if (i == Runs.Length - 1)
 				{
-					result += RawString.Substring(Runs[i].IndChar);
+					result += RawString.Substring(Runs[i].IndChar).Replace("&", "&amp;").Replace("<", "&lt;");
 				}
 				else
 				{
-					result += RawString.Substring(Runs[i].IndChar, Runs[i + 1].IndChar - Runs[i].IndChar);
+					result += RawString.Substring(Runs[i].IndChar, Runs[i + 1].IndChar - Runs[i].IndChar).Replace("&", "&amp;").Replace("<", "&lt;");
 				}
 				result += Tags[1];
 			}
@@ -402,7 +403,7 @@ namespace BiffExport {
 							state = State.ReadTag;
 						else
 						{
-							result += s.Substring(sIndex, 1);
+							result += ReadChar(s, ref sIndex);
 						}
 						break;
 					case State.ReadTag:
@@ -419,13 +420,32 @@ namespace BiffExport {
 						else
 						{
 							state = State.ReadText;
-							result += s.Substring(sIndex, 1);
+							result += ReadChar(s, ref sIndex);
 						}
 						break;
 				}
 			}
 			
 			return result;
+		}
+
+		/// <summary>
+		/// The character at sIndex, reading the marks &amp;lt; and &amp;amp; as one '&lt;' or '&amp;'
+		/// and leaving sIndex on the mark's last character.
+		/// </summary>
+		private static string ReadChar(string text, ref int sIndex)
+		{
+			if (string.CompareOrdinal(text, sIndex, "&lt;", 0, 4) == 0)
+			{
+				sIndex += 3;
+				return "<";
+			}
+			if (string.CompareOrdinal(text, sIndex, "&amp;", 0, 5) == 0)
+			{
+				sIndex += 4;
+				return "&";
+			}
+			return text.Substring(sIndex, 1);
 		}
 	}
 }
