@@ -253,6 +253,18 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Cells_reached_through_the_rows_are_saved()
+        {
+            XLSDocument document = new XLSDocument();
+            Worksheet sheet = document.WorkBook.Worksheets.Add("Liste");
+            sheet.Rows[0][0].Value = "Nom";
+            sheet.Rows[1][0].Value = "Dupont";
+
+            var read = new HSSFWorkbook(new MemoryStream(Save(document))).GetSheetAt(0);
+            Assert.Equal("Dupont", read.GetRow(1).GetCell(0).StringCellValue);
+        }
+
+        [Fact]
         public void Each_cell_type_is_written_as_its_record()
         {
             XLSDocument document = new XLSDocument();

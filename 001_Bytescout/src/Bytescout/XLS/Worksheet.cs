@@ -472,7 +472,7 @@ namespace Bytescout.XLS
             fRows.AppendRows(row - fRows.Count + 1);
 
             // FirstRowIndex starts at -1, meaning no row has been recorded yet. It is updated only
-            // when rows are appended here.
+            // when rows are appended, here or through Rows.
             if (row < FirstRowIndex || FirstRowIndex == -1)
             {
                 FirstRowIndex = row;
@@ -1256,6 +1256,16 @@ namespace Bytescout.XLS
                 else
                 {
                     AppendRows(Index - fRows.Count + 1);
+                    // Recorded as used, as Worksheet.Cell does, or the writer leaves the sheet's
+                    // cells out.
+                    if (Index < fWorksheet.FirstRowIndex || fWorksheet.FirstRowIndex == -1)
+                    {
+                        fWorksheet.FirstRowIndex = Index;
+                    }
+                    if (Index > fWorksheet.LastRowIndex)
+                    {
+                        fWorksheet.LastRowIndex = Index;
+                    }
                     return fRows[Index];
                 }
             }
