@@ -45,6 +45,19 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Xls_without_dbcell_records_is_saved_again_with_its_own_cells_only()
+        {
+            // LibreOffice writes the cells of sample.xls with no INDEX or DBCELL records.
+            MemoryStream saved = new MemoryStream();
+            new XLSDocument(Data("sample.xls")).SaveToStream(saved);
+
+            HSSFWorkbook read = new HSSFWorkbook(new MemoryStream(saved.ToArray()));
+            Assert.Equal("Nom", read.GetSheetAt(0).GetRow(0).GetCell(0).StringCellValue);
+            Assert.Equal("Léa Müller", read.GetSheetAt(0).GetRow(2).GetCell(0).StringCellValue);
+            Assert.Equal("fin", read.GetSheetAt(1).GetRow(0).GetCell(0).StringCellValue);
+        }
+
+        [Fact]
         public void Zip_stream_that_is_no_xlsx_is_read_again_as_ods()
         {
             XLSDocument document = new XLSDocument(new MemoryStream(File.ReadAllBytes(Data("sample.ods"))));

@@ -60,12 +60,13 @@ namespace BiffExport
             WriteRowBlocks();//запись ячеек
 
             //после последнего DBCELL
-            // Copying resumes after the last DBCELL, or right after the old DIMENSION when the
-            // sheet had no cells.
+            // Copying resumes after the last DBCELL, row or cell record (a file may have no
+            // DBCELL), or right after the old DIMENSION when the sheet had no cells.
             iblock++;
+            ushort[] cellTable = { 0xD7, 0x208, 0xFD, 0x204, 0xD6, 0x203, 0x27E, 0xBD, 0x201, 0xBE, 0x205, 0x06, 0x207, 0x4BC, 0x221, 0x236 };
             for (int i = iblock; i < worksheet.drawingObjects.Count; i++)
             {
-                if (worksheet.drawingObjects[i].Index == 0xD7)
+                if (Array.IndexOf(cellTable, worksheet.drawingObjects[i].Index) >= 0)
                 {
                     iblock = i + 1;
                 }
