@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Drawing;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Text;
@@ -292,22 +293,35 @@ namespace Bytescout.Tests
         public void Rich_text_of_a_read_xls_keeps_its_bold_run_when_saved_again()
         {
             // The bold font is the workbook's fifth, stored as font index 5 since index 4 is skipped;
-            // the text's own '<' and '&' must not be taken for markup.
+            // the text's own '<' and '&' must not be taken for markup, nor its 10.5 points read as
+            // 105 under a culture that writes "10,5".
             MemoryStream written = new MemoryStream();
             HSSFWorkbook npoi = new HSSFWorkbook();
             NPOI.SS.UserModel.IFont bold = npoi.CreateFont();
             bold.IsBold = true;
+            bold.FontHeight = 210;
             HSSFRichTextString text = new HSSFRichTextString("<Dupont> & Fils");
             text.ApplyFont(11, 15, bold);
             npoi.CreateSheet("Liste").CreateRow(0).CreateCell(0).SetCellValue(text);
             npoi.Write(written);
 
-            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
-            HSSFWorkbook read = new HSSFWorkbook(new MemoryStream(Save(document)));
+            CultureInfo culture = CultureInfo.CurrentCulture;
+            byte[] file;
+            try
+            {
+                CultureInfo.CurrentCulture = new CultureInfo("fr-FR");
+                file = Save(new XLSDocument(new MemoryStream(written.ToArray())));
+            }
+            finally
+            {
+                CultureInfo.CurrentCulture = culture;
+            }
+            HSSFWorkbook read = new HSSFWorkbook(new MemoryStream(file));
             HSSFRichTextString cell = (HSSFRichTextString)read.GetSheetAt(0).GetRow(0).GetCell(0).RichStringCellValue;
             Assert.Equal("<Dupont> & Fils", cell.String);
             Assert.False(read.GetFontAt(cell.GetFontAtIndex(10)).IsBold);
             Assert.True(read.GetFontAt(cell.GetFontAtIndex(11)).IsBold);
+            Assert.Equal(10.5, read.GetFontAt(cell.GetFontAtIndex(11)).FontHeightInPoints);
         }
 
         [Fact]

@@ -324,8 +324,8 @@ namespace BiffExport {
 			CloseTag = "</font>";
 
 			// Size is written with a "pt" suffix so ToFontRunBytes reads it back as points, not as
-			// an HTML size number.
-			Tag += " size=" + Font.Font.Size.ToString() + "pt";
+			// an HTML size number, and with the invariant '.' that ToFontRunBytes parses.
+			Tag += " size=" + Font.Font.Size.ToString(System.Globalization.CultureInfo.InvariantCulture) + "pt";
 			Tag += " color=" + ColorTranslator.ToHtml(Font.FontColor);
 			Tag += " face=\"" + Font.Font.Name + "\"";
 			Tag += ">";
