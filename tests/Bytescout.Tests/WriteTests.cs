@@ -198,6 +198,57 @@ namespace Bytescout.Tests
         }
 
         [Fact]
+        public void Read_shared_formula_is_saved_as_a_formula_of_its_own()
+        {
+            // A1 =B1*2 and A2 =B2*2 from NPOI are turned into one shared formula, as Excel writes a
+            // filled-down formula: PtgExp in each FORMULA and PtgRefN(0,+1)*2 in a SHRFMLA. INDEX and
+            // DBCELL, whose positions would be stale, are left out.
+            HSSFWorkbook npoi = new HSSFWorkbook();
+            NPOI.SS.UserModel.ISheet npoiSheet = npoi.CreateSheet("Calcul");
+            for (int row = 0; row < 2; row++)
+            {
+                npoiSheet.CreateRow(row).CreateCell(0).SetCellFormula("B" + (row + 1) + "*2");
+                npoiSheet.GetRow(row).CreateCell(1).SetCellValue(row + 1);
+            }
+            HSSFFormulaEvaluator.EvaluateAllFormulaCells(npoi);
+            MemoryStream written = new MemoryStream();
+            npoi.Write(written);
+            List<KeyValuePair<int, byte[]>> records = Records(WorkbookStream(written.ToArray())).Where(r => r.Key != 0x20B && r.Key != 0xD7).ToList();
+            for (int i = records.Count - 1; i >= 0; i--)
+                if (records[i].Key == 0x06)
+                {
+                    byte[] body = records[i].Value.Take(20).Concat(new byte[] { 5, 0, 1, 0, 0, 0, 0 }).ToArray();
+                    body[14] |= 8;
+                    records[i] = new KeyValuePair<int, byte[]>(6, body);
+                    if (BitConverter.ToUInt16(body, 0) == 0)
+                        records.Insert(i + 1, new KeyValuePair<int, byte[]>(0x4BC, new byte[] { 0, 0, 1, 0, 0, 0, 0, 2, 9, 0, 0x4C, 0, 0, 1, 0xC0, 0x1E, 2, 0, 5 }));
+                }
+            // The records are joined again, each BOUNDSHEET given its sheet's new BOF position.
+            MemoryStream stream = new MemoryStream();
+            List<int> sheets = new List<int>(), bofs = new List<int>();
+            foreach (KeyValuePair<int, byte[]> r in records)
+            {
+                if (r.Key == 0x85)
+                    sheets.Add((int)stream.Position + 4);
+                if (r.Key == 0x809)
+                    bofs.Add((int)stream.Position);
+                stream.Write(BitConverter.GetBytes(r.Key), 0, 2);
+                stream.Write(BitConverter.GetBytes(r.Value.Length), 0, 2);
+                stream.Write(r.Value, 0, r.Value.Length);
+            }
+            byte[] data = stream.ToArray();
+            for (int k = 0; k < sheets.Count; k++)
+                BitConverter.GetBytes(bofs[k + 1]).CopyTo(data, sheets[k]);
+            POIFSFileSystem fs = new POIFSFileSystem();
+            fs.CreateDocument(new MemoryStream(data), "Workbook");
+            MemoryStream file = new MemoryStream();
+            fs.WriteFileSystem(file);
+
+            byte[] saved = Save(new XLSDocument(new MemoryStream(file.ToArray())));
+            Assert.Equal(4.0, new XLSDocument(new MemoryStream(saved)).WorkBook.Worksheets[0].Cell(1, 0).Value);
+        }
+
+        [Fact]
         public void Read_sheet_marked_for_recalculation_is_saved_readable_with_its_row_blocks_indexed()
         {
             MemoryStream written = new MemoryStream();

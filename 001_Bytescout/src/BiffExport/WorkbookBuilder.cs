@@ -703,7 +703,8 @@ namespace BiffExport
 						}
 						cell.cellType = Bytescout.XLS.Constants.CellType.FORMULA;
 
-						cell.storedIndex = ((FormulaRecord)record).Flags;
+						// A shared formula now holds its own tokens, so it keeps no shared flag (0x08).
+						cell.storedIndex = (ushort)(((FormulaRecord)record).Flags & ~0x08);
 					}
 					break;
 				case Bytescout.XLS.Constants.BIFFRECORDTYPE.XCT:
