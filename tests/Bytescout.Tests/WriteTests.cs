@@ -193,7 +193,7 @@ namespace Bytescout.Tests
 
             List<KeyValuePair<int, byte[]>> records = Records(WorkbookStream(file));
             int bof = records.FindIndex(1, r => r.Key == 0x809);
-            Assert.Single(records.GetRange(bof, records.FindIndex(bof, r => r.Key == 0x0A) - bof).Where(r => r.Key == 0x200));
+            Assert.Single(records.GetRange(bof, records.FindIndex(bof, r => r.Key == 0x0A) - bof), r => r.Key == 0x200);
             Assert.Equal("Dupont", new HSSFWorkbook(new MemoryStream(file)).GetSheetAt(0).GetRow(0).GetCell(0).StringCellValue);
         }
 
