@@ -93,11 +93,12 @@ namespace Bytescout.Tests
             Assert.Equal("Dupont-123", document.WorkBook.Worksheets[0].Cell("C1").Value);
         }
 
-        [Fact]
-        public void Xls_shared_string_split_across_continue_records()
+        [Theory]
+        [InlineData("Ω", 4999)] // 5000 16-bit characters (10000 bytes) overflow the 8224-byte SST record.
+        [InlineData("a", 8213 + 8223 - 1)] // 8-bit: fills the SST record and the first CONTINUE, so the next string starts a second.
+        public void Xls_shared_string_split_across_continue_records(string first, int more)
         {
-            // 5000 16-bit characters (10000 bytes) overflow the 8224-byte SST record.
-            string longText = "Ω" + new string('w', 4999);
+            string longText = first + new string('w', more);
             MemoryStream written = new MemoryStream();
             HSSFWorkbook npoi = new HSSFWorkbook();
             NPOI.SS.UserModel.ISheet npoiSheet = npoi.CreateSheet("Longue");
@@ -123,24 +124,6 @@ namespace Bytescout.Tests
 
             XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
             Assert.Equal("=Points!B1*2", document.WorkBook.Worksheets[0].Cell("A1").Formula);
-        }
-
-        [Fact]
-        public void Xls_shared_strings_after_a_split_string_that_fills_its_continue_record()
-        {
-            // 8213 characters fill the SST record and the other 8223 the first CONTINUE, so the
-            // next string starts a second CONTINUE.
-            string longText = new string('a', 8213 + 8223);
-            MemoryStream written = new MemoryStream();
-            HSSFWorkbook npoi = new HSSFWorkbook();
-            NPOI.SS.UserModel.ISheet npoiSheet = npoi.CreateSheet("Longue");
-            npoiSheet.CreateRow(0).CreateCell(0).SetCellValue(longText);
-            npoiSheet.CreateRow(1).CreateCell(0).SetCellValue("après");
-            npoi.Write(written);
-
-            XLSDocument document = new XLSDocument(new MemoryStream(written.ToArray()));
-            Assert.Equal(longText, document.WorkBook.Worksheets[0].Cell(0, 0).Value);
-            Assert.Equal("après", document.WorkBook.Worksheets[0].Cell(1, 0).Value);
         }
 
         [Theory]
