@@ -281,7 +281,7 @@ namespace BiffExport {
 			{
 				List<string> tags = this.BuildTags(BasicFont);
 				result = tags[0];
-				result += RawString.Substring(0, Runs[0].IndChar).Replace("&", "&amp;").Replace("<", "&lt;");
+				result += Escape(RawString.Substring(0, Runs[0].IndChar));
 				result += tags[1];
 			}
 
@@ -293,11 +293,11 @@ namespace BiffExport {
 				result += Tags[0];
 				if (i == Runs.Length - 1)
 				{
-					result += RawString.Substring(Runs[i].IndChar).Replace("&", "&amp;").Replace("<", "&lt;");
+					result += Escape(RawString.Substring(Runs[i].IndChar));
 				}
 				else
 				{
-					result += RawString.Substring(Runs[i].IndChar, Runs[i + 1].IndChar - Runs[i].IndChar).Replace("&", "&amp;").Replace("<", "&lt;");
+					result += Escape(RawString.Substring(Runs[i].IndChar, Runs[i + 1].IndChar - Runs[i].IndChar));
 				}
 				result += Tags[1];
 			}
@@ -427,6 +427,14 @@ namespace BiffExport {
 			}
 			
 			return result;
+		}
+
+		/// <summary>
+		/// The text with its '&amp;' and '&lt;' marked, as ReadChar reads them back.
+		/// </summary>
+		private static string Escape(string text)
+		{
+			return text.Replace("&", "&amp;").Replace("<", "&lt;");
 		}
 
 		/// <summary>
